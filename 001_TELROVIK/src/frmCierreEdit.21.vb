@@ -124,7 +124,7 @@ Partial Public Class frmCierreEdit
             End Try
 
 
-            strQry = "INSERT INTO [teltenex].[dbo].[telrovik_agencia_evento_cierre]"
+            strQry = "INSERT INTO [corponline].[dbo].[telrovik_agencia_evento_cierre]"
             strQry += "([agencia_id]"
             strQry += ",[evento_id]"
             strQry += ",[cot_id]"
@@ -191,7 +191,7 @@ Partial Public Class frmCierreEdit
             ' annex title. cierre_fecha, ageusr_email, cierre_estatus and cierre_entregado keep
             ' the values written at creation, so dtFechaCaptura and chbCorteEntregado take effect
             ' only on the first save.
-            strQry = "UPDATE [teltenex].[dbo].[telrovik_agencia_evento_cierre]"
+            strQry = "UPDATE [corponline].[dbo].[telrovik_agencia_evento_cierre]"
             strQry += "SET "
 
             strQry += "[cierre_no_asistentes] = @asistentes"
@@ -233,7 +233,7 @@ Partial Public Class frmCierreEdit
 
         ' The log row is written for both new and edited closings, inside the transaction, so a
         ' rollback removes it too. Its timestamp comes from the client clock through Now.
-        strQry = "INSERT INTO [teltenex].[dbo].[telrovik_agencia_evento_cierre_bitacora]"
+        strQry = "INSERT INTO [corponline].[dbo].[telrovik_agencia_evento_cierre_bitacora]"
         strQry += "([agencia_id]"
         strQry += ",[evento_id]"
         strQry += ",[cot_id]"
@@ -290,7 +290,7 @@ Partial Public Class frmCierreEdit
 
         'Vamos a insertar los servicios de hospedaje
         For varItm = 1 To fgHosp.Rows.Count - 1
-            strQry = "INSERT INTO [teltenex].[dbo].[telrovik_agencia_evento_cierre_servicio]"
+            strQry = "INSERT INTO [corponline].[dbo].[telrovik_agencia_evento_cierre_servicio]"
             strQry += "([agencia_id]"
             strQry += ",[evento_id]"
             strQry += ",[cot_id]"
@@ -411,7 +411,7 @@ Partial Public Class frmCierreEdit
 
         'Vamos a insertar los servicios de alimentos
         For varItm = 1 To fgAlim.Rows.Count - 1
-            strQry = "INSERT INTO [teltenex].[dbo].[telrovik_agencia_evento_cierre_servicio]"
+            strQry = "INSERT INTO [corponline].[dbo].[telrovik_agencia_evento_cierre_servicio]"
             strQry += "([agencia_id]"
             strQry += ",[evento_id]"
             strQry += ",[cot_id]"
@@ -508,7 +508,7 @@ Partial Public Class frmCierreEdit
 
         'Vamos a insertar los servicios de sesion
         For varItm = 1 To fgSsn.Rows.Count - 1
-            strQry = "INSERT INTO [teltenex].[dbo].[telrovik_agencia_evento_cierre_servicio]"
+            strQry = "INSERT INTO [corponline].[dbo].[telrovik_agencia_evento_cierre_servicio]"
             strQry += "([agencia_id]"
             strQry += ",[evento_id]"
             strQry += ",[cot_id]"
@@ -605,7 +605,7 @@ Partial Public Class frmCierreEdit
 
         'Vamos a insertar los servicios de audiovisuales
         For varItm = 1 To fgAV.Rows.Count - 1
-            strQry = "INSERT INTO [teltenex].[dbo].[telrovik_agencia_evento_cierre_servicio]"
+            strQry = "INSERT INTO [corponline].[dbo].[telrovik_agencia_evento_cierre_servicio]"
             strQry += "([agencia_id]"
             strQry += ",[evento_id]"
             strQry += ",[cot_id]"
@@ -701,7 +701,7 @@ Partial Public Class frmCierreEdit
 
         'Vamos a insertar los servicios de transportaciones terrestres
         For varItm = 1 To fgTT.Rows.Count - 1
-            strQry = "INSERT INTO [teltenex].[dbo].[telrovik_agencia_evento_cierre_servicio]"
+            strQry = "INSERT INTO [corponline].[dbo].[telrovik_agencia_evento_cierre_servicio]"
             strQry += "([agencia_id]"
             strQry += ",[evento_id]"
             strQry += ",[cot_id]"
@@ -798,7 +798,7 @@ Partial Public Class frmCierreEdit
 
         'Vamos a insertar los servicios de transportaciones aereos
         For varItm = 1 To fgTA.Rows.Count - 1
-            strQry = "INSERT INTO [teltenex].[dbo].[telrovik_agencia_evento_cierre_servicio]"
+            strQry = "INSERT INTO [corponline].[dbo].[telrovik_agencia_evento_cierre_servicio]"
             strQry += "([agencia_id]"
             strQry += ",[evento_id]"
             strQry += ",[cot_id]"
@@ -895,7 +895,7 @@ Partial Public Class frmCierreEdit
 
         'Vamos a insertar los servicios de otros
         For varItm = 1 To fgOtr.Rows.Count - 1
-            strQry = "INSERT INTO [teltenex].[dbo].[telrovik_agencia_evento_cierre_servicio]"
+            strQry = "INSERT INTO [corponline].[dbo].[telrovik_agencia_evento_cierre_servicio]"
             strQry += "([agencia_id]"
             strQry += ",[evento_id]"
             strQry += ",[cot_id]"
@@ -992,7 +992,7 @@ Partial Public Class frmCierreEdit
 
         'Vamos a insertar los servicios de extras
         For varItm = 1 To fgExt.Rows.Count - 1
-            strQry = "INSERT INTO [teltenex].[dbo].[telrovik_agencia_evento_cierre_servicio]"
+            strQry = "INSERT INTO [corponline].[dbo].[telrovik_agencia_evento_cierre_servicio]"
             strQry += "([agencia_id]"
             strQry += ",[evento_id]"
             strQry += ",[cot_id]"

@@ -53,7 +53,7 @@ Partial Public Class frmCierreEdit
                     Exit Sub
                 End Try
 
-                strSql = "INSERT INTO [teltenex].[dbo].[telrovik_agencia_evento_cierre_bitacora]"
+                strSql = "INSERT INTO [corponline].[dbo].[telrovik_agencia_evento_cierre_bitacora]"
                 strSql = strSql & "([agencia_id]"
                 strSql = strSql & ",[evento_id]"
                 strSql = strSql & ",[cot_id]"

@@ -1,5 +1,4 @@
 Imports System.Net.Mime.MediaTypeNames
-Imports TELROVIK.frmPrincipal
 Imports TELROVIK.modTELROVIK
 
 

@@ -722,7 +722,7 @@ Public Class frmCiudadesEdit
                     oDR.Close()
 
                     '' Inserta nuevo registro en la tabla correspondiente
-                    strQ = "INSERT INTO [teltenex].[dbo].[" & strTabla & "]"
+                    strQ = "INSERT INTO [corponline].[dbo].[" & strTabla & "]"
                     strQ += "("
                     strQ += strCampos & ")"
                     strQ += "VALUES("
@@ -759,7 +759,7 @@ Public Class frmCiudadesEdit
                         End Select
                     Next
                 Else
-                    strQ = "UPDATE [teltenex].[dbo].[" & strTabla & "] "
+                    strQ = "UPDATE [corponline].[dbo].[" & strTabla & "] "
                     strQ += "SET "
 
                     Dim i As Integer = 0
@@ -1085,7 +1085,7 @@ Public Class frmCiudadesEdit
                     oDR.Close()
 
                     '' Inserta nuevo registro en la tabla correspondiente
-                    strQ = "INSERT INTO [teltenex].[dbo].[" & strTabla & "]"
+                    strQ = "INSERT INTO [corponline].[dbo].[" & strTabla & "]"
                     strQ += "("
                     strQ += strCampos & ")"
                     strQ += "VALUES("
@@ -1116,7 +1116,7 @@ Public Class frmCiudadesEdit
                         End Select
                     Next
                 Else
-                    strQ = "UPDATE [teltenex].[dbo].[" & strTabla & "] "
+                    strQ = "UPDATE [corponline].[dbo].[" & strTabla & "] "
                     strQ += "SET "
 
                     Dim i As Integer = 0

@@ -430,7 +430,7 @@ Public Class frmClientesEdit
             ' exactly. That includes the fixed 0 in third place and the NULL after ciudad. Any
             ' column added to or reordered in the table must be mirrored here and in the replica
             ' INSERT.
-            sql = "INSERT INTO [teltenex].[dbo].[cliente]"
+            sql = "INSERT INTO [corponline].[dbo].[cliente]"
             sql += "VALUES("
             sql += CStr(dblAgSel)
             sql += "," & Clave
@@ -548,7 +548,7 @@ Public Class frmClientesEdit
                         '------------------------------------------------------------------
                         cmd.Parameters.Clear()
                         ' Same column order as the main INSERT; only the agency and id differ.
-                        sql = "INSERT INTO [teltenex].[dbo].[cliente]"
+                        sql = "INSERT INTO [corponline].[dbo].[cliente]"
                         sql += "VALUES("
                         sql &= tnAgencia.Tag
                         sql += "," & dblAge
@@ -641,7 +641,7 @@ Public Class frmClientesEdit
             cmd.Parameters.Clear()
             ' Only the record in dblAgSel is updated; copies made in other agencies keep their old
             ' data. The columns filled with a fixed 0 and NULL on insert are not touched here.
-            sql = "UPDATE [teltenex].[dbo].[cliente] "
+            sql = "UPDATE [corponline].[dbo].[cliente] "
             sql += "SET "
             sql += "ti_id = @ti_id"
             cmd.Parameters.AddWithValue("@ti_id", cmbTipoIndustria.SelectedValue)

@@ -265,9 +265,7 @@ Partial Public Class frmCotizacionEdit
 
                 'Registra en la bitacora del evento
                 Dim strDescripcion As String
-                ' The three-part name addresses the teltenex database directly, whatever the
-                ' default database of cnTelrovik is.
-                strSQL = "INSERT INTO [teltenex].[dbo].[telrovik_agencia_evento_cotizacion_bitacora]"
+                strSQL = "INSERT INTO [corponline].[dbo].[telrovik_agencia_evento_cotizacion_bitacora]"
                 strSQL += "([agencia_id]"
                 strSQL += ",[evento_id]"
                 strSQL += ",[cot_id]"

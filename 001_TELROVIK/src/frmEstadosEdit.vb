@@ -765,7 +765,7 @@ Public Class frmEstadosEdit
                     End While
                     dtrReader.Close()
 
-                    strQuery = "INSERT INTO [teltenex].[dbo].[" & strTabla & "]"
+                    strQuery = "INSERT INTO [corponline].[dbo].[" & strTabla & "]"
                     strQuery += "("
                     strQuery += strColumnas & ")"
                     strQuery += "VALUES("
@@ -796,7 +796,7 @@ Public Class frmEstadosEdit
                         End Select
                     Next
                 Else    ' Actualiza
-                    strQuery = "UPDATE [teltenex].[dbo].[" & strTabla & "] "
+                    strQuery = "UPDATE [corponline].[dbo].[" & strTabla & "] "
                     strQuery += "SET "
                     i = 0
                     For Each objeto In ipModulo.Items
@@ -1138,7 +1138,7 @@ Public Class frmEstadosEdit
                     End While
                     dtrReader.Close()
 
-                    strQuery = "INSERT INTO [teltenex].[dbo].[" & strTabla & "]"
+                    strQuery = "INSERT INTO [corponline].[dbo].[" & strTabla & "]"
                     strQuery += "("
                     strQuery += strColumnas & ")"
                     strQuery += "VALUES("
@@ -1166,7 +1166,7 @@ Public Class frmEstadosEdit
                         End Select
                     Next
                 Else    ' Actualiza
-                    strQuery = "UPDATE [teltenex].[dbo].[" & strTabla & "] "
+                    strQuery = "UPDATE [corponline].[dbo].[" & strTabla & "] "
                     strQuery += "SET "
                     i = 0
                     For Each objeto In ipModulo.Items

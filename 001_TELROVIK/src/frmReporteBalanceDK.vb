@@ -29,7 +29,7 @@ Public Class frmReporteBalanceDK
 
     Private Sub ObtieneReporte()
         Dim myConnectionInfo As New CrystalDecisions.Shared.ConnectionInfo()
-        myConnectionInfo.DatabaseName = "teltenex"
+        myConnectionInfo.DatabaseName = "corponline"
         myConnectionInfo.UserID = "YOUR_DB_USER"
         myConnectionInfo.Password = "YOUR_DB_PASSWORD"
         myConnectionInfo.ServerName = strServidor

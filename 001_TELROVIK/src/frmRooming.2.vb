@@ -3,12 +3,6 @@ Imports System.Data.SqlClient
 Partial Public Class frmRooming
     Inherits System.Windows.Forms.Form
 
-    Dim dblClave As Double
-
-    Dim dblEveId As Double
-    Dim dblCotId As Double
-    Dim dblCteId As Double
-
     Public Property CatId() As Double
         Get
             Return dblCatId
@@ -140,7 +134,7 @@ Partial Public Class frmRooming
             ' Catch skips the hotel lookup below. Nights are whole days between the earliest
             ' check-in and the latest check-out, e.g. 10th to 13th gives 3.
             strSql = "SELECT MIN(rooming_fecha_in) AS fecha_in, MAX(rooming_fecha_out) AS fecha_out, DATEDIFF(day, MIN(rooming_fecha_in), MAX(rooming_fecha_out)) AS noches "
-            strSql = strSql & "FROM [teltenex].[dbo].[telrovik_agencia_evento_rooming] "
+            strSql = strSql & "FROM [corponline].[dbo].[telrovik_agencia_evento_rooming] "
             strSql = strSql & "WHERE "
             strSql = strSql & "agencia_id = @agencia_id AND "
             strSql = strSql & "evento_id = @evento_id AND "
@@ -161,7 +155,7 @@ Partial Public Class frmRooming
                 ' ExecuteScalar returns only the first column of the first row, so if the list
                 ' holds several hotels only one is shown.
                 strSql = "SELECT DISTINCT rooming_hotel "
-                strSql = strSql & "FROM [teltenex].[dbo].[telrovik_agencia_evento_rooming] "
+                strSql = strSql & "FROM [corponline].[dbo].[telrovik_agencia_evento_rooming] "
                 strSql = strSql & "WHERE "
                 strSql = strSql & "agencia_id = @agencia_id AND "
                 strSql = strSql & "evento_id = @evento_id AND "
@@ -206,7 +200,7 @@ Partial Public Class frmRooming
             strSql = strSql & ",[rooming_dia_10] AS [DIA 10]"
             strSql = strSql & ",[rooming_total_noches] AS [TOTAL NOCHES]"
             strSql = strSql & ",[rooming_hotel] "
-            strSql = strSql & "FROM [teltenex].[dbo].[telrovik_agencia_evento_rooming] "
+            strSql = strSql & "FROM [corponline].[dbo].[telrovik_agencia_evento_rooming] "
             strSql = strSql & "WHERE "
             strSql = strSql & "agencia_id = @agencia_id AND "
             strSql = strSql & "evento_id = @evento_id AND "

@@ -1,6 +1,21 @@
 Partial Public Class frmRooming
     Inherits System.Windows.Forms.Form
 
+    Private Enum eColRoom
+        FechaIn = 12
+        FechaOut = 13
+        D1 = 14
+        D2 = 15
+        D3 = 16
+        D4 = 17
+        D5 = 18
+        D6 = 19
+        D7 = 20
+        D8 = 21
+        D9 = 22
+        D10 = 23
+    End Enum
+
     ''' <summary>
     ''' Shows or hides the ten night columns D1 to D10 of fgRoom to match the stay in row
     ''' intRenglon, and captions each shown column with its date. Shown columns always form an

@@ -1,8 +1,6 @@
 Partial Public Class frmRooming
     Inherits System.Windows.Forms.Form
 
-    Public Property Clave As Double
-
 #Region "Guardar"
     ''' <summary>
     ''' The whole save runs in one transaction. Any failed statement rolls back, closes the

@@ -926,7 +926,7 @@ Public Class frmSedesEdit
                     drReg.Close()
 
                     'Query para registro
-                    strSQL = "INSERT INTO [teltenex].[dbo].[" & strTabla & "]"
+                    strSQL = "INSERT INTO [corponline].[dbo].[" & strTabla & "]"
                     strSQL += "("
                     strSQL += strCampos & ")"
                     strSQL += "VALUES("
@@ -966,7 +966,7 @@ Public Class frmSedesEdit
                     Next
                 Else
                     'Modificación
-                    strSQL = "UPDATE [teltenex].[dbo].[" & strTabla & "] "
+                    strSQL = "UPDATE [corponline].[dbo].[" & strTabla & "] "
                     strSQL += "SET "
 
                     Dim i As Integer = 0
@@ -1336,7 +1336,7 @@ Public Class frmSedesEdit
                     drReg.Close()
 
                     'Query para registro
-                    strSQL = "INSERT INTO [teltenex].[dbo].[" & strTabla & "]"
+                    strSQL = "INSERT INTO [corponline].[dbo].[" & strTabla & "]"
                     strSQL += "("
                     strSQL += strCampos & ")"
                     strSQL += "VALUES("
@@ -1370,7 +1370,7 @@ Public Class frmSedesEdit
                     Next
                 Else
                     'Modificación
-                    strSQL = "UPDATE [teltenex].[dbo].[" & strTabla & "] "
+                    strSQL = "UPDATE [corponline].[dbo].[" & strTabla & "] "
                     strSQL += "SET "
 
                     Dim i As Integer = 0

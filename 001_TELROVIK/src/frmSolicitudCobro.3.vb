@@ -507,7 +507,7 @@ Partial Public Class frmSolicitudCobro
             strSQL = strSQL & "a.agencia_id = " & dblAgSel & " AND "
             strSQL = strSQL & "a.evento_id = " & dblEveId & " AND "
             strSQL = strSQL & "a.cot_id = " & dblCotId & " AND "
-            strSQL = strSQL & "a.solcobro_id = " & Me.Clave & " "
+            strSQL = strSQL & "a.solcob_id = " & Me.Clave & " "
             strSQL = strSQL & "ORDER BY "
             strSQL = strSQL & "a.solcobbit_fecha DESC"
 

@@ -105,7 +105,7 @@ Partial Public Class frmSolicitudCobro
                 End If
             Else
                 ' Conseguir el dato para la solicitud en e-CO
-                sSQL = "SELECT ISNULL(MAX(solcob_id),0) + 1 FROM [teltenex].[dbo].[telrovik_agencia_solicitud_cobro] " & _
+                sSQL = "SELECT ISNULL(MAX(solcob_id),0) + 1 FROM [corponline].[dbo].[telrovik_agencia_solicitud_cobro] " & _
                     "WHERE agencia_id = " & dblAgSel & _
                     " AND evento_id = " & dblEveId & _
                     " AND cot_id = " & dblCotId
@@ -121,7 +121,7 @@ Partial Public Class frmSolicitudCobro
                 End Try
             End If
 
-            sSQL = "INSERT INTO [teltenex].[dbo].[telrovik_agencia_solicitud_cobro]"
+            sSQL = "INSERT INTO [corponline].[dbo].[telrovik_agencia_solicitud_cobro]"
             sSQL &= "([agencia_id]"
             sSQL &= ",[evento_id]"
             sSQL &= ",[cot_id]"
@@ -657,7 +657,7 @@ Partial Public Class frmSolicitudCobro
             bEsNuevo = False
             strActividad = "ACTUALIZACION DE LA SOLICITUD"
 
-            sSQL = "UPDATE [teltenex].[dbo].[telrovik_agencia_solicitud_cobro] "
+            sSQL = "UPDATE [corponline].[dbo].[telrovik_agencia_solicitud_cobro] "
             sSQL &= "SET "
             sSQL &= "[cliente_id] = " & CStr(cmbCliente.SelectedValue)
             sSQL &= ",[cliente_razon_social] = '" & SqlTexto(txtCteRS.Text) & "'"
@@ -761,7 +761,7 @@ Partial Public Class frmSolicitudCobro
         For i = 1 To fgServ.Rows.Count - 1
             If Len(fgServ.GetDataDisplay(i, 0) & "") > 0 Then
                 intFilas2 = intFilas2 + 1
-                sSQL = "INSERT INTO [teltenex].[dbo].[telrovik_agencia_solicitud_cobro_desglose]"
+                sSQL = "INSERT INTO [corponline].[dbo].[telrovik_agencia_solicitud_cobro_desglose]"
                 sSQL &= "([agencia_id]"
                 sSQL &= ",[evento_id]"
                 sSQL &= ",[cot_id]"
@@ -816,7 +816,7 @@ Partial Public Class frmSolicitudCobro
             End If
         Next
 
-        sSQL = "INSERT INTO [teltenex].[dbo].[telrovik_agencia_solicitud_cobro_bitacora]"
+        sSQL = "INSERT INTO [corponline].[dbo].[telrovik_agencia_solicitud_cobro_bitacora]"
         sSQL &= "([agencia_id]"
         sSQL &= ",[evento_id]"
         sSQL &= ",[cot_id]"

@@ -41,7 +41,7 @@ Partial Public Class frmSolicitudCobro
             Exit Sub
         End Try
 
-        strSql = "INSERT INTO [teltenex].[dbo].[telrovik_agencia_solicitud_cobro_bitacora]"
+        strSql = "INSERT INTO [corponline].[dbo].[telrovik_agencia_solicitud_cobro_bitacora]"
         strSql &= "([agencia_id]"
         strSql &= ",[evento_id]"
         strSql &= ",[cot_id]"

@@ -233,7 +233,7 @@ Partial Public Class frmSolicitudPago
                 StrSql += "a.agencia_id = " & modTELROVIK.dblAgSel & " AND "
                 StrSql += "a.evento_id = " & dblEveId & " AND "
                 StrSql += "a.cot_id = " & dblCotId & " AND "
-                StrSql += "a.solpag_id = " & Me.Clave
+                StrSql += "a.solpag_id = " & Me.Clave & " "
                 StrSql += "ORDER BY "
                 StrSql += "a.solpagbit_fecha DESC"
                 cmd.CommandText = StrSql

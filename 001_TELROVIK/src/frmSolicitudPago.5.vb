@@ -67,7 +67,7 @@ Partial Public Class frmSolicitudPago
             End If
         End If
 
-        strSQL = "INSERT INTO [teltenex].[dbo].[telrovik_agencia_solicitud_pago_bitacora]"
+        strSQL = "INSERT INTO [corponline].[dbo].[telrovik_agencia_solicitud_pago_bitacora]"
         strSQL = strSQL & "([agencia_id]"
         strSQL = strSQL & ",[evento_id]"
         strSQL = strSQL & ",[cot_id]"

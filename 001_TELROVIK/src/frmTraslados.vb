@@ -114,7 +114,7 @@ Public Class frmTraslados
             SqlStmt += ",[traslado_numero_pax_ruta] AS [TOTAL. PAX. DESTINO FINAL]"
             SqlStmt += ",[traslado_fecha_salida] AS [FECHA SALIDA]"
             SqlStmt += ",[traslado_fecha_regreso] AS [FECHA LLEGADA] "
-            SqlStmt += "FROM [teltenex].[dbo].[ecool_traslado_evento] "
+            SqlStmt += "FROM [corponline].[dbo].[ecool_traslado_evento] "
             SqlStmt += "WHERE "
             SqlStmt += "agencia_id = " & AgregaParametro(SqlCmd, dblAgSel) & " AND "
             SqlStmt += "evento_id = " & AgregaParametro(SqlCmd, dblEveId) & " AND "

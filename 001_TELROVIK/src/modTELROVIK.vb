@@ -3,7 +3,7 @@ Imports System.Data.SqlClient
 Imports System.Text
 Imports System.Collections.Specialized
 Module modTELROVIK
-    Public strServidor As String = "dbserver.example"
+    Public strServidor As String = If(Environment.GetEnvironmentVariable("TELROVIK_SERVIDOR"), "dbserver.example")
     Public dblUsrSel As Double
     Public dblProducto As Double = 3 'TELROVIK
     'Idiomas

@@ -4,7 +4,7 @@ Imports System.Data.SqlClient
 
 Public Class frmLauncher
 
-    Private strServidor As String = "dbserver.example"
+    Private strServidor As String = If(Environment.GetEnvironmentVariable("TELROVIK_SERVIDOR"), "dbserver.example")
     Private strVersion As String = ""
     Private strInfoVersion As String = ""
 

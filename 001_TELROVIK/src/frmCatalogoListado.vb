@@ -183,6 +183,10 @@ Public Class frmCatalogoListado
                     End If
                 End If
 
+            ElseIf InStr(strSQL, "ORDER BY") > 0 Then
+                strSQL = Mid(strSQL, 1, InStr(strSQL, "ORDER BY") - 1) & IIf(InStr(strSQL, "WHERE") > 0, " ", " WHERE 1 = 1 ") & strCondicion & " " & Mid(strSQL, InStr(strSQL, "ORDER BY"))
+            Else
+                strSQL = strSQL & IIf(InStr(strSQL, "WHERE") > 0, " ", " WHERE 1 = 1 ") & strCondicion
             End If
 
             cmd.CommandText = strSQL

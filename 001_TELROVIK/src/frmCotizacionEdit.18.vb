@@ -9,7 +9,7 @@ Partial Public Class frmCotizacionEdit
         End If
     End Sub
 
-    Private Sub tvCon_NodeMouseClick(sender As System.Object, e As System.Windows.Forms.TreeNodeMouseClickEventArgs)
+    Private Sub tvCon_NodeMouseClick(sender As System.Object, e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles tvSop.NodeMouseClick
         If Me.tvSop.SelectedNode IsNot Nothing Then
             Me.txtNomSoporte.Text = Me.tvSop.SelectedNode.Text
             Me.txtRutaSoporte.Text = CStr(Me.tvSop.SelectedNode.Tag)

@@ -218,7 +218,7 @@ Public Class frmCotizacionListado
                 strQry += ",([File Evento] + ' - ' + [Evento]) AS evento"
                 strQry += ",([File Evento] + '-' + (CASE WHEN LEN(CONVERT(NVARCHAR(2), [Inciso Cotización])) = 1 THEN '0' + CONVERT(NVARCHAR(2), [Inciso Cotización]) ELSE CONVERT(NVARCHAR(2), [Inciso Cotización]) END) + ' - ' + [Sub-Evento]) AS subevento"
                 strQry += ",[ID Evento] "
-                strQry += ",[ID Cotizacion] "
+                strQry += ",[ID Cotización] "
                 strQry += "FROM "
                 strQry += "ecoviewListadoCotizacion "
                 strQry += "WHERE "
@@ -387,7 +387,7 @@ Public Class frmCotizacionListado
         fgListado.Redraw = True
     End Sub
 
-    Private Sub tsbActualizar_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub tsbActualizar_Click(sender As System.Object, e As System.EventArgs) Handles tsbActualizar.Click
         fgListado.Redraw = False
         Call ConfiguraListado(True)
 

@@ -105,6 +105,7 @@ Public Class frmPersonalizacion
                     txtRFC.Text = dr("agencia_rfc")
                     txtDirSop.Text = dr("agencia_directorio_soportes")
                     txtPaginaWeb.Text = dr("agencia_pagina_web")
+                    txtServidorBO.Text = dr("agencia_servidor_ant")
 
                     cmbMoneda.SelectedValue = CDbl(dr("mon_id"))
 

@@ -454,7 +454,7 @@ Public Class frmProveedoresEdit
                     strSQL = "INSERT INTO [corponline].[dbo].[cliente]"
                     ' Positional INSERT into cliente: agency, new client id, the fixed values 0
                     ' and 18, name, RFC, address, NULL, an empty string, 10, the agency currency
-                    ' from modTELROVIK.dblAgMoneda, an empty string, status and contact. This list
+                    ' from modTELROVIK.dblAgMoneda, an empty string, status, contact and no advance percentage. This list
                     ' appears three times in this method, and every copy must follow the cliente
                     ' column order.
                     strSQL = strSQL & "VALUES("
@@ -484,7 +484,7 @@ Public Class frmProveedoresEdit
                         strSQL = strSQL & ",0"
                     End If
                     strSQL = strSQL & ",@Contacto"
-                    strSQL = strSQL & ",@MailContacto)"
+                    strSQL = strSQL & ",@MailContacto,0,0)"
 
                     'PREPARAMOS EL QUERY
                     cmdPIM.CommandText = strSQL
@@ -640,7 +640,7 @@ Public Class frmProveedoresEdit
                                     strSQL = strSQL & ",0"
                                 End If
                                 strSQL = strSQL & ",@Contacto"
-                                strSQL = strSQL & ",@MailContacto)"
+                                strSQL = strSQL & ",@MailContacto,0,0)"
 
                                 'PREPARAMOS EL QUERY
                                 cmdPIM.CommandText = strSQL
@@ -780,7 +780,7 @@ Public Class frmProveedoresEdit
                         strSQL = strSQL & ",0"
                     End If
                     strSQL = strSQL & ",@Contacto"
-                    strSQL = strSQL & ",@MailContacto)"
+                    strSQL = strSQL & ",@MailContacto,0,0)"
 
                     'PREPARAMOS EL QUERY
                     cmdPIM.CommandText = strSQL

@@ -387,7 +387,7 @@ Public Class frmCotizacionListado
         fgListado.Redraw = True
     End Sub
 
-    Private Sub tsbActualizar_Click(sender As System.Object, e As System.EventArgs) Handles tsbActualizar.Click
+    Private Sub tsbActualizar_Click(sender As System.Object, e As System.EventArgs) Handles biActualizar.Click
         fgListado.Redraw = False
         Call ConfiguraListado(True)
 

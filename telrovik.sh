@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # TELROVIK's commands: ./telrovik.sh test | start | launcher
-#   test      installs what is missing, builds everything and runs the tests
+#   test      installs what is missing, builds everything and runs the tests (more words go to
+#             the xunit runner, e.g. -class TELROVIK.Tests.SesionTests)
 #   start     starts TELROVIK with the SQL Server replacement and the web proxy
 #   launcher  starts TELROVIKLauncher the same way
 set -euo pipefail
@@ -50,7 +51,7 @@ case "${1:-}" in
         servidores "$datos"
         runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
         set +e
-        pantalla mono "$runner" "$ROOT/tests/bin/Debug/net48/TELROVIK.Tests.dll" -parallel none -noshadow -noappdomain | tee "$datos/xunit.log"
+        pantalla mono "$runner" "$ROOT/tests/bin/Debug/net48/TELROVIK.Tests.dll" -parallel none -noshadow -noappdomain "${@:2}" | tee "$datos/xunit.log"
         estado=${PIPESTATUS[0]}
         set -e
         linea=$(grep -E "Total: [0-9]+" "$datos/xunit.log" | tail -1 || true)

@@ -1,0 +1,122 @@
+Imports System.Reflection
+
+' What the tests share: a session opened through frmLogin, the database the program reaches, and
+' a user who clicks what the screen shows and answers the message boxes and dialogs the code opens.
+Public Module Pantalla
+    Public Const Correo As String = "admin@telrovik.example"
+    Public Const Contrasena As String = "Admin123"
+
+    ''' <summary>Every message box of the last Usuario call, as "TITLE|text".</summary>
+    Public ReadOnly Mensajes As New List(Of String)
+    Private ReadOnly botones As New Queue(Of String)
+    Private ReadOnly dialogos As New Queue(Of Action(Of Form))
+
+    ''' <summary>
+    ''' Runs accion as a user would sit through it: each message box is noted in Mensajes and
+    ''' answered with the next String of respuestas that names one of its buttons, or else its
+    ''' first button; each other modal form goes to the next Action(Of Form) of respuestas.
+    ''' </summary>
+    Public Sub Usuario(ByVal accion As Action, ByVal ParamArray respuestas() As Object)
+        Mensajes.Clear()
+        botones.Clear()
+        dialogos.Clear()
+        For Each r In respuestas
+            If TypeOf r Is String Then botones.Enqueue(r) Else dialogos.Enqueue(r)
+        Next
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, AddressOf Responde
+        tmr.Start()
+        Try
+            accion()
+            Application.DoEvents()
+        Finally
+            tmr.Stop()
+            tmr.Dispose()
+        End Try
+    End Sub
+
+    Private Sub Responde(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.GetType().Name = "MessageBoxForm" Then
+                If Not f.Visible Then Continue For
+                Mensajes.Add(f.Text & "|" & f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))
+                Dim lista = f.Controls.OfType(Of Button)().ToList()
+                Dim boton = lista.FirstOrDefault(Function(b) botones.Count > 0 AndAlso b.Text = botones.Peek())
+                If boton Is Nothing Then boton = lista.First() Else botones.Dequeue()
+                boton.PerformClick()
+                Exit Sub
+            ElseIf f.Modal AndAlso f.Visible AndAlso dialogos.Count > 0 Then
+                dialogos.Dequeue()(f)
+                Exit Sub
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Clicks the button, tool bar item or menu item that shows texto inside control.</summary>
+    Public Sub Pulsa(ByVal control As Control, ByVal texto As String)
+        For Each c As Control In control.Controls
+            If TypeOf c Is ButtonBase AndAlso c.Text = texto AndAlso c.Visible Then
+                CType(c, IButtonControl).PerformClick()
+                Exit Sub
+            End If
+            If TypeOf c Is ToolStrip Then
+                For Each i As ToolStripItem In CType(c, ToolStrip).Items
+                    If (i.Text = texto OrElse i.ToolTipText = texto) AndAlso i.Available Then
+                        i.PerformClick()
+                        Exit Sub
+                    End If
+                Next
+            End If
+        Next
+        For Each c As Control In control.Controls
+            If Contiene(c, texto) Then
+                Pulsa(c, texto)
+                Exit Sub
+            End If
+        Next
+        Throw New InvalidOperationException("No se encontró '" & texto & "' en " & control.Name)
+    End Sub
+
+    Private Function Contiene(ByVal control As Control, ByVal texto As String) As Boolean
+        For Each c As Control In control.Controls
+            If TypeOf c Is ButtonBase AndAlso c.Text = texto AndAlso c.Visible Then Return True
+            If TypeOf c Is ToolStrip AndAlso CType(c, ToolStrip).Items.Cast(Of ToolStripItem)().Any(Function(i) (i.Text = texto OrElse i.ToolTipText = texto) AndAlso i.Available) Then Return True
+            If Contiene(c, texto) Then Return True
+        Next
+        Return False
+    End Function
+
+    ''' <summary>Opens the session of the seeded administrator through frmLogin, once.</summary>
+    Public Sub Sesion()
+        If strUsrEmail = Correo Then Exit Sub
+        Ejecuta("UPDATE agencia SET agencia_servidor_ant = @p0 WHERE agencia_id = 1", strServidor)
+        Dim f As New frmLogin
+        f.Show()
+        f.txtUsuario.Text = Correo
+        f.txtPassword.Text = Contrasena
+        Usuario(Sub() Pulsa(f, "Login"))
+        f.Dispose()
+    End Sub
+
+    ''' <summary>Runs a statement of the test's own on the program's database.</summary>
+    Public Function Ejecuta(ByVal sql As String, ByVal ParamArray valores() As Object) As Object
+        Using cnn As SqlConnection = DbConn()
+            Dim cmd As New SqlCommand(sql, cnn)
+            For i As Integer = 0 To valores.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, valores(i))
+            Next
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    ''' <summary>The same on the back office's database.</summary>
+    Public Function EjecutaBO(ByVal sql As String, ByVal ParamArray valores() As Object) As Object
+        Using cnn As SqlConnection = DbBO()
+            Dim cmd As New SqlCommand(sql, cnn)
+            For i As Integer = 0 To valores.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, valores(i))
+            Next
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+End Module

@@ -9,12 +9,12 @@ Public Module Pantalla
     ''' <summary>Every message box of the last Usuario call, as "TITLE|text".</summary>
     Public ReadOnly Mensajes As New List(Of String)
     Private ReadOnly botones As New Queue(Of String)
-    Private ReadOnly dialogos As New Queue(Of Action(Of Form))
+    Private ReadOnly dialogos As New Queue(Of [Delegate])
 
     ''' <summary>
     ''' Runs accion as a user would sit through it: each message box is noted in Mensajes and
     ''' answered with the next String of respuestas that names one of its buttons, or else its
-    ''' first button; each other modal form goes to the next Action(Of Form) of respuestas.
+    ''' first button; each other modal form goes to the next Sub(f As Form) of respuestas.
     ''' </summary>
     Public Sub Usuario(ByVal accion As Action, ByVal ParamArray respuestas() As Object)
         Mensajes.Clear()
@@ -46,7 +46,7 @@ Public Module Pantalla
                 boton.PerformClick()
                 Exit Sub
             ElseIf f.Modal AndAlso f.Visible AndAlso dialogos.Count > 0 Then
-                dialogos.Dequeue()(f)
+                dialogos.Dequeue().DynamicInvoke(f)
                 Exit Sub
             End If
         Next

@@ -402,13 +402,13 @@ CREATE TABLE [dbo].[telrovik_agencia_evento_cotizacion] (
     [cot_observaciones] nvarchar(max) NULL,
     [ageusr_email] nvarchar(255) NULL,
     [cot_dk] nvarchar(50) NULL,
-    [cot_dkgm] nvarchar(50) NULL,
-    [cot_referencia] nvarchar(255) NULL,
-    [cot_datosads_1] nvarchar(255) NULL,
-    [cot_datosads_2] nvarchar(255) NULL,
-    [cot_datosads_3] nvarchar(255) NULL,
-    [cot_datosads_4] nvarchar(255) NULL,
-    [cot_datosads_5] nvarchar(255) NULL,
+    [cot_dkgm] nvarchar(50) NULL DEFAULT (''),
+    [cot_referencia] nvarchar(255) NULL DEFAULT (''),
+    [cot_datosads_1] nvarchar(255) NULL DEFAULT (''),
+    [cot_datosads_2] nvarchar(255) NULL DEFAULT (''),
+    [cot_datosads_3] nvarchar(255) NULL DEFAULT (''),
+    [cot_datosads_4] nvarchar(255) NULL DEFAULT (''),
+    [cot_datosads_5] nvarchar(255) NULL DEFAULT (''),
     [cot_estatus] numeric(18,0) NULL,
     [cot_econline] bit NULL,
     [cot_titulo_anexo] nvarchar(255) NULL,
@@ -421,8 +421,7 @@ CREATE TABLE [dbo].[telrovik_agencia_evento_cotizacion_bitacora] (
     [cot_id] numeric(18,0) NOT NULL,
     [ageusr_email] nvarchar(255) NULL,
     [cotbit_fecha] datetime NOT NULL,
-    [cotbit_descripcion] nvarchar(max) NULL,
-    PRIMARY KEY ([agencia_id], [evento_id], [cot_id], [cotbit_fecha])
+    [cotbit_descripcion] nvarchar(max) NULL
 )
 GO
 CREATE TABLE [dbo].[telrovik_agencia_evento_cotizacion_servicio] (
@@ -480,8 +479,7 @@ CREATE TABLE [dbo].[telrovik_agencia_evento_cierre_bitacora] (
     [cierre_id] numeric(18,0) NOT NULL,
     [ageusr_email] nvarchar(255) NULL,
     [cierrebit_fecha] datetime NOT NULL,
-    [cierrebit_descripcion] nvarchar(max) NULL,
-    PRIMARY KEY ([agencia_id], [evento_id], [cot_id], [cierre_id], [cierrebit_fecha])
+    [cierrebit_descripcion] nvarchar(max) NULL
 )
 GO
 CREATE TABLE [dbo].[telrovik_agencia_evento_cierre_servicio] (
@@ -621,7 +619,7 @@ CREATE TABLE [dbo].[telrovik_agencia_solicitud_pago] (
     [solpag_tipo_cambio] float NULL,
     [solpag_monto_mn] numeric(18,2) NULL,
     [solpag_monto_ext] numeric(18,2) NULL,
-    [solpag_pagarantes_de] nvarchar(255) NULL,
+    [solpag_pagarantes_de] datetime NULL,
     [solpag_monto_pagado] numeric(18,2) NULL,
     [solpag_concepto] nvarchar(255) NULL,
     [solpag_observaciones] nvarchar(max) NULL,
@@ -667,8 +665,7 @@ CREATE TABLE [dbo].[telrovik_agencia_solicitud_pago_bitacora] (
     [solpag_id] numeric(18,0) NOT NULL,
     [ageusr_email] nvarchar(255) NULL,
     [solpagbit_fecha] datetime NOT NULL,
-    [solpagbit_descripcion] nvarchar(max) NULL,
-    PRIMARY KEY ([agencia_id], [evento_id], [cot_id], [solpag_id], [solpagbit_fecha])
+    [solpagbit_descripcion] nvarchar(max) NULL
 )
 GO
 CREATE TABLE [dbo].[telrovik_agencia_solicitud_cobro] (
@@ -739,8 +736,7 @@ CREATE TABLE [dbo].[telrovik_agencia_solicitud_cobro_bitacora] (
     [solcob_id] numeric(18,0) NOT NULL,
     [ageusr_email] nvarchar(255) NULL,
     [solcobbit_fecha] datetime NOT NULL,
-    [solcobbit_descripcion] nvarchar(max) NULL,
-    PRIMARY KEY ([agencia_id], [evento_id], [cot_id], [solcob_id], [solcobbit_fecha])
+    [solcobbit_descripcion] nvarchar(max) NULL
 )
 GO
 CREATE TABLE [dbo].[ecool_traslado_evento] (

@@ -30,6 +30,7 @@ Namespace C1.Win.C1Command
     ''' they were added.</summary>
     Public Class C1DockingTab
         Inherits TabControl
+        Implements System.ComponentModel.ISupportInitialize
 
         Private ReadOnly mPages As New C1DockingTabPageCollection()
         Private mTabStyle As TabStyleEnum = TabStyleEnum.Classic
@@ -77,6 +78,12 @@ Namespace C1.Win.C1Command
                 mVisualStyleBase = value
             End Set
         End Property
+
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+        End Sub
 
         Protected Overrides Sub OnControlAdded(ByVal e As ControlEventArgs)
             MyBase.OnControlAdded(e)

@@ -5,6 +5,7 @@ Namespace C1.Win.C1Editor
 
     Public Class C1Editor
         Inherits TextBox
+        Implements System.ComponentModel.ISupportInitialize
 
         Private Const XhtmlNamespace As String = "http://www.w3.org/1999/xhtml"
 
@@ -31,6 +32,12 @@ Namespace C1.Win.C1Editor
                 Text = XmlToText(value)
             End Set
         End Property
+
+        Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements System.ComponentModel.ISupportInitialize.EndInit
+        End Sub
 
         Public Function SaveXml() As String
             Return Xml

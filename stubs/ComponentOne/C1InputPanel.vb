@@ -53,6 +53,7 @@ Namespace C1.Win.C1InputPanel
         Implements System.ComponentModel.ISupportInitialize
 
         Private Const Gap As Integer = 4
+        Private Const RowGap As Integer = 2
         Private ReadOnly mItems As InputComponentCollection
         Private mVisualStyle As VisualStyle = VisualStyle.Office2007Blue
         Private mInit As Boolean
@@ -118,7 +119,7 @@ Namespace C1.Win.C1InputPanel
                 Dim wide As Boolean = item.FullRow
                 If wide Then
                     ' Headers and separators span the panel on a row of their own.
-                    If x > colLeft Then y += rowHeight + Gap
+                    If x > colLeft Then y += rowHeight + RowGap
                     x = Gap
                     colLeft = Gap
                     If y < groupBottom AndAlso groupBottom > Gap Then y = groupBottom
@@ -130,10 +131,10 @@ Namespace C1.Win.C1InputPanel
                 Dim w As Integer = sz.Width + pad.Horizontal
                 Dim h As Integer = sz.Height + pad.Vertical
                 rowHeight = Math.Max(rowHeight, h)
-                groupBottom = Math.Max(groupBottom, y + h + Gap)
+                groupBottom = Math.Max(groupBottom, y + h + RowGap)
                 groupRight = Math.Max(groupRight, x + w)
                 If wide Then
-                    y += h + Gap
+                    y += h + RowGap
                     x = colLeft
                     rowHeight = 0
                     If TypeOf item Is InputGroupHeader Then
@@ -148,7 +149,7 @@ Namespace C1.Win.C1InputPanel
                         x += w + Gap
                     Case BreakType.Row
                         x = colLeft
-                        y += rowHeight + Gap
+                        y += rowHeight + RowGap
                         rowHeight = 0
                     Case BreakType.Column
                         colLeft = groupRight + 3 * Gap
@@ -162,8 +163,8 @@ Namespace C1.Win.C1InputPanel
                         rowHeight = 0
                 End Select
             Next
-            ResumeLayout(False)
-            AutoScrollMinSize = New Size(0, Math.Max(groupBottom, y + rowHeight + Gap))
+            AutoScrollMinSize = New Size(0, Math.Max(groupBottom, y + rowHeight + RowGap))
+            ResumeLayout(True)
         End Sub
     End Class
 
@@ -176,6 +177,16 @@ Namespace C1.Win.C1InputPanel
         Friend Sub New(ByVal owner As C1InputPanel)
             mOwner = owner
         End Sub
+
+        ''' <summary>The item with that Name, or Nothing.</summary>
+        Default Public Overloads ReadOnly Property Item(ByVal name As String) As InputComponent
+            Get
+                For Each c As InputComponent In Me
+                    If c.Name = name Then Return c
+                Next
+                Return Nothing
+            End Get
+        End Property
 
         Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As InputComponent)
             MyBase.InsertItem(index, item)

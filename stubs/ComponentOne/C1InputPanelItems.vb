@@ -61,7 +61,7 @@ Namespace C1.Win.C1InputPanel
 
         Protected Overridable ReadOnly Property DefaultHeight() As Integer
             Get
-                Return mHost.Font.Height + 8
+                Return mHost.Font.Height + 6
             End Get
         End Property
 
@@ -206,6 +206,13 @@ Namespace C1.Win.C1InputPanel
             MyBase.New(New Label() With {.AutoSize = False, .TextAlign = ContentAlignment.MiddleLeft, .BackColor = Color.Transparent}, BreakType.None)
         End Sub
 
+        ' A label beside a field takes the field's height; one above its field stays short.
+        Protected Overrides ReadOnly Property DefaultHeight() As Integer
+            Get
+                Return HostControl.Font.Height + If(Break = BreakType.None, 7, 2)
+            End Get
+        End Property
+
         Protected Overrides ReadOnly Property DefaultWidth() As Integer
             Get
                 Return TextWidth(6)
@@ -260,6 +267,12 @@ Namespace C1.Win.C1InputPanel
         Private ReadOnly Property Box() As TextBox
             Get
                 Return CType(HostControl, TextBox)
+            End Get
+        End Property
+
+        Protected Overrides ReadOnly Property DefaultHeight() As Integer
+            Get
+                Return If(Box.Multiline, MyBase.DefaultHeight, Box.PreferredHeight)
             End Get
         End Property
 
@@ -398,6 +411,15 @@ Namespace C1.Win.C1InputPanel
                 Return Combo.SelectedValue
             End Get
             Set(ByVal value As Object)
+                ' A value of another numeric type (Double for a numeric column) finds its row, as
+                ' a DataView's own search converts the key to the column's type.
+                Dim dt As DataTable = If(TypeOf Combo.DataSource Is DataView, CType(Combo.DataSource, DataView).Table, TryCast(Combo.DataSource, DataTable))
+                If dt IsNot Nothing AndAlso TypeOf value Is IConvertible AndAlso dt.Columns.Contains(Combo.ValueMember) Then
+                    Try
+                        value = Convert.ChangeType(value, dt.Columns(Combo.ValueMember).DataType)
+                    Catch ex As Exception
+                    End Try
+                End If
                 Combo.SelectedValue = value
             End Set
         End Property

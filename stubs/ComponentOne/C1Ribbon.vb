@@ -16,6 +16,7 @@ Namespace C1.Win.C1Ribbon
         Private mLargeImage As Image
         Private mView As Control
         Private mStripItem As ToolStripItem
+        Friend Relayout As Action
 
         Public Property Name() As String
             Get
@@ -118,6 +119,7 @@ Namespace C1.Win.C1Ribbon
                 UpdateView(mView)
                 mView.Enabled = mEnabled
                 mView.Visible = mVisible
+                If Relayout IsNot Nothing Then Relayout()
             End If
             If mStripItem IsNot Nothing Then
                 If Not TypeOf mStripItem Is ToolStripSeparator Then mStripItem.Text = mText
@@ -248,40 +250,53 @@ Namespace C1.Win.C1Ribbon
     Public Class RibbonGroup
         Inherits System.ComponentModel.Component
 
-        Private ReadOnly mPanel As New TableLayoutPanel()
-        Private ReadOnly mFlow As New FlowLayoutPanel()
+        Private Const ItemsHeight As Integer = 76
+        Private ReadOnly mPanel As New Panel()
         Private ReadOnly mCaption As New Label()
         Private ReadOnly mItems As RibbonItemCollection
         Private mName As String = ""
         Private mVisible As Boolean = True
 
         Public Sub New()
-            mItems = New RibbonItemCollection(Sub(item) mFlow.Controls.Add(item.GetView()))
-            mFlow.FlowDirection = FlowDirection.TopDown
-            mFlow.WrapContents = True
-            mFlow.AutoSize = True
-            mFlow.AutoSizeMode = AutoSizeMode.GrowAndShrink
-            mFlow.Height = 78
-            mFlow.MaximumSize = New Size(0, 78)
-            mFlow.Margin = New Padding(2)
-            mCaption.Dock = DockStyle.Fill
+            mItems = New RibbonItemCollection(Sub(item)
+                                                  item.Relayout = AddressOf LayoutItems
+                                                  mPanel.Controls.Add(item.GetView())
+                                                  LayoutItems()
+                                              End Sub)
             mCaption.TextAlign = ContentAlignment.MiddleCenter
             mCaption.ForeColor = Color.FromArgb(21, 66, 139)
-            mCaption.Margin = New Padding(0)
-            mPanel.ColumnCount = 1
-            mPanel.RowCount = 2
-            mPanel.RowStyles.Add(New RowStyle(SizeType.Absolute, 82))
-            mPanel.RowStyles.Add(New RowStyle(SizeType.Absolute, 18))
-            mPanel.Controls.Add(mFlow, 0, 0)
-            mPanel.Controls.Add(mCaption, 0, 1)
-            mPanel.AutoSize = True
-            mPanel.AutoSizeMode = AutoSizeMode.GrowAndShrink
-            mPanel.CellBorderStyle = TableLayoutPanelCellBorderStyle.None
-            mPanel.Margin = New Padding(2, 2, 6, 2)
+            mCaption.AutoSize = False
+            mPanel.Margin = New Padding(2, 2, 4, 2)
+            mPanel.Height = ItemsHeight + 22
+            mPanel.Controls.Add(mCaption)
             AddHandler mPanel.Paint, Sub(s, e)
                                          Dim r As Rectangle = mPanel.ClientRectangle
                                          e.Graphics.DrawLine(Pens.LightSteelBlue, r.Right - 1, r.Top + 2, r.Right - 1, r.Bottom - 2)
                                      End Sub
+            LayoutItems()
+        End Sub
+
+        ''' <summary>Large items take the group's full height; small ones stack three to a column.</summary>
+        Private Sub LayoutItems()
+            Dim x As Integer = 3, y As Integer = 2, colWidth As Integer = 0
+            For Each item As RibbonItem In mItems
+                If Not item.Visible Then Continue For
+                Dim v As Control = item.GetView()
+                If v.Height > ItemsHeight \ 2 Then
+                    If y > 2 Then x += colWidth + 2 : y = 2 : colWidth = 0
+                    v.Location = New Point(x, 2)
+                    x += v.Width + 2
+                Else
+                    If y + v.Height > ItemsHeight Then x += colWidth + 2 : y = 2 : colWidth = 0
+                    v.Location = New Point(x, y)
+                    y += v.Height + 1
+                    colWidth = Math.Max(colWidth, v.Width)
+                End If
+            Next
+            If y > 2 Then x += colWidth + 2
+            Dim captionWidth As Integer = TextRenderer.MeasureText(mCaption.Text, mCaption.Font).Width + 12
+            mPanel.Width = Math.Max(x + 3, captionWidth)
+            mCaption.Bounds = New Rectangle(0, ItemsHeight + 2, mPanel.Width, 18)
         End Sub
 
         Friend ReadOnly Property View() As Control
@@ -311,6 +326,7 @@ Namespace C1.Win.C1Ribbon
             End Get
             Set(ByVal value As String)
                 mCaption.Text = value
+                LayoutItems()
             End Set
         End Property
 
@@ -355,7 +371,6 @@ Namespace C1.Win.C1Ribbon
             mGroups = New RibbonGroupCollection(mFlow)
             mFlow.Dock = DockStyle.Fill
             mFlow.WrapContents = False
-            mFlow.AutoScroll = True
             mFlow.BackColor = Color.FromArgb(223, 236, 247)
             mPage.Controls.Add(mFlow)
         End Sub

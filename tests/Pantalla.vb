@@ -46,7 +46,7 @@ Public Module Pantalla
                 boton.PerformClick()
                 Exit Sub
             ElseIf f.Modal AndAlso f.Visible AndAlso dialogos.Count > 0 Then
-                dialogos.Dequeue().DynamicInvoke(f)
+                f.BeginInvoke(dialogos.Dequeue(), f)
                 Exit Sub
             End If
         Next

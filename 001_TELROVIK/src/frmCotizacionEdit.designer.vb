@@ -1819,7 +1819,7 @@ Partial Class frmCotizacionEdit
         '
         Me.tbTT.BackColor = System.Drawing.Color.Transparent
         Me.tbTT.Bar.BarName = ""
-        Me.tbTT.Bar.Items.AddRange(New Syncfusion.Windows.Forms.Tools.XPMenus.BarItem() {Me.biAddTT, Me.biDelTT})
+        Me.tbTT.Bar.Items.AddRange(New Syncfusion.Windows.Forms.Tools.XPMenus.BarItem() {Me.biAddTT, Me.biInsTT, Me.biDelTT})
         Me.tbTT.Bar.Manager = Nothing
         Me.tbTT.Dock = System.Windows.Forms.DockStyle.Top
         Me.tbTT.Location = New System.Drawing.Point(0, 0)

@@ -224,7 +224,7 @@ Public Class frmCotizacionListado
                 strQry += "WHERE "
                 strQry += "[ID Agencia] = " & modTELROVIK.dblAgSel & " AND CHARINDEX(@UsrEmail, [Responsables]) > 0 " & strCondicion & " "
                 If (Me.SoloAprobadas = True) Then
-                    strQry += "AND [Estatus] = 2 "
+                    strQry += "AND [Estatus] = 'APROBADA' "
                 End If
                 strQry += "ORDER BY "
                 strQry += "[Capturado Por]"

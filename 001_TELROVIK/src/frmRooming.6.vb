@@ -67,12 +67,12 @@ Partial Public Class frmRooming
 
 
     ''' <summary>
-    ''' After a removal, rows are renumbered from 1 in column 0, so row i shows i.
+    ''' After a removal, rows are renumbered from 1 in column 1 (No.), so row i shows i.
     ''' </summary>
     Private Sub Consecutivo()
         Dim i As Integer = 0
         For i = 1 To fgRoom.Rows.Count - 1
-            fgRoom.SetData(i, 0, i)
+            fgRoom.SetData(i, 1, i)
         Next
     End Sub
     Private Sub SumaNoches(ByVal intRenglon As Integer)

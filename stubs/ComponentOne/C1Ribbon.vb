@@ -158,6 +158,8 @@ Namespace C1.Win.C1Ribbon
         Protected Overrides Sub UpdateView(ByVal view As Control)
             Dim btn As Button = CType(view, Button)
             btn.Text = Text
+            ' A button shown only by its image gets a frame, so that it can be seen and clicked.
+            btn.FlatAppearance.BorderSize = If(String.IsNullOrEmpty(Text), 1, 0)
             If LargeImage IsNot Nothing Then
                 ' A large button fills the height of its group, image above the text.
                 btn.Image = LargeImage

@@ -142,6 +142,16 @@ Public Class SolicitudTests
     End Sub
 
     <Fact>
+    Public Sub ListadoPagosDejaVerSuCajaDeBusqueda()
+        Sesion()
+        Dim f As New frmSolicitudPagoListado With {.CatId = 14}
+        f.Show()
+        Espera(f)
+        Assert.Same(f.pnlFiltro, f.GetChildAtPoint(f.txtBusqueda.Location))
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub SolicitudCobroDesgloseGuardaConsultaYCancela()
         Evento(15104)
         Dim f As New frmSolicitudCobro With {.CatId = 15}

@@ -301,7 +301,6 @@ Partial Class frmSolicitudPagoListado
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.White
         Me.ClientSize = New System.Drawing.Size(1008, 730)
-        Me.Controls.Add(Me.txtBuscar)
         Me.Controls.Add(Me.fgListado)
         Me.Controls.Add(Me.tsModulo)
         Me.Controls.Add(Me.tvListado)

@@ -23,7 +23,8 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
 
     ''' <summary>
     ''' The image of a bar item. Designers read it from the form's resources, where it is stored
-    ''' as the image file's bytes (base 64 text or a byte array; empty means no image).
+    ''' as the image file's bytes (base 64 text or a byte array; empty, or with no pixel that shows,
+    ''' means no image, so the item shows its text).
     ''' </summary>
     <Serializable(), System.ComponentModel.TypeConverter(GetType(ImageExtConverter))> _
     Public Class ImageExt
@@ -52,7 +53,13 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
             If TypeOf value Is Byte() Then
                 Dim bDatos As Byte() = CType(value, Byte())
                 If bDatos.Length = 0 Then Return New ImageExt(Nothing)
-                Return New ImageExt(New Bitmap(New System.IO.MemoryStream(bDatos)))
+                Dim bmpImagen As New Bitmap(New System.IO.MemoryStream(bDatos))
+                For x As Integer = 0 To bmpImagen.Width - 1
+                    For y As Integer = 0 To bmpImagen.Height - 1
+                        If bmpImagen.GetPixel(x, y).A > 0 Then Return New ImageExt(bmpImagen)
+                    Next
+                Next
+                Return New ImageExt(Nothing)
             End If
             Return MyBase.ConvertFrom(context, culture, value)
         End Function
@@ -212,18 +219,34 @@ Namespace Syncfusion.Windows.Forms.Tools.XPMenus
         Inherits BarItem
 
         Protected Overrides Function CreaElemento() As ToolStripItem
-            Return New ToolStripTextBox()
+            Return New CajaBarra()
         End Function
 
         Public Property MinWidth As Integer
             Get
-                Return Elemento.Width
+                Return CType(Elemento, CajaBarra).Ancho
             End Get
             Set(ByVal value As Integer)
-                Elemento.AutoSize = False
-                Elemento.Width = value
+                CType(Elemento, CajaBarra).Ancho = value
             End Set
         End Property
+
+        ' A tool strip text box that asks for its width on every layout (a toolbar laid out
+        ' narrower first would leave a fixed-width item at no width) and whose box fills it.
+        Private Class CajaBarra
+            Inherits ToolStripTextBox
+
+            Public Ancho As Integer
+
+            Public Overrides Function GetPreferredSize(ByVal constrainingSize As Size) As Size
+                Return New Size(Ancho, TextBox.PreferredHeight)
+            End Function
+
+            Protected Overrides Sub OnBoundsChanged()
+                TextBox.Width = Width
+                MyBase.OnBoundsChanged()
+            End Sub
+        End Class
 
         Public Property Value As String
             Get

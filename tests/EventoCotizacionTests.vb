@@ -125,7 +125,9 @@ Public Class EventoCotizacionTests
                                                                        l.rbExplorador.Checked = True
                                                                        If l.tvListado.Nodes.Count > 0 Then tag = l.tvListado.Nodes(0).Nodes(0).Nodes(0).Nodes(0).Tag
                                                                        l.rbListado.Checked = True
-                                                                       Espera(l.fgListado)
+                                                                       Do While l.bgwListado.IsBusy
+                                                                           Application.DoEvents()
+                                                                       Loop
                                                                        l.fgListado.Select(Math.Max(Fila(l.fgListado, 0, id), 1), 1)
                                                                        DobleClic(l.fgListado)
                                                                        If d.Visible Then d.Close()

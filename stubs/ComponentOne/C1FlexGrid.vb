@@ -145,6 +145,12 @@ Namespace C1.Win.C1FlexGrid
                 Return _dataSource
             End Get
             Set(ByVal value As Object)
+                ' The listings bind the grid from a background worker: the binding is done on the
+                ' grid's own thread, so that it never meets a paint half way.
+                If IsHandleCreated AndAlso InvokeRequired Then
+                    Invoke(New Action(Sub() DataSource = value))
+                    Exit Property
+                End If
                 If _view IsNot Nothing Then RemoveHandler _view.ListChanged, AddressOf View_ListChanged
                 _dataSource = value
                 _view = Nothing

@@ -74,8 +74,19 @@ case "${1:-}" in
         compila
         datos=${TELROVIK_DATOS:-$HOME/.telrovik}
         mkdir -p "$datos"
+        # Installs the built TELROVIK where the launcher updates and starts it (Program Files (x86)
+        # is empty under Mono, so its path falls back to the root), and puts the built exe on the
+        # file host as the newest version's download.
+        instalado="/VELVERO Technology Company/TELROVIK"
+        mkdir -p "$instalado" "$ROOT/stubs/Web/files/telrovik/3/1.0.1"
+        cp -r "$ROOT/001_TELROVIK/src/bin/Debug/net48/." "$instalado/"
+        cp "$ROOT/001_TELROVIK/src/bin/Debug/net48/TELROVIK.exe" "$ROOT/stubs/Web/files/telrovik/3/1.0.1/"
         servidores "$datos"
-        pantalla mono "$ROOT/002_TELROVIKLauncher/src/bin/Debug/net48/TELROVIKLauncher.exe"
+        # TELROVIK starts from the code's backslash path, from which Mono finds no assemblies
+        # beside it: MONO_PATH names the folder. Iniciar ends the launcher: the servers stay up
+        # while the TELROVIK it started runs.
+        export MONO_PATH="$instalado"
+        pantalla bash -c 'mono "$1"; while pgrep -f "$2" > /dev/null; do sleep 1; done' _ "$ROOT/002_TELROVIKLauncher/src/bin/Debug/net48/TELROVIKLauncher.exe" "Company.TELROVIK.TELROVIK\.exe"
         ;;
     *)
         echo "uso: $0 test | start | launcher" >&2

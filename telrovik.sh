@@ -49,6 +49,9 @@ case "${1:-}" in
         compila
         datos=$(mktemp -d)
         servidores "$datos"
+        # The tests' files, and the folder their file dialogs list, stay in the run's own folder.
+        mkdir -p "$datos/tmp"
+        export TMPDIR="$datos/tmp"
         runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
         set +e
         pantalla mono "$runner" "$ROOT/tests/bin/Debug/net48/TELROVIK.Tests.dll" -parallel none -noshadow -noappdomain "${@:2}" | tee "$datos/xunit.log"

@@ -7,7 +7,7 @@ Public Class CierreTests
     ''' <summary>An event with an approved quotation and one hotel line of 2 nights at 1,000.00.</summary>
     Private Shared Function EventoAprobado(ByVal nombre As String) As Double
         Sesion()
-        Dim id As Double = CDbl(Ejecuta("SELECT ISNULL(MAX(evento_id), 13000) + 1 FROM telrovik_agencia_evento WHERE evento_id > 13000"))
+        Dim id As Double = CDbl(Ejecuta("SELECT ISNULL(MAX(evento_id), 13000) + 1 FROM telrovik_agencia_evento WHERE evento_id > 13000 AND evento_id < 14000"))
         Dim inicia As New Date(Today.Year, 3, 10)
         Ejecuta("INSERT INTO cliente (agencia_id, cliente_id, cliente_razon_social, cliente_estatus) VALUES (1, @p0, @p1, 1)", id, "CLIENTE " & nombre)
         Ejecuta("INSERT INTO telrovik_agencia_tipo_evento (agencia_id, tipeve_id, tipeve_nombre, tipeve_estatus) VALUES (1, @p0, 'REUNION', 1)", id)

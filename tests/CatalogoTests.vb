@@ -176,7 +176,7 @@ Public Class CatalogoTests
     <Fact>
     Public Sub ProveedorNuevoComoClienteEnLasAgenciasMarcadas()
         Sesion()
-        SegundaAgencia()
+        Using SegundaAgencia()
         Dim f As New frmProveedoresEdit
         f.Show()
         Assert.Equal(1, f.tvAgencias.Nodes.Count)
@@ -200,12 +200,13 @@ Public Class CatalogoTests
         Assert.Equal("HOTEL CARIBE PLAYA", Ejecuta("SELECT prov_nombre_comercial FROM proveedor WHERE agencia_id = 1 AND prov_id = @p0", clave))
         Assert.Equal(1, Ejecuta("SELECT prov_estatus FROM proveedor WHERE agencia_id = 1 AND prov_id = @p0", clave))
         g.Close()
+        End Using
     End Sub
 
     <Fact>
     Public Sub ClienteNuevoConMonedaIndustriaSoftwareYAnticipo()
         Sesion()
-        SegundaAgencia()
+        Using SegundaAgencia()
         Dim f As New frmClientesEdit
         f.Show()
         f.txtRazonSocial.Text = "LABORATORIOS DEL NORTE SA"
@@ -235,6 +236,7 @@ Public Class CatalogoTests
         Assert.Equal(1, Ejecuta("SELECT cte_aplica_anticipo FROM cliente WHERE agencia_id = 1 AND cliente_id = @p0", clave))
         Assert.Equal(30.0, Ejecuta("SELECT cte_pct_anticipo FROM cliente WHERE agencia_id = 1 AND cliente_id = @p0", clave))
         g.Close()
+        End Using
     End Sub
 
     ' What a user does in the edit dialog: fills it, then clicks Guardar and closes it (posted, so
@@ -280,11 +282,24 @@ Public Class CatalogoTests
         Return CType(d.Controls.Find("ipModulo", True)(0), C1InputPanel).Items(nombre)
     End Function
 
-    ' A second agency of the same user, where new suppliers and clients are replicated.
-    Private Sub SegundaAgencia()
+    ' A second agency of the same user, where new suppliers and clients are replicated, for as
+    ' long as the test runs: afterwards the user logs in again to one agency only.
+    Private Function SegundaAgencia() As IDisposable
         If CInt(Ejecuta("SELECT COUNT(*) FROM agencia WHERE agencia_id = 2")) = 0 Then
             Ejecuta("INSERT INTO agencia (agencia_id, agencia_razon_social, mon_id, pais_id) VALUES (2, @p0, 101, 146)", "TELROVIK NORTE")
-            Ejecuta("INSERT INTO agencia_usuario (agencia_id, ageusr_email, ageusr_nombre, agerol_id, ageusr_estatus) VALUES (2, @p0, @p1, 1, 1)", Correo, "Administrador")
         End If
-    End Sub
+        Ejecuta("INSERT INTO agencia_usuario (agencia_id, ageusr_email, ageusr_nombre, agerol_id, ageusr_estatus) VALUES (2, @p0, @p1, 1, 1)", Correo, "Administrador")
+        Return New Limpieza(Sub() Ejecuta("DELETE FROM agencia_usuario WHERE agencia_id = 2"))
+    End Function
+
+    Private Class Limpieza
+        Implements IDisposable
+        Private ReadOnly accion As Action
+        Public Sub New(ByVal accion As Action)
+            Me.accion = accion
+        End Sub
+        Public Sub Dispose() Implements IDisposable.Dispose
+            accion()
+        End Sub
+    End Class
 End Class

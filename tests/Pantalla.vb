@@ -32,6 +32,10 @@ Public Module Pantalla
         Finally
             tmr.Stop()
             tmr.Dispose()
+            ' What the action left behind is finalized now, while this thread waits: Mono's GDI+
+            ' frees fonts unsafely when a finalizer does it as this thread draws.
+            GC.Collect()
+            GC.WaitForPendingFinalizers()
         End Try
     End Sub
 

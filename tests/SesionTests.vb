@@ -120,9 +120,11 @@ Public Class SesionTests
     <Fact>
     Public Sub PrincipalDelAdministradorAbreCadaBoton()
         Sesion()
+        mapMoneda.Clear()
+        mapPais.Clear()
         Dim mdi = Principal(Correo, Contrasena)
         Assert.Equal({"TELROVIK EVENTOS", "Administrador Telrovik"}, {mdi.sbTELROVIK.Items(0).Text, mdi.sbTELROVIK.Items(2).Text})
-        Assert.True(bAdministrador)
+        Assert.True(bAdministrador, strUsrEmail & " " & dblAgSel & " " & String.Join(";", Mensajes))
         Dim tabRibbon = Pestanas(mdi)
         Assert.Equal({"Eventos", "Operación", "Configuración", "Finanzas"}, tabRibbon.TabPages.Cast(Of TabPage)().Select(Function(p) p.Text).ToArray())
         Assert.True(mapMoneda.Contains(101D))

@@ -270,6 +270,8 @@ Public Class CierreTests
         Assert.Single(Mensajes)
         Assert.StartsWith("ERROR|", Mensajes(0))
         Assert.Equal(1, f.tvSop.Nodes.Count)
+        Usuario(Sub() f.tvSop.ContextMenuStrip.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Descargar Archivo").PerformClick())
+        Assert.StartsWith("ERROR|", Assert.Single(Mensajes))
         Dim archivo As String = Path.Combine(Path.GetTempPath(), "soporte" & id & ".txt")
         File.WriteAllText(archivo, "soporte")
         Usuario(Sub()

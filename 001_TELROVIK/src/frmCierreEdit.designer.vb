@@ -2918,6 +2918,7 @@ Partial Class frmCierreEdit
         'tvSop
         '
         Me.tvSop.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.tvSop.ContextMenuStrip = Me.cmsSoportes
         Me.tvSop.Dock = System.Windows.Forms.DockStyle.Fill
         Me.tvSop.ImageIndex = 0
         Me.tvSop.ImageList = Me.imlSoporte

@@ -1,5 +1,3 @@
-Imports System.IO
-
 ' Administración de Pagos y de Cobros, Reporte Utilidad Eventos and Balance DK, driven through
 ' their own forms on request rows that each test writes for itself.
 Public Class AdministracionTests
@@ -48,13 +46,6 @@ Public Class AdministracionTests
         End If
         dgv.EndEdit()
     End Sub
-
-    Private Shared Function Fila(ByVal grid As C1.Win.C1FlexGrid.C1FlexGrid, ByVal col As Integer, ByVal valor As Object) As Integer
-        For r As Integer = 1 To grid.Rows.Count - 1
-            If Convert.ToString(grid.GetData(r, col)) = Convert.ToString(valor) Then Return r
-        Next
-        Return -1
-    End Function
 
     <Fact>
     Public Sub PagarSolicitudFiltradaPorDK()

@@ -1,5 +1,3 @@
-Imports C1.Win.C1InputPanel
-
 ' The catalogs of Configuración: frmCatalogoListado and the edit forms it opens.
 Public Class CatalogoTests
     <Fact>

@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports System.IO
-
 ' The closing of an event: frmCierreEdit, frmCierreListado and frmCierreConsolidacion.
 Public Class CierreTests
 
@@ -57,10 +54,6 @@ Public Class CierreTests
             Application.DoEvents()
             Threading.Thread.Sleep(20)
         Loop
-    End Sub
-
-    Private Shared Sub DobleClic(ByVal c As Control)
-        c.GetType().GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
     End Sub
 
     Private Shared Sub DobleClicNodo(ByVal tv As TreeView, ByVal nodo As TreeNode)

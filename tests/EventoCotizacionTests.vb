@@ -29,41 +29,10 @@ Public Class EventoCotizacionTests
         bDatos = True
     End Sub
 
-    ''' <summary>Types valor into a grid cell as a user does: select, edit, leave the cell.</summary>
-    Private Shared Sub Edita(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal fila As Integer, ByVal col As Integer, ByVal valor As Object)
-        fg.Select(fila, col)
-        fg.BeginEdit(False)
-        fg.EditingControl.Text = valor
-        fg.EndEdit()
-        Application.DoEvents()
-    End Sub
-
     ''' <summary>Presses a key on a control.</summary>
     Private Shared Sub Tecla(ByVal c As Control, ByVal k As Keys)
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, New Object() {New KeyEventArgs(k)})
     End Sub
-
-    ''' <summary>Double-clicks a control, as the mouse does.</summary>
-    Private Shared Sub DobleClic(ByVal c As Control)
-        GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
-    End Sub
-
-    ''' <summary>Waits until a listing's background load has shown its rows.</summary>
-    Private Shared Sub Espera(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid)
-        Dim fin As Date = Now.AddSeconds(20)
-        Do
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop Until fg.Redraw OrElse Now > fin
-    End Sub
-
-    ''' <summary>The grid row whose column col holds valor, or -1.</summary>
-    Private Shared Function Fila(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal col As Integer, ByVal valor As Object) As Integer
-        For i As Integer = 1 To fg.Rows.Count - 1
-            If CStr(fg.GetData(i, col) & "") = CStr(valor) Then Return i
-        Next
-        Return -1
-    End Function
 
     ''' <summary>A new event with one contact, one responsable and one venue, saved from the form.</summary>
     Private Shared Function NuevoEvento(ByVal f As frmEventoEdit, ByVal nombre As String) As Double

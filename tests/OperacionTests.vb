@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ' The Operación tab: frmRooming with frmRoomingListado, frmTraslados, frmMateriales and
 ' frmImagenes, each on an approved quotation, driven through their own buttons and grids.
 Public Class OperacionTests
@@ -28,37 +26,6 @@ Public Class OperacionTests
                                                                             DobleClic(l.fgListado)
                                                                         End Sub))
     End Sub
-
-    ''' <summary>Types valor into a grid cell as a user does: select, edit, leave the cell.</summary>
-    Private Shared Sub Edita(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal fila As Integer, ByVal col As Integer, ByVal valor As Object)
-        fg.Select(fila, col)
-        fg.BeginEdit(False)
-        fg.EditingControl.Text = valor
-        fg.EndEdit()
-        Application.DoEvents()
-    End Sub
-
-    ''' <summary>Double-clicks a control, as the mouse does.</summary>
-    Private Shared Sub DobleClic(ByVal c As Control)
-        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
-    End Sub
-
-    ''' <summary>Waits until a listing's background load has shown its rows.</summary>
-    Private Shared Sub Espera(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid)
-        Dim fin As Date = Now.AddSeconds(20)
-        Do
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop Until fg.Redraw OrElse Now > fin
-    End Sub
-
-    ''' <summary>The grid row whose column col holds valor, or -1.</summary>
-    Private Shared Function Fila(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal col As Integer, ByVal valor As Object) As Integer
-        For i As Integer = 1 To fg.Rows.Count - 1
-            If CStr(fg.GetData(i, col) & "") = CStr(valor) Then Return i
-        Next
-        Return -1
-    End Function
 
     ''' <summary>Clicks the n-th button of a tool bar whose buttons show only an image.</summary>
     Private Shared Sub Boton(ByVal tb As ToolStrip, ByVal n As Integer)

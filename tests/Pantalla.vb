@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ' What the tests share: a session opened through frmLogin, the database the program reaches, and
 ' a user who clicks what the screen shows and answers the message boxes and dialogs the code opens.
 Public Module Pantalla
@@ -88,6 +86,37 @@ Public Module Pantalla
             If Contiene(c, texto) Then Return True
         Next
         Return False
+    End Function
+
+    ''' <summary>Types valor into a grid cell as a user does: select, edit, leave the cell.</summary>
+    Public Sub Edita(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal fila As Integer, ByVal col As Integer, ByVal valor As Object)
+        fg.Select(fila, col)
+        fg.BeginEdit(False)
+        fg.EditingControl.Text = valor
+        fg.EndEdit()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Double-clicks a control, as the mouse does.</summary>
+    Public Sub DobleClic(ByVal c As Control)
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Waits until a listing's background load has shown its rows.</summary>
+    Public Sub Espera(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid)
+        Dim fin As Date = Now.AddSeconds(20)
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop Until fg.Redraw OrElse Now > fin
+    End Sub
+
+    ''' <summary>The grid row whose column col holds valor, or -1.</summary>
+    Public Function Fila(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal col As Integer, ByVal valor As Object) As Integer
+        For i As Integer = 1 To fg.Rows.Count - 1
+            If CStr(fg.GetData(i, col) & "") = CStr(valor) Then Return i
+        Next
+        Return -1
     End Function
 
     ''' <summary>Opens the session of the seeded administrator through frmLogin, once.</summary>

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ' Payment and collection requests (Solicitar Pagos, Solicitar Cobros) and their listings, on an
 ' approved quotation of the test's own, with the agency linked to the back office.
 Public Class SolicitudTests

@@ -1,8 +1,3 @@
-Imports System.Data.SqlClient
-Imports CrystalDecisions.CrystalReports.Engine
-Imports CrystalDecisions.Shared
-Imports System.IO
-
 Partial Public Class frmSolicitudPago
     Inherits System.Windows.Forms.Form
 
@@ -34,7 +29,7 @@ Partial Public Class frmSolicitudPago
     ''' parameter.
     ''' </summary>
     Private Sub GeneraFormato()
-        Dim cnx As New ConnectionInfo
+        Dim cnx As New CrystalDecisions.Shared.ConnectionInfo
         cnx.DatabaseName = "corponline"
         cnx.ServerName = strServidor
 
@@ -46,7 +41,7 @@ Partial Public Class frmSolicitudPago
         rdReport.DataDefinition.ParameterFields.Item("query").ApplyCurrentValues(pv)
 
         For Each myTable As CrystalDecisions.CrystalReports.Engine.Table In rdReport.Database.Tables
-            Dim myTableLogonInfo As TableLogOnInfo = myTable.LogOnInfo
+            Dim myTableLogonInfo As CrystalDecisions.Shared.TableLogOnInfo = myTable.LogOnInfo
             myTableLogonInfo.ConnectionInfo = cnx
             myTable.ApplyLogOnInfo(myTableLogonInfo)
         Next
@@ -76,10 +71,10 @@ Partial Public Class frmSolicitudPago
             Exit Sub
         End If
 
-        Dim cnn As SqlConnection = DbConn()
+        Dim cnn As SqlClient.SqlConnection = DbConn()
         If Not cnn Is Nothing Then
-            Dim cmd As New SqlCommand
-            Dim da As New SqlDataAdapter
+            Dim cmd As New SqlClient.SqlCommand
+            Dim da As New SqlClient.SqlDataAdapter
             Dim dt As New DataTable
             cmd.Connection = cnn
 
@@ -204,7 +199,7 @@ Partial Public Class frmSolicitudPago
                 Dim ftp As Chilkat.Ftp2 = FtpSoporte(False)
                 If ftp Is Nothing Then Exit Sub
 
-                pdfvcSoporte.Load(New MemoryStream(ftp.GetRemoteFileBinaryData(tvSop.SelectedNode.Text)))
+                pdfvcSoporte.Load(New IO.MemoryStream(ftp.GetRemoteFileBinaryData(tvSop.SelectedNode.Text)))
                 wbSop.Visible = False
                 pdfvcSoporte.Visible = True
             Else

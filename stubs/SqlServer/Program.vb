@@ -2,10 +2,6 @@
 ' (corponline, ant, ...) in a SQLite file and translates the T-SQL it receives.
 ' Usage: SqlServer [port (1433)] [data folder ("data")]
 
-Imports System.Net
-Imports System.Net.Sockets
-Imports System.Threading
-
 Public Module Program
     Public Sub Main(args As String())
         Dim port = If(args.Length > 0, CInt(args(0)), 1433)

@@ -2,9 +2,6 @@
 ' (PRELOGIN, LOGIN7, SQL batches, RPC sp_executesql, transaction manager requests,
 ' attention), answering with the tokens System.Data.SqlClient reads.
 
-Imports System.Net.Sockets
-Imports System.Numerics
-
 Public Class TdsSession
     Private ReadOnly Client As TcpClient
     Private ReadOnly Net As NetworkStream

@@ -33,20 +33,6 @@ Public Class AdministracionTests
         fgCond.SetData(r, 4, tag.Substring(tag.IndexOf("/") + 1, 3))
     End Sub
 
-    ''' <summary>What a user does in a grid cell: a check box click or typed text, then leaving it.</summary>
-    Private Shared Sub Edita(ByVal grid As C1.Win.C1FlexGrid.C1FlexGrid, ByVal row As Integer, ByVal col As Integer, ByVal valor As Object)
-        Dim dgv As DataGridView = grid
-        dgv.CurrentCell = dgv.Rows(row - 1).Cells(col)
-        dgv.BeginEdit(True)
-        If TypeOf dgv.CurrentCell Is DataGridViewCheckBoxCell Then
-            CType(dgv.CurrentCell, DataGridViewCheckBoxCell).EditingCellFormattedValue = valor
-            CType(dgv.CurrentCell, DataGridViewCheckBoxCell).EditingCellValueChanged = True
-        Else
-            dgv.EditingControl.Text = valor
-        End If
-        dgv.EndEdit()
-    End Sub
-
     <Fact>
     Public Sub PagarSolicitudFiltradaPorDK()
         Sesion()

@@ -263,15 +263,6 @@ Public Class CatalogoTests
         Return f
     End Function
 
-    Private Sub Espera(ByVal f As frmCatalogoListado)
-        Application.DoEvents()
-        Do While f.bgwListado.IsBusy
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-        Application.DoEvents()
-    End Sub
-
     Private Function Campo(ByVal d As Form, ByVal nombre As String) As InputTextBox
         Return CType(d.Controls.Find("ipModulo", True)(0), C1InputPanel).Items(nombre)
     End Function

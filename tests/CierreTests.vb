@@ -48,14 +48,6 @@ Public Class CierreTests
                 End Sub))
     End Sub
 
-    Private Shared Sub Espera(ByVal condicion As Func(Of Boolean))
-        Dim limite As Date = Now.AddSeconds(20)
-        Do Until condicion() OrElse Now > limite
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        Loop
-    End Sub
-
     Private Shared Sub DobleClicNodo(ByVal tv As TreeView, ByVal nodo As TreeNode)
         GetType(TreeView).GetMethod("OnNodeMouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tv, New Object() {New TreeNodeMouseClickEventArgs(nodo, MouseButtons.Left, 2, 0, 0)})
     End Sub
@@ -271,10 +263,7 @@ Public Class CierreTests
                     Pulsa(f, "Agregar soporte")
                     Espera(Function() Mensajes.Count > 0 AndAlso Not f.pnlProgress.Visible)
                 End Sub,
-                New Action(Of Form)(Sub(d As Form)
-                                        d.Controls.OfType(Of ComboBox)().First(Function(c) c.Text = "").Text = archivo
-                                        d.Controls.OfType(Of Button)().First(Function(c) c.Text = "Open").PerformClick()
-                                    End Sub))
+                New Action(Of Form)(Sub(d) Elige(d, archivo)))
         Assert.StartsWith("ERROR|", Assert.Single(Mensajes))
         f.Close()
     End Sub

@@ -32,13 +32,6 @@ Public Class OperacionTests
         tb.Items.OfType(Of ToolStripButton)()(n).PerformClick()
     End Sub
 
-    ''' <summary>Types the file name in a file dialog and clicks its Open/Save button.</summary>
-    Private Shared Sub Elige(ByVal d As Form, ByVal archivo As String)
-        Dim fd As FileDialog = d.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d)
-        CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fd), ComboBox).Text = archivo
-        CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fd), Button).PerformClick()
-    End Sub
-
     <Fact>
     Public Sub RoomingSeCapturaGuardaConsultaYExporta()
         Evento(1401)

@@ -88,11 +88,16 @@ Public Module Pantalla
         Return False
     End Function
 
-    ''' <summary>Types valor into a grid cell as a user does: select, edit, leave the cell.</summary>
+    ''' <summary>Types valor into a grid cell, or clicks its check box to valor, as a user does: select, edit, leave the cell.</summary>
     Public Sub Edita(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal fila As Integer, ByVal col As Integer, ByVal valor As Object)
         fg.Select(fila, col)
         fg.BeginEdit(False)
-        fg.EditingControl.Text = valor
+        If TypeOf fg.CurrentCell Is DataGridViewCheckBoxCell Then
+            CType(fg.CurrentCell, DataGridViewCheckBoxCell).EditingCellFormattedValue = valor
+            CType(fg.CurrentCell, DataGridViewCheckBoxCell).EditingCellValueChanged = True
+        Else
+            fg.EditingControl.Text = valor
+        End If
         fg.EndEdit()
         Application.DoEvents()
     End Sub
@@ -102,13 +107,31 @@ Public Module Pantalla
         GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
     End Sub
 
-    ''' <summary>Waits until a listing's background load has shown its rows.</summary>
-    Public Sub Espera(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid)
+    ''' <summary>Lets the screen work until condicion holds, 20 seconds at the most.</summary>
+    Public Sub Espera(ByVal condicion As Func(Of Boolean))
         Dim fin As Date = Now.AddSeconds(20)
         Do
             Application.DoEvents()
             Threading.Thread.Sleep(20)
-        Loop Until fg.Redraw OrElse Now > fin
+        Loop Until condicion() OrElse Now > fin
+    End Sub
+
+    ''' <summary>Waits until a listing's background load has shown its rows.</summary>
+    Public Sub Espera(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid)
+        Espera(Function() fg.Redraw)
+    End Sub
+
+    ''' <summary>Waits until the worker that fills a listing form (its bgwListado) has finished.</summary>
+    Public Sub Espera(ByVal listado As Form)
+        Dim bgw As System.ComponentModel.BackgroundWorker = listado.GetType().GetField("_bgwListado", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(listado)
+        Espera(Function() Not bgw.IsBusy)
+    End Sub
+
+    ''' <summary>Types the file name in a file dialog and clicks its Open/Save button.</summary>
+    Public Sub Elige(ByVal d As Form, ByVal archivo As String)
+        Dim fd As FileDialog = d.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d)
+        CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fd), ComboBox).Text = archivo
+        CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(fd), Button).PerformClick()
     End Sub
 
     ''' <summary>The grid row whose column col holds valor, or -1.</summary>

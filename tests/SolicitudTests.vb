@@ -21,7 +21,7 @@ Public Class SolicitudTests
     End Sub
 
     ''' <summary>Waits for a listing's worker, then double-clicks the row with the given folio.</summary>
-    Private Shared Sub EligeFolio(ByVal d As Object, ByVal folio As Double)
+    Private Shared Sub EligeFolio(ByVal d As Form, ByVal folio As Double)
         Espera(d)
         Dim fg As C1.Win.C1FlexGrid.C1FlexGrid = d.Controls.Find("fgListado", True)(0)
         For r As Integer = 1 To fg.Rows.Count - 1
@@ -133,7 +133,7 @@ Public Class SolicitudTests
 
         Dim archivo As String = IO.Path.Combine(IO.Path.GetTempPath(), "pagos15103.xls")
         IO.File.Delete(archivo)
-        Usuario(Sub() Pulsa(f, "Exportar a Excel"), New Action(Of Form)(Sub(d) Guarda(d, archivo)))
+        Usuario(Sub() Pulsa(f, "Exportar a Excel"), New Action(Of Form)(Sub(d) Elige(d, archivo)))
         Assert.True(IO.File.Exists(archivo))
 
         f.Close()
@@ -225,7 +225,7 @@ Public Class SolicitudTests
 
         Dim archivo As String = IO.Path.Combine(IO.Path.GetTempPath(), "cobros15105.xls")
         IO.File.Delete(archivo)
-        Usuario(Sub() Pulsa(f, "Exportar a Excel"), New Action(Of Form)(Sub(d) Guarda(d, archivo)))
+        Usuario(Sub() Pulsa(f, "Exportar a Excel"), New Action(Of Form)(Sub(d) Elige(d, archivo)))
         Assert.True(IO.File.Exists(archivo))
         f.Close()
     End Sub
@@ -236,30 +236,5 @@ Public Class SolicitudTests
         Do While Now.Second = intSegundo
             Application.DoEvents()
         Loop
-    End Sub
-
-    ''' <summary>Types a value in a cell of the grid as the user does.</summary>
-    Private Shared Sub Edita(ByVal fg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal r As Integer, ByVal c As Integer, ByVal valor As String)
-        fg.Row = r
-        fg.Col = c
-        fg.BeginEdit(True)
-        fg.EditingControl.Text = valor
-        fg.EndEdit()
-    End Sub
-
-    ''' <summary>Waits until a listing's worker has filled its grid.</summary>
-    Private Shared Sub Espera(ByVal d As Form)
-        Dim bgw As System.ComponentModel.BackgroundWorker = d.GetType().GetField("_bgwListado", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d)
-        Do While bgw.IsBusy
-            Application.DoEvents()
-        Loop
-        Application.DoEvents()
-    End Sub
-
-    ''' <summary>Types the file name in a save dialog and clicks its Save button.</summary>
-    Private Shared Sub Guarda(ByVal d As Form, ByVal archivo As String)
-        Dim sfd As FileDialog = d.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d)
-        CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(sfd), ComboBox).Text = archivo
-        CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(sfd), Button).PerformClick()
     End Sub
 End Class

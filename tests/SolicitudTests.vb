@@ -106,6 +106,50 @@ Public Class SolicitudTests
     End Sub
 
     <Fact>
+    Public Sub SoportesDeLaSolicitudPagoLosRechazaLaLicenciaDelFtp()
+        Evento(15106)
+        Dim archivo As String = IO.Path.Combine(IO.Path.GetTempPath(), "soporte15106.txt")
+        IO.File.WriteAllText(archivo, "SOPORTE")
+        Dim f As New frmSolicitudPago With {.CatId = 14}
+        f.Show()
+        Proveedor(f, "PAGO 15106")
+        f.txtConcepto.Text = "RENTA DE SALON"
+        f.txtObservaciones.Text = "CON CONTRATO"
+        f.chbSesion.Checked = True
+        f.cmbClasificacionPago.SelectedValue = 1
+        f.txtSubTotal.Text = "500"
+        f.txtIva.Text = "80"
+        Usuario(Sub()
+                    Pulsa(f, "Agregar soporte")
+                    Espera(Function() Not f.bgwUSoporte.IsBusy)
+                End Sub, New Action(Of Form)(Sub(d) Elige(d, archivo)))
+        Assert.StartsWith("ERROR|Ocurrió el siguiente error: '", Assert.Single(Mensajes))
+        Usuario(Sub() Pulsa(f, "Guardar"), "Yes")
+        Assert.Contains("INFORMACION GUARDADA|La información se guardó correctamente!", Mensajes)
+        Dim folio As Double = f.Clave
+        Assert.Equal(0, CInt(Ejecuta("SELECT COUNT(*) FROM telrovik_agencia_solicitud_pago_archivo WHERE evento_id = 15106 AND solpag_id = @p0", folio)))
+
+        Ejecuta("INSERT INTO telrovik_agencia_solicitud_pago_archivo (agencia_id, evento_id, cot_id, solpag_id, solpagarch_id, solpagarch_nombre, solpagarch_ruta, ageusr_email) VALUES (1, 15106, 1, @p0, 1, 'factura.pdf', 'BPM/DK15106/factura.pdf', @p1)", folio, Correo)
+        Usuario(Sub() Pulsa(f, "Consultar"), New Action(Of Form)(Sub(d) EligeFolio(d, folio)))
+        Assert.Equal("factura.pdf", Assert.Single(f.tvSop.Nodes.Cast(Of TreeNode)()).Text)
+
+        f.tvSop.SelectedNode = f.tvSop.Nodes(0)
+        Usuario(Sub()
+                    Dispara(f.tvSop, "OnNodeMouseDoubleClick", New TreeNodeMouseClickEventArgs(f.tvSop.Nodes(0), MouseButtons.Left, 2, 0, 0))
+                    Espera(Function() Not f.bgwDSoporte.IsBusy)
+                End Sub)
+        Assert.StartsWith("ERROR|Ocurrió el siguiente error: '", Assert.Single(Mensajes))
+        Usuario(Sub() f.tvSop.ContextMenuStrip.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "Descargar Archivo").PerformClick())
+        Assert.StartsWith("ERROR|Ocurrió el siguiente error: '", Assert.Single(Mensajes))
+
+        Usuario(Sub() Pulsa(f, "Eliminar soporte"))
+        Assert.StartsWith("ERROR|Ocurrió el siguiente error: '", Assert.Single(Mensajes))
+        Assert.Equal(1, f.tvSop.Nodes.Count)
+        Assert.Equal(1, CInt(Ejecuta("SELECT COUNT(*) FROM telrovik_agencia_solicitud_pago_archivo WHERE evento_id = 15106")))
+        f.Close()
+    End Sub
+
+    <Fact>
     Public Sub ListadoPagosBuscaExploraYExporta()
         Evento(15103)
         Ejecuta("INSERT INTO telrovik_agencia_solicitud_pago (agencia_id, evento_id, cot_id, solpag_id, cot_dk, solpag_fecha_captura, prov_razon_social, solpag_concepto, mon_id, solpag_tipo_cambio, solpag_monto_mn, solpag_monto_ext, solpag_monto_pagado, ageusr_email, solpag_estatus) VALUES (1, 15103, 1, 9001, 'DK15103', GETDATE(), 'FLORES DEL VALLE', 'ARREGLOS', 101, 1, 300, 0, 0, @p0, 1)", Correo)

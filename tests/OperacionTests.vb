@@ -147,7 +147,7 @@ Public Class OperacionTests
         Ejecuta("INSERT INTO agencia_incidencia_traslado (agencia_id, it_id, it_descripcion) VALUES (1, 1402, @p0)", "SIN INCIDENCIA")
         ' The other system writes every text of a transfer, blank or not.
         Dim textos As String = "traslado_region,traslado_sede,traslado_hotel_direccion,traslado_oficina,traslado_punto_salida,traslado_punto_salida_direccion,traslado_tiempo_traslado_cliente,traslado_tiempo_traslado_proveedor,traslado_tiempo_traslado_sct,traslado_horario_salida,traslado_responsable,traslado_destino_1,traslado_destino_1_direccion,traslado_destino_1_tiempo_traslado,traslado_destino_1_horario_llegada,traslado_destino_1_horario_salida,traslado_destino_1_responsable,traslado_destino_2,traslado_destino_2_direccion,traslado_destino_2_tiempo_traslado,traslado_destino_2_horario_llegada,traslado_destino_2_horario_salida,traslado_destino_2_responsable,traslado_destino_final_tiempo_traslado,traslado_destino_final_horario_llegada"
-        Ejecuta("INSERT INTO ecool_traslado_evento (agencia_id, evento_id, cot_id, traslado_id, traslado_fecha, traslado_hotel, traslado_numero_colaboradores_cliente, traslado_numero_colaboradores_agencia, traslado_numero_colaboradores_diferencia, it_id_destino_1, traslado_fecha_salida, traslado_fecha_regreso, " & textos & ") VALUES (1, 1404, 1, 1, @p0, @p1, 30, 30, 0, 1402, @p0, @p2" & String.Concat(textos.Split(","c).Select(Function(c) ",''")) & ")",
+        Ejecuta("INSERT INTO ecool_traslado_evento (agencia_id, evento_id, cot_id, traslado_id, traslado_fecha, traslado_hotel, traslado_numero_colaboradores_cliente, traslado_numero_colaboradores_agencia, it_id_destino_1, traslado_fecha_salida, traslado_fecha_regreso, " & textos & ") VALUES (1, 1404, 1, 1, @p0, @p1, 30, 30, 1402, @p0, @p2" & String.Concat(textos.Split(","c).Select(Function(c) ",''")) & ")",
                 New Date(Year(Now), 3, 10), "Hotel Centro", New Date(Year(Now), 3, 13))
         dblSelEveId = 1404
         dblSelCotId = 1
@@ -168,6 +168,7 @@ Public Class OperacionTests
         Usuario(Sub() Pulsa(f, "Guardar"), "Yes")
         Assert.Equal("INFORMACION GUARDADA|La información se guardó correctamente!", Mensajes.Last())
         Assert.Equal(34D, CDec(Ejecuta("SELECT traslado_numero_colaboradores_agencia FROM ecool_traslado_evento WHERE evento_id = 1404")))
+        Assert.Equal(4D, CDec(Ejecuta("SELECT traslado_numero_colaboradores_diferencia FROM ecool_traslado_evento WHERE evento_id = 1404")))
         Assert.Equal("HOTEL CENTRO", Ejecuta("SELECT traslado_hotel FROM ecool_traslado_evento WHERE evento_id = 1404"))
         Assert.Equal(1401D, CDec(Ejecuta("SELECT it_id_destino_1 FROM ecool_traslado_evento WHERE evento_id = 1404")))
         f.Close()

@@ -758,7 +758,7 @@ CREATE TABLE [dbo].[ecool_traslado_evento] (
     [traslado_horario_salida] nvarchar(50) NULL,
     [traslado_numero_colaboradores_cliente] numeric(18,0) NULL,
     [traslado_numero_colaboradores_agencia] numeric(18,0) NULL,
-    [traslado_numero_colaboradores_diferencia] numeric(18,0) NULL,
+    [traslado_numero_colaboradores_diferencia] AS ([traslado_numero_colaboradores_agencia] - [traslado_numero_colaboradores_cliente]),
     [traslado_responsable] nvarchar(255) NULL,
     [traslado_destino_1] nvarchar(255) NULL,
     [traslado_destino_1_direccion] nvarchar(255) NULL,

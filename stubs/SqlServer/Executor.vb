@@ -379,7 +379,7 @@ Public Class Executor
         Return r
     End Function
 
-    ' CREATE TABLE [dbo].[name] ( [col] type [NULL|NOT NULL] [DEFAULT x], ..., [CONSTRAINT x] PRIMARY KEY (...) )
+    ' CREATE TABLE [dbo].[name] ( [col] type [NULL|NOT NULL] [DEFAULT x], [col] AS (expr), ..., [CONSTRAINT x] PRIMARY KEY (...) )
     Private Function CreateTable(t As List(Of Tok)) As StmtResult
         Dim name = t(2).Text
         Dim p = 3
@@ -411,6 +411,18 @@ Public Class Executor
                 Continue For
             End If
             Dim cname = item(0).Text
+            If item(1).Upper() = "AS" Then
+                ' a computed column: SQLite's generated column, of its expression's type (numeric for numerics)
+                Dim own As New CatalogMeta
+                own.Tables(name) = cols
+                Dim cty = If(InferExpr(item.GetRange(2, item.Count - 2), New List(Of String) From {name}, own), SqlType.Parse("nvarchar(max)"))
+                If cty.Kind = "decimal" Then cty = SqlType.Parse("numeric(" & Math.Min(cty.Precision + 1, 38) & "," & cty.Scale & ")")
+                defs.Insert(cols.Count, """" & cname & """ AS (" & ToSqlite(item.GetRange(2, item.Count - 2)) & ")")
+                cols.Add(New ColInfo With {.Table = name, .Name = cname, .Type = cty})
+                nulls.Add(True)
+                defaults.Add(Nothing)
+                Continue For
+            End If
             Dim k = 2
             Dim decl = item(1).Text
             If k < item.Count AndAlso item(k).IsOp("(") Then

@@ -238,7 +238,7 @@ Public Class SesionTests
 
         Pulsa(f, "Agregar Tarjeta")
         Dim r = f.fgTC.Rows.Count - 1
-        Dim valores As Object() = {146D, 101D, "BANCO SESION", "4000123412341234", "ADMINISTRADOR", "VI", "CO", 1, 1, "VISA SESION", 1, 5, 25, "ID-1"}
+        Dim valores As Object() = {146D, 101D, "BANCO SESION", "4000123412341234", "ADMINISTRADOR", "VI", "CO", 1, 1, "VISA SESION", 1, 5, 25, 7}
         For c As Integer = 0 To 13
             f.fgTC.SetData(r, c, valores(c))
         Next

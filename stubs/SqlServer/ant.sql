@@ -134,7 +134,7 @@ CREATE TABLE [dbo].[solicitud_pago] (
     [solpag_sfotroserv_subtotal] numeric(18,2) NULL,
     [solpag_sfotroserv_iva] numeric(18,2) NULL,
     [solpag_sfotroserv_total] numeric(18,2) NULL,
-    [cencos_id] numeric(18,0) NULL,
+    [cencos_id] int NULL,
     [solpag_contabilizada] bit NULL,
     [solpag_numero_factura] nvarchar(50) NULL,
     PRIMARY KEY ([solpag_id])

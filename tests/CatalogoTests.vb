@@ -67,6 +67,9 @@ Public Class CatalogoTests
     Public Sub UsuarioNuevoYEditadoConClaveDeTexto()
         Sesion()
         Dim f = Listado(11)
+        Usuario(Sub() Pulsa(f, "Nuevo"), "Yes", Captura(Sub(d As Form) Campo(d, "ageusr_email").Text = "capturista@telrovik.example"))
+        Assert.Contains(Mensajes, Function(m) m.StartsWith("ERROR|Ocurrió el siguiente error: 'Error converting data type varchar to numeric."))
+        Assert.Equal(0, CInt(Ejecuta("SELECT COUNT(*) FROM agencia_usuario WHERE ageusr_email = @p0", "capturista@telrovik.example")))
         Usuario(Sub() Pulsa(f, "Nuevo"), "Yes", Captura(Sub(d As Form)
                                                      Campo(d, "ageusr_email").Text = "capturista@telrovik.example"
                                                      Campo(d, "ageusr_nombre").Text = "Capturista"

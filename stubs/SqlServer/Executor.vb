@@ -53,7 +53,7 @@ Public Class Executor
             Try
                 res = ExecOne(StripNames(st), params)
             Catch ex As SqliteException
-                Dim m = If(ex.Message.StartsWith("SQLite Error"), ex.Message.Substring(ex.Message.IndexOf(":"c) + 1).Trim().Trim("'"c, "."c), ex.Message)
+                Dim m = If(ex.Message.StartsWith("SQLite Error"), ex.Message.Substring(ex.Message.IndexOf(":"c) + 1).Trim().TrimEnd("."c).Trim("'"c), ex.Message)
                 m = Regex.Replace(m, "^no such table: (main\.)?(.*)$", "Invalid object name '$2'.")
                 m = Regex.Replace(m, "^no such column: (.*)$", "Invalid column name '$1'.")
                 res = New StmtResult With {.Kind = ResultKind.Failed, .Message = m}
@@ -471,13 +471,21 @@ Public Class Executor
         Next
         Dim sql = "CREATE TABLE """ & name & """ (" & String.Join(", ", defs) & ")"
         Exec(sql)
-        ' bit columns hold 0/1 and datetime columns the canonical text, whatever was written
-        Dim fix = cols.Where(Function(c) c.Type.Kind = "bit" OrElse c.Type.Kind = "datetime").
-            Select(Function(c) """" & c.Name & """ = " & If(c.Type.Kind = "bit", "__bit", "__canon") & "(""" & c.Name & """)").ToList()
+        ' bit columns hold 0/1, datetime columns the canonical text and int and float columns 0 for blank text, whatever was written
+        Dim fix = cols.Where(Function(c) c.Type.Kind = "bit" OrElse c.Type.Kind = "datetime" OrElse c.Type.Kind = "int" OrElse c.Type.Kind = "float").
+            Select(Function(c) """" & c.Name & """ = " & If(c.Type.Kind = "bit", "__bit", If(c.Type.Kind = "datetime", "__canon", "__zero")) & "(""" & c.Name & """)").ToList()
         If fix.Count > 0 Then
             For Each ev In {"INSERT", "UPDATE"}
                 Exec("CREATE TRIGGER ""__" & name & "_" & ev.ToLowerInvariant() & """ AFTER " & ev & " ON """ & name & """ BEGIN UPDATE """ & name & """ SET " &
                      String.Join(", ", fix) & " WHERE rowid = NEW.rowid; END")
+            Next
+        End If
+        ' text that is no number (blank text too) fails in numeric and decimal columns, and the statement writes nothing
+        Dim nums = cols.Where(Function(c) c.Type.Kind = "decimal" AndAlso Not c.Type.Name.EndsWith("money")).Select(Function(c) "typeof(NEW.""" & c.Name & """) = 'text'").ToList()
+        If nums.Count > 0 Then
+            For Each ev In {"INSERT", "UPDATE"}
+                Exec("CREATE TRIGGER ""__" & name & "_" & ev.ToLowerInvariant() & "_numeric"" AFTER " & ev & " ON """ & name & """ WHEN " & String.Join(" OR ", nums) &
+                     " BEGIN SELECT RAISE(ABORT, 'Error converting data type varchar to numeric.'); END")
             Next
         End If
         WriteColumns(name, cols, nulls, defaults)

@@ -153,6 +153,7 @@ Public Module SqlValues
         c.CreateFunction(Of Object)("getdate", Function() DateTime.Now.ToString(Canon, Inv), False)
         c.CreateFunction(Of Object, Object)("__canon", Function(v) CanonValue(v), True)
         c.CreateFunction(Of Object, Object)("__bit", Function(v) BitValue(v), True)
+        c.CreateFunction(Of Object, Object)("__zero", Function(v) If(TypeOf v Is String AndAlso CStr(v).Trim() = "", 0L, v), True)
         c.CreateFunction(Of Object, Object, Object)("__plus", Function(a, b) Plus(a, b), True)
         c.CreateFunction(Of Object, Object, Object)("__convert", Function(t, v) ConvertTo(ToText(t), v, Nothing), True)
         c.CreateFunction(Of Object, Object, Object, Object)("__convert", Function(t, v, s) ConvertTo(ToText(t), v, s), True)

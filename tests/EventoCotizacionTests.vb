@@ -71,6 +71,8 @@ Public Class EventoCotizacionTests
         Assert.Equal("ANA LOPEZ", Ejecuta("SELECT evecon_nombre FROM telrovik_agencia_evento_contacto WHERE evento_id = @p0", id))
         Assert.Equal(1201D, Ejecuta("SELECT tipofuncion_id FROM telrovik_agencia_evento_responsable WHERE evento_id = @p0 AND ageusr_email = @p1", id, Correo))
         Assert.Equal(14D, Ejecuta("SELECT edo_id FROM telrovik_agencia_evento_sede WHERE evento_id = @p0 AND cd_id = 1", id))
+        Usuario(Sub() Pulsa(f, "Guardar"), "Yes")
+        Assert.Equal(1, CInt(Ejecuta("SELECT COUNT(*) FROM telrovik_agencia_evento_sede WHERE evento_id = @p0", id)))
         f.Close()
     End Sub
 
@@ -177,10 +179,14 @@ Public Class EventoCotizacionTests
         Dim fe As New frmEventoEdit With {.CatId = 12}
         fe.Show()
         Dim eve As Double = NuevoEvento(fe, "CONVENCION 1204")
+        Ejecuta("UPDATE telrovik_agencia_evento_sede SET evesede_fecha_inicia = @p1, evesede_fecha_termina = @p1 WHERE evento_id = @p0", eve, Today.AddDays(40))
+        Pulsa(fe, "Nuevo")
+        NuevoEvento(fe, "CONVENCION 1204 B")
         fe.Close()
         Dim f As New frmCotizacionEdit With {.CatId = 13}
         f.Show()
         Importa(f, eve)
+        Assert.Equal(Today.AddDays(40), f.dtFechaInicia.Value.Date)
         Assert.Equal("EV" & Year(Now) & "-" & eve, f.txtFileEvento.Text)
         Assert.Equal("CLIENTE EVENTOS", f.txtCliente.Text)
         Assert.Equal("CC-100", f.cmbDatoAd3.Text)

@@ -72,6 +72,9 @@ Public Class OperacionTests
         Assert.Equal("INFORMACION GUARDADA|La información se guardó correctamente!", Mensajes.Last())
         Assert.Equal(2, CInt(Ejecuta("SELECT COUNT(*) FROM telrovik_agencia_evento_rooming WHERE evento_id = 1401 AND rooming_id = 1 AND rooming_hotel = @p0", "HOTEL PLAYA")))
         Assert.Equal(2D, CDec(Ejecuta("SELECT rooming_total_noches FROM telrovik_agencia_evento_rooming WHERE evento_id = 1401 AND rooming_nombre_1 = @p0", "ANA LOPEZ")))
+        Usuario(Sub() Pulsa(f, "Guardar"), "Yes")
+        Assert.Equal("INFORMACION GUARDADA|La información se guardó correctamente!", Mensajes.Last())
+        Assert.Equal(2, CInt(Ejecuta("SELECT COUNT(*) FROM telrovik_agencia_evento_rooming WHERE evento_id = 1401 AND rooming_id = 1")))
 
         Pulsa(f, "Nuevo")
         Assert.Equal(1, f.fgRoom.Rows.Count)
@@ -89,7 +92,11 @@ Public Class OperacionTests
 
         f.fgRoom.Row = 2
         Boton(f.tbRooming, 1)
+        f.txtHotel.Text = "HOTEL PLAYA AZUL"
         Usuario(Sub() Pulsa(f, "Guardar"), "Yes")
+        Usuario(Sub() Pulsa(f, "Guardar"), "Yes")
+        Assert.Equal("INFORMACION GUARDADA|La información se guardó correctamente!", Mensajes.Last())
+        Assert.Equal(1, CInt(Ejecuta("SELECT COUNT(*) FROM telrovik_agencia_evento_rooming WHERE evento_id = 1401 AND rooming_hotel = @p0", "HOTEL PLAYA AZUL")))
         Assert.Equal(1, CInt(Ejecuta("SELECT COUNT(*) FROM telrovik_agencia_evento_rooming WHERE evento_id = 1401")))
 
         Dim archivo As String = IO.Path.Combine(IO.Path.GetTempPath(), "rooming1401.xls")

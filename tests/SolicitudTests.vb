@@ -161,6 +161,7 @@ Public Class SolicitudTests
 
         f.rbExplorador.Checked = True
         Assert.Equal("Administrador Telrovik", f.tvListado.Nodes(0).Text)
+        Assert.True(f.tvListado.Top >= f.tsModulo.Bottom)
         f.rbListado.Checked = True
         Espera(f)
 

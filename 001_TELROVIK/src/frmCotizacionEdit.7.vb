@@ -38,9 +38,11 @@ Partial Public Class frmCotizacionEdit
                 sSql = ""
                 sSql = "SELECT evesede_fecha_inicia, evesede_fecha_termina FROM telrovik_agencia_evento_sede WHERE "
                 sSql = sSql & "agencia_id = @agencia_id AND "
+                sSql = sSql & "evento_id = @evento_id AND "
                 sSql = sSql & "evesede_id = @evesede_id"
                 cmConsulta.CommandText = sSql
                 cmConsulta.Parameters.AddWithValue("@agencia_id", dblAgSel)
+                cmConsulta.Parameters.AddWithValue("@evento_id", dblEveId)
                 cmConsulta.Parameters.AddWithValue("@evesede_id", Me.cmbSede.SelectedValue)
                 Try
                     drConsulta = cmConsulta.ExecuteReader
@@ -76,10 +78,9 @@ Partial Public Class frmCotizacionEdit
                 sSql &= "ORDER BY "
                 sSql &= "a.sede_nombre ASC"
                 cmConsulta.CommandText = sSql
-                ' The command still carries @agencia_id and @evesede_id from the venue-dates
-                ' query, and this query uses them too. Only @evento_id is new, so keep both
-                ' queries on the same command or add all three parameters again.
-                cmConsulta.Parameters.AddWithValue("@evento_id", dblEveId)
+                ' The command still carries @agencia_id, @evento_id and @evesede_id from the
+                ' venue-dates query, and this query uses them too, so keep both queries on the
+                ' same command or add all three parameters again.
 
                 daConsulta = New SqlClient.SqlDataAdapter()
                 daConsulta.SelectCommand = cmConsulta

@@ -866,6 +866,7 @@ Public Class frmEventoEdit
                             strSQL = strSQL & ",'" & Format(fgSede.GetData(d, 3), "yyyyMMdd") & "'"
                             strSQL = strSQL & ",'" & Format(fgSede.GetData(d, 4), "yyyyMMdd") & "')"
 
+                            fgSede.SetData(d, 5, dblClaveSede)
                             dblClaveSede = dblClaveSede + 1
 
                         Else
@@ -1244,6 +1245,7 @@ Public Class frmEventoEdit
 
                         ' The counter only advances on inserts, so updated rows never consume an
                         ' id.
+                        fgSede.SetData(i, 5, dblClaveSede)
                         dblClaveSede = dblClaveSede + 1
 
                     Else

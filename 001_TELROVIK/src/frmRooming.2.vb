@@ -165,11 +165,11 @@ Partial Public Class frmRooming
                 cmdTmp.CommandText = strSql
 
                 txtHotel.Text = cmdTmp.ExecuteScalar
-                ' Keeps the hotel name as it was loaded, separate from later edits to txtHotel.
+                ' Keeps the hotel name as it is stored, separate from later edits to txtHotel.
                 strNomHotelAnt = txtHotel.Text
 
             Catch ex As Exception
-
+                If Not dtrRes Is Nothing Then dtrRes.Close()
             End Try
 
             ' These aliases become the column captions of fgRoom once the table is bound. There

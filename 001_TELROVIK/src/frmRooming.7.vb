@@ -268,6 +268,7 @@ Partial Public Class frmRooming
 
             trans.Commit()
             cnn.Close()
+            strNomHotelAnt = txtHotel.Text
 
             MessageBox.Show("La información se guardó correctamente!", "INFORMACION GUARDADA", MessageBoxButtons.OK, MessageBoxIcon.Warning)
 

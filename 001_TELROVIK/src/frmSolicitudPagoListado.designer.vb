@@ -302,8 +302,8 @@ Partial Class frmSolicitudPagoListado
         Me.BackColor = System.Drawing.Color.White
         Me.ClientSize = New System.Drawing.Size(1008, 730)
         Me.Controls.Add(Me.fgListado)
-        Me.Controls.Add(Me.tsModulo)
         Me.Controls.Add(Me.tvListado)
+        Me.Controls.Add(Me.tsModulo)
         Me.Controls.Add(Me.pnlFiltro)
         Me.Font = New System.Drawing.Font("Verdana", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)

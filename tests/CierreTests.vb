@@ -48,10 +48,6 @@ Public Class CierreTests
                 End Sub))
     End Sub
 
-    Private Shared Sub DobleClicNodo(ByVal tv As TreeView, ByVal nodo As TreeNode)
-        GetType(TreeView).GetMethod("OnNodeMouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tv, New Object() {New TreeNodeMouseClickEventArgs(nodo, MouseButtons.Left, 2, 0, 0)})
-    End Sub
-
     Private Shared Function Cuenta(ByVal tabla As String, ByVal id As Double) As Integer
         Return CInt(Ejecuta("SELECT COUNT(*) FROM " & tabla & " WHERE agencia_id = 1 AND evento_id = @p0", id))
     End Function

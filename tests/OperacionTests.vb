@@ -104,6 +104,15 @@ Public Class OperacionTests
         Usuario(Sub() Boton(f.tbRooming, 3), New Action(Of Form)(Sub(d) Elige(d, archivo)))
         Assert.Equal("ARCHIVO EXPORTADO|El archivo se exportó correctamente!", Mensajes.Last())
         Assert.Contains("ANA LOPEZ", IO.File.ReadAllText(archivo))
+
+        Evento(1407)
+        Usuario(Sub() Pulsa(f, "Consultar"), New Action(Of Form)(Sub(d As Form)
+                                                                      Dim l As frmRoomingListado = d
+                                                                      Espera(l.fgListado)
+                                                                      l.rbExplorador.Checked = True
+                                                                      DobleClicNodo(l.tvListado, l.tvListado.Nodes.Find("EV-1407-01 - SUBEVENTO 1407", True)(0))
+                                                                  End Sub))
+        Assert.Equal(1, f.fgRoom.Rows.Count)
         f.Close()
     End Sub
 

@@ -102,6 +102,11 @@ Public Module Pantalla
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Double-clicks a tree node, as the mouse does.</summary>
+    Public Sub DobleClicNodo(ByVal tv As TreeView, ByVal nodo As TreeNode)
+        GetType(TreeView).GetMethod("OnNodeMouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tv, New Object() {New TreeNodeMouseClickEventArgs(nodo, MouseButtons.Left, 2, 0, 0)})
+    End Sub
+
     ''' <summary>Double-clicks a control, as the mouse does.</summary>
     Public Sub DobleClic(ByVal c As Control)
         GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})

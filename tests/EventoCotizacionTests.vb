@@ -29,11 +29,6 @@ Public Class EventoCotizacionTests
         bDatos = True
     End Sub
 
-    ''' <summary>Presses a key on a control.</summary>
-    Private Shared Sub Tecla(ByVal c As Control, ByVal k As Keys)
-        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, New Object() {New KeyEventArgs(k)})
-    End Sub
-
     ''' <summary>A new event with one contact, one responsable and one venue, saved from the form.</summary>
     Private Shared Function NuevoEvento(ByVal f As frmEventoEdit, ByVal nombre As String) As Double
         f.txtNombreEvento.Text = nombre

@@ -102,6 +102,11 @@ Public Module Pantalla
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Presses a key on a control.</summary>
+    Public Sub Tecla(ByVal c As Control, ByVal k As Keys)
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {New KeyEventArgs(k)})
+    End Sub
+
     ''' <summary>Double-clicks a tree node, as the mouse does.</summary>
     Public Sub DobleClicNodo(ByVal tv As TreeView, ByVal nodo As TreeNode)
         GetType(TreeView).GetMethod("OnNodeMouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tv, New Object() {New TreeNodeMouseClickEventArgs(nodo, MouseButtons.Left, 2, 0, 0)})

@@ -15,11 +15,6 @@ Public Class SolicitudTests
         bSelCotAprobada = True
     End Sub
 
-    ''' <summary>Raises a control's own event as the mouse or keyboard would.</summary>
-    Private Shared Sub Dispara(ByVal control As Control, ByVal metodo As String, ByVal args As EventArgs)
-        control.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, New Type() {args.GetType()}, Nothing).Invoke(control, New Object() {args})
-    End Sub
-
     ''' <summary>Waits for a listing's worker, then double-clicks the row with the given folio.</summary>
     Private Shared Sub EligeFolio(ByVal d As Form, ByVal folio As Double)
         Espera(d)
@@ -27,7 +22,7 @@ Public Class SolicitudTests
         For r As Integer = 1 To fg.Rows.Count - 1
             If CDbl(fg.GetData(r, 2)) = folio Then fg.Row = r
         Next
-        Dispara(fg, "OnDoubleClick", EventArgs.Empty)
+        DobleClic(fg)
     End Sub
 
     ''' <summary>Filters the suppliers and double-clicks the one found.</summary>
@@ -35,7 +30,7 @@ Public Class SolicitudTests
         f.txtFiltro.Value = filtro
         Pulsa(f, "Filtrar")
         Assert.Equal(1, f.tvProv.Nodes.Count)
-        Dispara(f.tvProv, "OnNodeMouseDoubleClick", New TreeNodeMouseClickEventArgs(f.tvProv.Nodes(0), MouseButtons.Left, 2, 0, 0))
+        DobleClicNodo(f.tvProv, f.tvProv.Nodes(0))
     End Sub
 
     <Fact>
@@ -135,7 +130,7 @@ Public Class SolicitudTests
 
         f.tvSop.SelectedNode = f.tvSop.Nodes(0)
         Usuario(Sub()
-                    Dispara(f.tvSop, "OnNodeMouseDoubleClick", New TreeNodeMouseClickEventArgs(f.tvSop.Nodes(0), MouseButtons.Left, 2, 0, 0))
+                    DobleClicNodo(f.tvSop, f.tvSop.Nodes(0))
                     Espera(Function() Not f.bgwDSoporte.IsBusy)
                 End Sub)
         Assert.StartsWith("ERROR|Ocurrió el siguiente error: '", Assert.Single(Mensajes))
@@ -213,7 +208,7 @@ Public Class SolicitudTests
         Assert.Equal(10.0, f.fgServ.GetData(1, 4))
         Assert.Equal(1260.0, f.fgServ.GetData(1, 9))
         f.fgServ.Col = 9
-        Dispara(f.fgServ, "OnKeyDown", New KeyEventArgs(Keys.Tab))
+        Tecla(f.fgServ, Keys.Tab)
         Assert.Equal(3, f.fgServ.Rows.Count)
         f.fgServ.Row = 1
         Pulsa(f, "Insertar servicio")

@@ -91,9 +91,7 @@ Public Class EventoCotizacionTests
                                                                        l.rbExplorador.Checked = True
                                                                        If l.tvListado.Nodes.Count > 0 Then tag = l.tvListado.Nodes(0).Nodes(0).Nodes(0).Nodes(0).Tag
                                                                        l.rbListado.Checked = True
-                                                                       Do While CType(l.GetType().GetField("_bgwListado", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(l), System.ComponentModel.BackgroundWorker).IsBusy
-                                                                           Application.DoEvents()
-                                                                       Loop
+                                                                       Espera(l)
                                                                        l.fgListado.Select(Math.Max(Fila(l.fgListado, 0, id), 1), 1)
                                                                        DobleClic(l.fgListado)
                                                                        If d.Visible Then d.Close()

@@ -126,11 +126,14 @@ Public Class AdministracionTests
         Assert.Equal(1725D, CDec(f.fgRep.GetData(r, 11)))
         Assert.Equal(3225D, CDec(f.fgRep.GetData(r, 13)))
         Assert.Equal(0D, CDec(f.fgRep.GetData(Fila(f.fgRep, 0, "DK-U2"), 13)))
+        For c As Integer = 8 To 13
+            Assert.IsType(Of Decimal)(f.fgRep.GetData(r, c))
+        Next
         Dim archivo As String = Path.Combine(Path.GetTempPath(), "utilidad1504.xls")
         File.Delete(archivo)
         f.sfdExportar.FileName = archivo
         Usuario(Sub() Pulsa(f, "Exportar a Excel"), New Action(Of Form)(Sub(d) d.AcceptButton.PerformClick()))
-        Assert.True(File.Exists(archivo))
+        Assert.Contains("Number"">3225", File.ReadAllText(archivo))
         f.Close()
     End Sub
 

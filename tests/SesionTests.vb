@@ -238,8 +238,9 @@ Public Class SesionTests
 
         Pulsa(f, "Agregar Tarjeta")
         Dim r = f.fgTC.Rows.Count - 1
-        Dim valores As Object() = {146D, 101D, "BANCO SESION", "4000123412341234", "ADMINISTRADOR", "VI", "CO", 1, 1, "VISA SESION", 1, 5, 25, 7}
-        For c As Integer = 0 To 13
+        ' Id Contable (column 13) stays empty.
+        Dim valores As Object() = {146D, 101D, "BANCO SESION", "4000123412341234", "ADMINISTRADOR", "VI", "CO", 1, 1, "VISA SESION", 1, 5, 25}
+        For c As Integer = 0 To 12
             f.fgTC.SetData(r, c, valores(c))
         Next
         f.txtPaginaWeb.Text = "http://www.telrovik.example/sesion"
@@ -254,6 +255,7 @@ Public Class SesionTests
         g.Show()
         Assert.Equal(strAgWP, g.txtPaginaWeb.Text)
         Assert.Equal("VISA SESION", g.fgTC.GetData(1, 9))
+        Assert.Equal(0, CInt(g.fgTC.GetData(1, 13)))
         g.fgTC.Row = 1
         Pulsa(g, "Eliminar Tarjeta")
         Usuario(Sub() Pulsa(g, "Actualizar Información"), "Yes")

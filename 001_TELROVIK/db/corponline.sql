@@ -162,7 +162,7 @@ CREATE TABLE [dbo].[agencia_tarjeta_credito] (
     [agetc_metodo_pago] numeric(18,0) NULL,
     [agetc_dia_corte] numeric(18,0) NULL,
     [agetc_dia_pago] numeric(18,0) NULL,
-    [agetc_id_contable] numeric(18,0) NULL,
+    [agetc_id_contable] nvarchar(50) NULL,
     PRIMARY KEY ([agencia_id], [agetc_id])
 )
 GO

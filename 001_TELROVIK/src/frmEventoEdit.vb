@@ -822,6 +822,7 @@ Public Class frmEventoEdit
 
                 Dim strSQL As String = ""
                 Dim dblClaveSede As Double
+                Dim dctSedes As New Dictionary(Of Integer, Double)
 
                 strSQL = ""
                 ' Same numbering as in Guardar: new sedes continue from the highest stored
@@ -866,7 +867,7 @@ Public Class frmEventoEdit
                             strSQL = strSQL & ",'" & Format(fgSede.GetData(d, 3), "yyyyMMdd") & "'"
                             strSQL = strSQL & ",'" & Format(fgSede.GetData(d, 4), "yyyyMMdd") & "')"
 
-                            fgSede.SetData(d, 5, dblClaveSede)
+                            dctSedes(d) = dblClaveSede
                             dblClaveSede = dblClaveSede + 1
 
                         Else
@@ -901,6 +902,14 @@ Public Class frmEventoEdit
                 End If
 
                 SQLTrans.Commit()
+
+                ' Rows count as stored once their insert is committed; on an event never saved
+                ' they stay new, so Guardar inserts them under the event's own id.
+                If Clave <> 0 Then
+                    For Each kvp In dctSedes
+                        fgSede.SetData(kvp.Key, 5, kvp.Value)
+                    Next
+                End If
 
                 SQLConn.Close()
 
@@ -1192,6 +1201,7 @@ Public Class frmEventoEdit
             Next
 
             Dim dblClaveSede As Double
+            Dim dctSedes As New Dictionary(Of Integer, Double)
 
             strSQL = ""
             ' New sedes get consecutive ids starting from the event's highest evesede_id plus one.
@@ -1245,7 +1255,7 @@ Public Class frmEventoEdit
 
                         ' The counter only advances on inserts, so updated rows never consume an
                         ' id.
-                        fgSede.SetData(i, 5, dblClaveSede)
+                        dctSedes(i) = dblClaveSede
                         dblClaveSede = dblClaveSede + 1
 
                     Else
@@ -1284,6 +1294,11 @@ Public Class frmEventoEdit
 
             SQLTrans.Commit()
             SQLConn.Close()
+
+            ' New sedes are marked stored only now that their inserts are committed.
+            For Each kvp In dctSedes
+                fgSede.SetData(kvp.Key, 5, kvp.Value)
+            Next
 
             ' The file number is shown only after commit, since until then the row could still be
             ' rolled back.

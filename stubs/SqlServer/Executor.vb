@@ -176,6 +176,7 @@ Public Class Executor
         Dim items = SelectList(stmt)
         Dim aligned = items IsNot Nothing AndAlso items.Count = r.FieldCount
         Dim tables = StatementTables(stmt, meta)
+        meta = DerivedTables(stmt, tables, meta)
         For i = 0 To r.FieldCount - 1
             Dim c As New ResultCol With {.Name = r.GetName(i)}
             Dim expr As List(Of Tok) = Nothing
@@ -245,6 +246,31 @@ Public Class Executor
             End If
         Next
         Return SqlType.OfKind(If(kind, "text"))
+    End Function
+
+    ' The derived tables "FROM|JOIN (SELECT ...) alias" of a statement as tables of their own,
+    ' first in the table list, whose columns have their select items' types.
+    Private Function DerivedTables(stmt As List(Of Tok), tables As List(Of String), meta As CatalogMeta) As CatalogMeta
+        Dim own As New CatalogMeta With {.ByColumn = meta.ByColumn, .Functions = meta.Functions}
+        For Each kv In meta.Tables
+            own.Tables(kv.Key) = kv.Value
+        Next
+        For j = 1 To stmt.Count - 2
+            If Not (stmt(j).IsOp("(") AndAlso stmt(j + 1).Upper() = "SELECT" AndAlso (stmt(j - 1).Upper() = "FROM" OrElse stmt(j - 1).Upper() = "JOIN")) Then Continue For
+            Dim e = MatchParen(stmt, j)
+            Dim a = If(e + 1 < stmt.Count AndAlso stmt(e + 1).Upper() = "AS", e + 2, e + 1)
+            If a >= stmt.Count OrElse Not stmt(a).IsName() Then Continue For
+            Dim inner = stmt.GetRange(j + 1, e - j - 1)
+            Dim cols As New List(Of ColInfo)
+            For Each item In SelectList(inner)
+                Dim ex As List(Of Tok) = Nothing
+                Dim al = AliasOf(item, ex)
+                cols.Add(New ColInfo With {.Table = stmt(a).Text, .Name = If(al, ex(ex.Count - 1).Text), .Type = InferExpr(ex, StatementTables(inner, meta), meta)})
+            Next
+            own.Tables(stmt(a).Text) = cols
+            tables.Insert(0, stmt(a).Text)
+        Next
+        Return own
     End Function
 
     Private Function StatementTables(stmt As List(Of Tok), meta As CatalogMeta) As List(Of String)

@@ -309,6 +309,8 @@ Public Module SqlValues
                 If t.Length > 0 AndAlso s.Length > t.Length Then s = s.Substring(0, t.Length)
                 Return s
             Case "int"
+                ' an empty or blank string is 0, as in SQL Server
+                If TypeOf v Is String AndAlso CStr(v).Trim() = "" Then Return 0L
                 Dim n = ToNumber(v)
                 If n Is Nothing Then Return DBNull.Value
                 Return CLng(Math.Truncate(Convert.ToDouble(n)))

@@ -45,7 +45,8 @@ Public Module Pantalla
                 Dim lista = f.Controls.OfType(Of Button)().ToList()
                 Dim boton = lista.FirstOrDefault(Function(b) botones.Count > 0 AndAlso b.Text = botones.Peek())
                 If boton Is Nothing Then boton = lista.First() Else botones.Dequeue()
-                boton.PerformClick()
+                ' A message box that a worker thread shows is answered on that thread.
+                If f.InvokeRequired Then f.Invoke(New MethodInvoker(AddressOf boton.PerformClick)) Else boton.PerformClick()
                 Exit Sub
             ElseIf f.Modal AndAlso f.Visible AndAlso dialogos.Count > 0 Then
                 f.BeginInvoke(dialogos.Dequeue(), f)

@@ -249,12 +249,10 @@ Public Class Executor
     End Function
 
     ' The derived tables "FROM|JOIN (SELECT ...) alias" of a statement as tables of their own,
-    ' first in the table list, whose columns have their select items' types.
+    ' first in the table list, whose columns have their select items' types. A statement
+    ' without one keeps the catalog's meta as it is.
     Private Function DerivedTables(stmt As List(Of Tok), tables As List(Of String), meta As CatalogMeta) As CatalogMeta
-        Dim own As New CatalogMeta With {.ByColumn = meta.ByColumn, .Functions = meta.Functions}
-        For Each kv In meta.Tables
-            own.Tables(kv.Key) = kv.Value
-        Next
+        Dim own As CatalogMeta = Nothing
         For j = 1 To stmt.Count - 2
             If Not (stmt(j).IsOp("(") AndAlso stmt(j + 1).Upper() = "SELECT" AndAlso (stmt(j - 1).Upper() = "FROM" OrElse stmt(j - 1).Upper() = "JOIN")) Then Continue For
             Dim e = MatchParen(stmt, j)
@@ -267,10 +265,14 @@ Public Class Executor
                 Dim al = AliasOf(item, ex)
                 cols.Add(New ColInfo With {.Table = stmt(a).Text, .Name = If(al, ex(ex.Count - 1).Text), .Type = InferExpr(ex, StatementTables(inner, meta), meta)})
             Next
+            If own Is Nothing Then
+                own = New CatalogMeta With {.ByColumn = meta.ByColumn, .Functions = meta.Functions,
+                    .Tables = New Dictionary(Of String, List(Of ColInfo))(meta.Tables, StringComparer.OrdinalIgnoreCase)}
+            End If
             own.Tables(stmt(a).Text) = cols
             tables.Insert(0, stmt(a).Text)
         Next
-        Return own
+        Return If(own, meta)
     End Function
 
     Private Function StatementTables(stmt As List(Of Tok), meta As CatalogMeta) As List(Of String)

@@ -55,15 +55,8 @@ Public Class CierreTests
     <Fact>
     Public Sub AbreElCierreDelEventoSeleccionadoEnLaCinta()
         Dim id As Double = CierreGuardado("CIERRE CINTA")
-        dblSelEveId = id
-        dblSelCotId = 1
         Dim f As New frmCierreEdit With {.CatId = 16}
-        Try
-            f.Show()
-        Finally
-            dblSelEveId = 0
-            dblSelCotId = 0
-        End Try
+        MuestraConEvento(f, id)
         Assert.Equal("CIERRE CINTA", f.txtNombreEvento.Text)
         Assert.Equal("DK" & id, f.txtDk.Text)
         Assert.Equal(2, f.fgBit.Rows.Count)
@@ -184,14 +177,7 @@ Public Class CierreTests
     Public Sub CancelarConContrasenaYAuditar()
         Dim id As Double = CierreGuardado("CANCELA")
         Dim f As New frmCierreEdit With {.CatId = 16}
-        dblSelEveId = id
-        dblSelCotId = 1
-        Try
-            f.Show()
-        Finally
-            dblSelEveId = 0
-            dblSelCotId = 0
-        End Try
+        MuestraConEvento(f, id)
         Threading.Thread.Sleep(1100)
         Usuario(Sub() Pulsa(f, "Auditar"), "Yes")
         Assert.Equal(2.0, CDbl(Ejecuta("SELECT cierre_estatus FROM telrovik_agencia_evento_cierre WHERE agencia_id = 1 AND evento_id = @p0", id)))
@@ -210,15 +196,8 @@ Public Class CierreTests
     Public Sub FormatosCierreEstadoResultadosYExcel()
         Dim id As Double = CierreGuardado("FORMATOS")
         Dim cierre As Double = CDbl(Ejecuta("SELECT cierre_id FROM telrovik_agencia_evento_cierre WHERE agencia_id = 1 AND evento_id = @p0", id))
-        dblSelEveId = id
-        dblSelCotId = 1
         Dim f As New frmCierreEdit With {.CatId = 16}
-        Try
-            f.Show()
-        Finally
-            dblSelEveId = 0
-            dblSelCotId = 0
-        End Try
+        MuestraConEvento(f, id)
         Dim rep As CrystalDecisions.CrystalReports.Engine.ReportDocument = f.crvCotizacion.ReportSource
         Assert.IsType(Of rptCierre)(rep)
         Assert.Equal(" WHERE agencia_id = 1 AND evento_id = " & id & " AND cot_id = 1 AND cierre_id = " & cierre, rep.DataDefinition.ParameterFields.Item("query").CurrentValues(0))

@@ -165,15 +165,8 @@ Public Class OperacionTests
         Dim textos As String = "traslado_region,traslado_sede,traslado_hotel_direccion,traslado_oficina,traslado_punto_salida,traslado_punto_salida_direccion,traslado_tiempo_traslado_cliente,traslado_tiempo_traslado_proveedor,traslado_tiempo_traslado_sct,traslado_horario_salida,traslado_responsable,traslado_destino_1,traslado_destino_1_direccion,traslado_destino_1_tiempo_traslado,traslado_destino_1_horario_llegada,traslado_destino_1_horario_salida,traslado_destino_1_responsable,traslado_destino_2,traslado_destino_2_direccion,traslado_destino_2_tiempo_traslado,traslado_destino_2_horario_llegada,traslado_destino_2_horario_salida,traslado_destino_2_responsable,traslado_destino_final_tiempo_traslado,traslado_destino_final_horario_llegada"
         Ejecuta("INSERT INTO ecool_traslado_evento (agencia_id, evento_id, cot_id, traslado_id, traslado_fecha, traslado_hotel, traslado_numero_colaboradores_cliente, traslado_numero_colaboradores_agencia, it_id_destino_1, traslado_fecha_salida, traslado_fecha_regreso, " & textos & ") VALUES (1, 1404, 1, 1, @p0, @p1, 30, 30, 1402, @p0, @p2" & String.Concat(textos.Split(","c).Select(Function(c) ",''")) & ")",
                 New Date(Year(Now), 3, 10), "Hotel Centro", New Date(Year(Now), 3, 13))
-        dblSelEveId = 1404
-        dblSelCotId = 1
         Dim f As New frmTraslados With {.CatId = 20}
-        Try
-            f.Show()
-        Finally
-            dblSelEveId = 0
-            dblSelCotId = 0
-        End Try
+        MuestraConEvento(f, 1404)
         Assert.Equal("DK1404", f.txtDK.Text)
         Assert.Equal(2, f.fgTras.Rows.Count)
         Assert.Equal("SIN INCIDENCIA", f.fgTras.GetDataDisplay(1, 24))
@@ -224,15 +217,8 @@ Public Class OperacionTests
         Ejecuta("INSERT INTO telrovik_agencia_evento_imagen (agencia_id, evento_id, cot_id, imagen_id, imagen_ruta) VALUES (1, 1406, 1, 1, @p0)", "salon.jpg")
         Dim archivo As String = IO.Path.Combine(IO.Path.GetTempPath(), "foto1406.jpg")
         IO.File.WriteAllBytes(archivo, New Byte() {1, 2, 3})
-        dblSelEveId = 1406
-        dblSelCotId = 1
         Dim f As New frmImagenes With {.CatId = 23}
-        Try
-            f.Show()
-        Finally
-            dblSelEveId = 0
-            dblSelCotId = 0
-        End Try
+        MuestraConEvento(f, 1406)
         Assert.Equal(2, f.fgImg.Rows.Count)
         Assert.Equal("salon.jpg", f.fgImg.GetData(1, 1))
 

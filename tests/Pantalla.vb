@@ -167,7 +167,16 @@ Public Module Pantalla
 
     ''' <summary>Runs a statement of the test's own on the program's database.</summary>
     Public Function Ejecuta(ByVal sql As String, ByVal ParamArray valores() As Object) As Object
-        Using cnn As SqlConnection = DbConn()
+        Return Escalar(DbConn(), sql, valores)
+    End Function
+
+    ''' <summary>The same on the back office's database.</summary>
+    Public Function EjecutaBO(ByVal sql As String, ByVal ParamArray valores() As Object) As Object
+        Return Escalar(DbBO(), sql, valores)
+    End Function
+
+    Private Function Escalar(ByVal cnn As SqlConnection, ByVal sql As String, ByVal valores() As Object) As Object
+        Using cnn
             Dim cmd As New SqlCommand(sql, cnn)
             For i As Integer = 0 To valores.Length - 1
                 cmd.Parameters.AddWithValue("@p" & i, valores(i))
@@ -176,14 +185,15 @@ Public Module Pantalla
         End Using
     End Function
 
-    ''' <summary>The same on the back office's database.</summary>
-    Public Function EjecutaBO(ByVal sql As String, ByVal ParamArray valores() As Object) As Object
-        Using cnn As SqlConnection = DbBO()
-            Dim cmd As New SqlCommand(sql, cnn)
-            For i As Integer = 0 To valores.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, valores(i))
-            Next
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
+    ''' <summary>Shows f as the ribbon opens it, with event eve and its quotation 1 selected, then clears the selection.</summary>
+    Public Sub MuestraConEvento(ByVal f As Form, ByVal eve As Double)
+        dblSelEveId = eve
+        dblSelCotId = 1
+        Try
+            f.Show()
+        Finally
+            dblSelEveId = 0
+            dblSelCotId = 0
+        End Try
+    End Sub
 End Module

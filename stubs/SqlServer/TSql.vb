@@ -38,6 +38,27 @@ Public Class Tok
 End Class
 
 Public Module TSql
+    ' The text of a string literal or quoted name, read from just past its opening character
+    ' through its closing one; a doubled closing character stands for itself.
+    Private Function Delimited(s As String, ByRef i As Integer, close As Char) As String
+        Dim sb As New StringBuilder
+        Do While i < s.Length
+            If s(i) = close Then
+                If i + 1 < s.Length AndAlso s(i + 1) = close Then
+                    sb.Append(close)
+                    i += 2
+                Else
+                    i += 1
+                    Exit Do
+                End If
+            Else
+                sb.Append(s(i))
+                i += 1
+            End If
+        Loop
+        Return sb.ToString()
+    End Function
+
     Public Function Tokenize(s As String) As List(Of Tok)
         Dim r As New List(Of Tok)
         Dim i = 0, n = s.Length
@@ -54,42 +75,11 @@ Public Module TSql
                 i = If(e < 0, n, e + 2)
             ElseIf c = "'"c OrElse ((c = "N"c OrElse c = "n"c) AndAlso i + 1 < n AndAlso s(i + 1) = "'"c) Then
                 If c <> "'"c Then i += 1
-                Dim sb As New StringBuilder
                 i += 1
-                Do While i < n
-                    If s(i) = "'"c Then
-                        If i + 1 < n AndAlso s(i + 1) = "'"c Then
-                            sb.Append("'"c)
-                            i += 2
-                        Else
-                            i += 1
-                            Exit Do
-                        End If
-                    Else
-                        sb.Append(s(i))
-                        i += 1
-                    End If
-                Loop
-                r.Add(New Tok(TokKind.Str, sb.ToString()))
+                r.Add(New Tok(TokKind.Str, Delimited(s, i, "'"c)))
             ElseIf c = "["c OrElse c = """"c Then
-                Dim close = If(c = "["c, "]"c, """"c)
-                Dim sb As New StringBuilder
                 i += 1
-                Do While i < n
-                    If s(i) = close Then
-                        If i + 1 < n AndAlso s(i + 1) = close Then
-                            sb.Append(close)
-                            i += 2
-                        Else
-                            i += 1
-                            Exit Do
-                        End If
-                    Else
-                        sb.Append(s(i))
-                        i += 1
-                    End If
-                Loop
-                r.Add(New Tok(TokKind.Quoted, sb.ToString()))
+                r.Add(New Tok(TokKind.Quoted, Delimited(s, i, If(c = "["c, "]"c, """"c))))
             ElseIf Char.IsDigit(c) OrElse (c = "."c AndAlso i + 1 < n AndAlso Char.IsDigit(s(i + 1))) Then
                 Dim st = i
                 Do While i < n AndAlso (Char.IsDigit(s(i)) OrElse s(i) = "."c)

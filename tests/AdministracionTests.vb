@@ -55,6 +55,10 @@ Public Class AdministracionTests
         Assert.Equal("TRF-77", Ejecuta("SELECT solpag_referencia_pago FROM telrovik_agencia_solicitud_pago WHERE solpag_id = 91501"))
         Assert.Equal(600D, CDec(EjecutaBO("SELECT solpagpag_monto FROM solicitud_pago_pago WHERE solpag_id = 91501 AND cc_numero = '0100200300'")))
         Assert.Equal(900D, CDec(f.fgPagos.GetData(1, 23)))
+        ' Applying again with the paid request reloaded records no new back-office payment.
+        Usuario(Sub() Pulsa(f, "Ver Pagos"))
+        Usuario(Sub() Pulsa(f, "Pagar"), "Yes")
+        Assert.Equal(1, CInt(EjecutaBO("SELECT COUNT(*) FROM solicitud_pago_pago WHERE solpag_id = 91501")))
         Dim archivo As String = Path.Combine(Path.GetTempPath(), "pagos1501.xls")
         File.Delete(archivo)
         f.sfdExportar.FileName = archivo

@@ -67,6 +67,7 @@ Public Class frmAdministracionPagos
                     tvnTemp.Tag = (dbRea("productocatcf_campo_sql") & "/" & dbRea("productocatcf_tipo_dato"))
                 Loop
             Catch ex As Exception
+                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
             dbCnx.Close()
         End If
@@ -339,7 +340,14 @@ Public Class frmAdministracionPagos
             Next
             dbCmd.CommandText = strSQL
             dbDap.SelectCommand = dbCmd
-            dbDap.Fill(dtPa)
+            Try
+                dbDap.Fill(dtPa)
+            Catch ex As Exception
+                dbCnx.Close()
+                'Error
+                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End Try
             fgPagos.DataSource = dtPa
             ConfiguraPagos(False)
             fgPagos.AutoSizeCols()
@@ -384,6 +392,14 @@ Public Class frmAdministracionPagos
                 dbCmd.Transaction = dbTra
                 Dim intNR As Integer
                 Dim strSQL As String = ""
+                Dim dbConnBO As SqlClient.SqlConnection = Nothing
+                Dim dbTraBO As SqlClient.SqlTransaction = Nothing
+                If bAgLigarBO Then
+                    dbConnBO = DbBO()
+                    If Not dbConnBO Is Nothing Then
+                        dbTraBO = dbConnBO.BeginTransaction()
+                    End If
+                End If
                 For intNR = 1 To fgPagos.Rows.Count - 1
                     If fgPagos.GetData(intNR, 25) = True Then 'PAGADA
                         strSQL = "UPDATE telrovik_agencia_solicitud_pago "
@@ -419,14 +435,16 @@ Public Class frmAdministracionPagos
                         Catch ex As Exception
                             dbTra.Rollback()
                             dbCnx.Close()
+                            If Not dbConnBO Is Nothing Then
+                                dbTraBO.Rollback()
+                                dbConnBO.Close()
+                            End If
                             'Error
                             MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             Exit Sub
                         End Try
-                        If bAgLigarBO Then
-                            Dim dbConnBO As SqlClient.SqlConnection = DbBO()
+                        If bAgLigarBO AndAlso fgPagos.GetData(intNR, 24) > 0 Then
                             If Not dbConnBO Is Nothing Then
-                                Dim dbTraBO As SqlClient.SqlTransaction = dbConnBO.BeginTransaction()
                                 Dim dbCmdBO As SqlClient.SqlCommand = New SqlClient.SqlCommand()
                                 dbCmdBO.Connection = dbConnBO
                                 dbCmdBO.Transaction = dbTraBO
@@ -471,8 +489,6 @@ Public Class frmAdministracionPagos
                                     MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     Exit Sub
                                 End Try
-                                dbTraBO.Commit()
-                                dbConnBO.Close()
                             End If
                         End If
                     Else 'ACTIVA
@@ -503,14 +519,16 @@ Public Class frmAdministracionPagos
                         Catch ex As Exception
                             dbTra.Rollback()
                             dbCnx.Close()
+                            If Not dbConnBO Is Nothing Then
+                                dbTraBO.Rollback()
+                                dbConnBO.Close()
+                            End If
                             'Error
                             MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             Exit Sub
                         End Try
                         If bAgLigarBO Then
-                            Dim dbConnBO As SqlClient.SqlConnection = DbBO()
                             If Not dbConnBO Is Nothing Then
-                                Dim dbTraBO As SqlClient.SqlTransaction = dbConnBO.BeginTransaction()
                                 Dim dbCmdBO As SqlClient.SqlCommand = New SqlClient.SqlCommand()
                                 dbCmdBO.Connection = dbConnBO
                                 dbCmdBO.Transaction = dbTraBO
@@ -529,14 +547,16 @@ Public Class frmAdministracionPagos
                                     MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                                     Exit Sub
                                 End Try
-                                dbTraBO.Commit()
-                                dbConnBO.Close()
                             End If
                         End If
                     End If
                 Next
                 dbTra.Commit()
                 dbCnx.Close()
+                If Not dbConnBO Is Nothing Then
+                    dbTraBO.Commit()
+                    dbConnBO.Close()
+                End If
                 MessageBox.Show("Los pagos se aplicaron correctamente!", "PAGOS APLICADOS", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 ObtienePagos()
             End If
@@ -583,6 +603,7 @@ Public Class frmAdministracionPagos
                 MessageBox.Show("Ocurrió el siguiente error: '" & ftp.LastErrorText & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
+            Try
             success = ftp.ChangeRemoteDir("site.example")
             If (success <> True) Then
                 MessageBox.Show("Ocurrió el siguiente error: '" & ftp.LastErrorText & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -697,7 +718,6 @@ Public Class frmAdministracionPagos
                 End If
 
                 fgPagos.AutoSizeCols()
-                ftp.Disconnect()
                 MessageBox.Show("El comprobantede pago se adjuntó correctamente!", "Comprobante Adjuntado", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Else
                 'El directorio existe, se agrega el archivo directamente
@@ -776,9 +796,11 @@ Public Class frmAdministracionPagos
                     fgPagos.SetData(fgPagos.Row, 32, ofdAdjuntar.SafeFileName)
                 End If
                 fgPagos.AutoSizeCols()
-                ftp.Disconnect()
                 MessageBox.Show("El comprobantede pago se adjuntó correctamente!", "Comprobante Adjuntado", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End If
+            Finally
+                ftp.Disconnect()
+            End Try
         End If
     End Sub
 

@@ -8,6 +8,8 @@ Public Class frmRoomingListado
     Private strQryListado As String = ""
     Private strTabla As String = ""
     Private bHabilitarBusqueda As Boolean = False
+    Private bRecargar As Boolean = False
+    Private strErrorListado As String = ""
 
     Public Property CatId() As Double
         Get
@@ -92,7 +94,7 @@ Public Class frmRoomingListado
                 Loop
                 dbLectorDatos.Close()
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
             dbConexion.Close()
         End If
@@ -113,8 +115,8 @@ Public Class frmRoomingListado
                 desc = DescripcionColumna(strTabla, col.ColumnName)
                 If desc.Length > 0 Then
                     fgListado.Cols(i).Caption = desc
-                    i += 1
                 End If
+                i += 1
             Next
         End If
         ' Auto ajustar columnas
@@ -129,13 +131,21 @@ Public Class frmRoomingListado
                 ' Inhibir actualización de la ventana hasta llenar el listado
                 fgListado.Redraw = False
                 strCondicion = CondicionBusqueda(dtObj, txtBusqueda.Text)
-                Call ConfiguraListado(True)
-                bgwListado.RunWorkerAsync()
+                If bgwListado.IsBusy Then
+                    bRecargar = True
+                Else
+                    Call ConfiguraListado(True)
+                    bgwListado.RunWorkerAsync()
+                End If
             Else
                 ' Inhibir actualización de la ventana hasta llenar el listado
                 fgListado.Redraw = False
-                Call ConfiguraListado(True)
-                bgwListado.RunWorkerAsync()
+                If bgwListado.IsBusy Then
+                    bRecargar = True
+                Else
+                    Call ConfiguraListado(True)
+                    bgwListado.RunWorkerAsync()
+                End If
             End If
         End If
     End Sub
@@ -144,6 +154,9 @@ Public Class frmRoomingListado
         ' Si se está ejecutando algún proceso entonces pararlo y comenzar con el nuevo
         If bgwListado.IsBusy Then
             bgwListado.CancelAsync()
+            ' Repetir la consulta al terminar la actual
+            bRecargar = True
+            Exit Sub
         End If
 
         ' Limpiar el listado
@@ -164,6 +177,9 @@ Public Class frmRoomingListado
             ' Si se está ejecutando algún proceso entonces pararlo y comenzar con el nuevo
             If bgwListado.IsBusy Then
                 bgwListado.CancelAsync()
+                ' Repetir la consulta al terminar la actual
+                bRecargar = True
+                Exit Sub
             End If
 
             ' Limpiar el listado
@@ -232,6 +248,7 @@ Public Class frmRoomingListado
                     Dim tnoMes As TreeNode
                     Dim tnoEveId As TreeNode
                     ' Manipular objetos
+                    tvListado.Nodes.Clear()
                     Do While dtr.Read()
                         ' Si hay cambio en el usuario
                         If strUsr <> dtr("ageusr_nombre") Then
@@ -242,6 +259,9 @@ Public Class frmRoomingListado
 
                             ' Marcar cambio
                             strUsr = dtr("ageusr_nombre")
+                            strAnio = ""
+                            strMes = ""
+                            strEveId = ""
                         End If
 
                         ' Si hay cambio en el Año
@@ -254,6 +274,8 @@ Public Class frmRoomingListado
 
                                 ' Marcar cambio
                                 strAnio = dtr("anio")
+                                strMes = ""
+                                strEveId = ""
                             End If
                         End If
 
@@ -267,6 +289,7 @@ Public Class frmRoomingListado
 
                                 ' Marcar cambio
                                 strMes = dtr("mes")
+                                strEveId = ""
                             End If
                         End If
 
@@ -292,7 +315,7 @@ Public Class frmRoomingListado
                     Loop
                     dtr.Close()
                 Catch ex As Exception
-
+                    MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
                 ' Cerrar la conexión
                 cnx.Close()
@@ -341,7 +364,7 @@ Public Class frmRoomingListado
                     ' Recorrer las filas en busca de rooming cancelados
                     Dim i As Integer
                     For i = 1 To fgListado.Rows.Count - 1
-                        If fgListado.GetData(i, 11) = "CANCELADA" Then
+                        If fgListado.GetData(i, 11) & "" = "CANCELADA" Then
                             ' Cambiar el estilo de la celda
                             Dim rg As C1.Win.C1FlexGrid.CellRange = New C1.Win.C1FlexGrid.CellRange
                             rg = fgListado.GetCellRange(i, 0, i, fgListado.Cols.Count - 1)
@@ -350,6 +373,7 @@ Public Class frmRoomingListado
                     Next
                 Catch ex As Exception
                     ' Hay problemas al cargar los Roomings
+                    strErrorListado = ex.Message
                 End Try
             End If
             ' Cerrar la conexión
@@ -358,6 +382,17 @@ Public Class frmRoomingListado
     End Sub
 
     Private Sub bgwListado_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgwListado.RunWorkerCompleted
+        If strErrorListado.Length > 0 Then
+            MessageBox.Show(strErrorListado, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            strErrorListado = ""
+        End If
+        If bRecargar Then
+            ' Iniciar la consulta pendiente
+            bRecargar = False
+            Call ConfiguraListado(True)
+            bgwListado.RunWorkerAsync()
+            Exit Sub
+        End If
         Call ConfiguraListado(False)
         fgListado.AutoSizeCols()
         fgListado.Redraw = True
@@ -367,6 +402,10 @@ Public Class frmRoomingListado
     Private Sub tsbActualizar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles tsbActualizar.Click
         ' Inhibir actualización de la ventana hasta llenar el listado
         fgListado.Redraw = False
+        If bgwListado.IsBusy Then
+            bRecargar = True
+            Exit Sub
+        End If
         Call ConfiguraListado(True)
         Call bgwListado.RunWorkerAsync()
     End Sub
@@ -377,8 +416,7 @@ Public Class frmRoomingListado
         sfdExportar.FilterIndex = 1
         sfdExportar.Filter = "Archivos de excel (*.xls)|*.xls"
         sfdExportar.AddExtension = True
-        sfdExportar.ShowDialog()
-        If Len(sfdExportar.FileName) > 0 Then
+        If sfdExportar.ShowDialog() = DialogResult.OK AndAlso Len(sfdExportar.FileName) > 0 Then
             ' Exportar archivo excel
             fgListado.SaveExcel(sfdExportar.FileName, "Rooming", C1.Win.C1FlexGrid.FileFlags.IncludeFixedCells)
             MessageBox.Show("El archivo se exportó correctamente!", "ARCHIVO EXPORTADO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

@@ -348,7 +348,13 @@ Public Class frmAdministracionCobros
 
             comm.CommandText = strSQL
             adCobros.SelectCommand = comm
-            adCobros.Fill(tblCobros)
+            Try
+                adCobros.Fill(tblCobros)
+            Catch ex As Exception
+                Conexion.Close()
+                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End Try
             ' Binding replaces the grid columns with the table's columns and their SQL aliases;
             ' the call to ConfiguraCobros(False) further down restores the captions and types.
             Me.fgCobros.DataSource = tblCobros
@@ -561,8 +567,7 @@ Public Class frmAdministracionCobros
         sfdExportar.FilterIndex = 1
         sfdExportar.Filter = "Archivos de excel (*.xls)|*.xls"
         sfdExportar.AddExtension = True
-        sfdExportar.ShowDialog()
-        If Len(sfdExportar.FileName) > 0 Then
+        If sfdExportar.ShowDialog() = DialogResult.OK AndAlso Len(sfdExportar.FileName) > 0 Then
             ' IncludeFixedCells writes the header row, so the column captions appear in the file.
             Me.fgCobros.SaveExcel(sfdExportar.FileName, "Listado Cobros", FileFlags.IncludeFixedCells)
             System.Windows.Forms.MessageBox.Show("El archivo se exportó correctamente!", "ARCHIVO EXPORTADO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

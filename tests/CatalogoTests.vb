@@ -89,6 +89,23 @@ Public Class CatalogoTests
                                                   End Sub))
         Guardado()
         Assert.Equal("Capturista Editado", Ejecuta("SELECT ageusr_nombre FROM agencia_usuario WHERE agencia_id = 1 AND ageusr_email = @p0", "capturista@telrovik.example"))
+
+        ' Saved again in the same dialog, the new user is updated and no other user is stored.
+        Usuario(Sub() Pulsa(f, "Nuevo"), "Yes", "Yes", New Action(Of Form)(Sub(d As Form)
+                                                                           Campo(d, "ageusr_email").Text = "segundo@telrovik.example"
+                                                                           Campo(d, "ageusr_nombre").Text = "Primero"
+                                                                           Campo(d, "ageusr_password").Text = "Clave2"
+                                                                           Campo(d, "agerol_id").Text = "2"
+                                                                           d.BeginInvoke(New MethodInvoker(Sub()
+                                                                                                               Pulsa(d, "Guardar")
+                                                                                                               Campo(d, "ageusr_nombre").Text = "Segundo"
+                                                                                                               Pulsa(d, "Guardar")
+                                                                                                               d.Close()
+                                                                                                           End Sub))
+                                                                       End Sub))
+        Guardado()
+        Assert.Equal("Segundo", Ejecuta("SELECT ageusr_nombre FROM agencia_usuario WHERE agencia_id = 1 AND ageusr_email = @p0", "segundo@telrovik.example"))
+        Assert.Equal(0, CInt(Ejecuta("SELECT COUNT(*) FROM agencia_usuario WHERE ageusr_email = @p0", "0")))
         f.Close()
     End Sub
 

@@ -223,6 +223,7 @@ Public Class frmCatalogoEdit
                     dtrConsulta.Close()
                 End If
             Catch ex As Exception
+                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
             dbConexion.Close()
         End If
@@ -438,7 +439,8 @@ Public Class frmCatalogoEdit
                     strSQLUp &= "WHERE "
                     strSQLUp &= "a.TABLE_NAME = b.coldesc_tabla AND "
                     strSQLUp &= "a.COLUMN_NAME = b.coldesc_nombre AND "
-                    strSQLUp &= "a.TABLE_NAME = '" & strTabla & "' "
+                    strSQLUp &= "a.TABLE_NAME = '" & strTabla & "' AND "
+                    strSQLUp &= "(LEN(b.coldesc_descripcion) > 0 OR a.COLUMN_NAME = 'agencia_id') "
                     strSQLUp &= "ORDER BY "
                     strSQLUp &= "a.ORDINAL_POSITION"
                     cmdSql.CommandText = strSQLUp
@@ -465,18 +467,18 @@ Public Class frmCatalogoEdit
                                 Select Case icItem.GetType.Name()
                                     Case "InputTextBox"
                                         itbItem = icItem
-                                        If itbItem.Name = strCampoId And bIdG = False Then
+                                        If itbItem.Name = strCampoId And itbItem.Name = dtrConsulta("COLUMN_NAME") And bIdG = False Then
                                             bIdG = True
                                             If strSQLVls.Length = 0 Then
                                                 Select Case dtrConsulta("DATA_TYPE")
-                                                    Case "numeric", "int"
+                                                    Case "numeric", "int", "tinyint"
                                                         strSQLVls = Clave
                                                     Case "nvarchar"
                                                         strSQLVls = "'" & Clave & "'"
                                                 End Select
                                             Else
                                                 Select Case dtrConsulta("DATA_TYPE")
-                                                    Case "numeric", "int"
+                                                    Case "numeric", "int", "tinyint"
                                                         strSQLVls &= "," & Clave
                                                     Case "nvarchar"
                                                         strSQLVls &= ",'" & Clave & "'"
@@ -487,14 +489,14 @@ Public Class frmCatalogoEdit
                                             If itbItem.Name = dtrConsulta("COLUMN_NAME") Then
                                                 If strSQLVls.Length = 0 Then
                                                     Select Case dtrConsulta("DATA_TYPE")
-                                                        Case "numeric", "int"
+                                                        Case "numeric", "int", "tinyint"
                                                             strSQLVls = ParametroValor(cmdSql, itbItem.Text)
                                                         Case "nvarchar"
                                                             strSQLVls = "'" & Replace(itbItem.Text, "'", "''") & "'"
                                                     End Select
                                                 Else
                                                     Select Case dtrConsulta("DATA_TYPE")
-                                                        Case "numeric", "int"
+                                                        Case "numeric", "int", "tinyint"
                                                             strSQLVls &= "," & ParametroValor(cmdSql, itbItem.Text)
                                                         Case "nvarchar"
                                                             strSQLVls &= ",'" & Replace(itbItem.Text, "'", "''") & "'"
@@ -622,7 +624,7 @@ Public Class frmCatalogoEdit
                                     Dim strDataType As String
                                     strDataType = cmdSql.ExecuteScalar()
                                     Select Case strDataType
-                                        Case "numeric"
+                                        Case "numeric", "int", "tinyint"
                                             If i = 1 Then
                                                 strSQLUp &= itbItem.Name & " = " & ParametroValor(cmdSql, itbItem.Text)
                                             Else
@@ -913,7 +915,7 @@ Public Class frmCatalogoEdit
                             Case "InputTextBox"
                                 itbItem = icItem
                                 If itbItem.Name = strCampoId Then
-                                    itbItem.Text = Clave
+                                    ClaveStr = itbItem.Text
                                     Exit For
                                 End If
                         End Select

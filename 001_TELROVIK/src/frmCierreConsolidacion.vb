@@ -62,7 +62,7 @@ Public Class frmCierreConsolidacion
                     tnFiltro.Tag = drFiltro.Item("productocatcf_campo_sql") & "/" & drFiltro.Item("productocatcf_tipo_dato")
                 End While
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             dbConn.Close()
@@ -311,7 +311,7 @@ Public Class frmCierreConsolidacion
                     tnEventos.Tag = CStr(drCotizaciones.Item("IDEvento"))
                 End While
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             dbConn.Close()
@@ -373,7 +373,7 @@ Public Class frmCierreConsolidacion
                     tnCierre.Tag = CStr(drCierres.Item("Id"))
                 End While
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             dbConn.Close()
@@ -408,6 +408,11 @@ Public Class frmCierreConsolidacion
         ciInforme.Password = "<DB_PASSWORD>"
         ciInforme.ServerName = "sqlserver.example,14330"
 
+        If Not rdReport Is Nothing Then
+            crvCotizacion.ReportSource = Nothing
+            rdReport.Close()
+            rdReport.Dispose()
+        End If
         rdReport = New rptCierreConsolidado
         rdReport.Refresh()
 

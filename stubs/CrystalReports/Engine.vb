@@ -6,6 +6,7 @@
 Namespace CrystalDecisions.CrystalReports.Engine
 
     Public Class ReportDocument
+        Inherits System.ComponentModel.Component
         Private ReadOnly ddDefinicion As New DataDefinition
         Private ReadOnly dbDatos As New Database
 
@@ -28,6 +29,13 @@ Namespace CrystalDecisions.CrystalReports.Engine
             For Each pfd As ParameterFieldDefinition In ddDefinicion.ParameterFields
                 pfd.CurrentValues.Clear()
             Next
+        End Sub
+
+        ''' <summary>
+        ''' Closes the report: the values applied to the parameters are discarded.
+        ''' </summary>
+        Public Sub Close()
+            Refresh()
         End Sub
 
         ''' <summary>

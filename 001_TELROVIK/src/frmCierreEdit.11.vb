@@ -81,10 +81,12 @@ Partial Public Class frmCierreEdit
                     ' Editing the percent switches back to percent mode, so col 14 gets
                     ' recalculated.
                     bModCantServ = False
+                    fgSsn.Rows(e.Row).UserData = Nothing
                 Case 14 ' Si tiene el costo del servicio
                     ' Editing the amount keeps the typed value instead of recalculating it from
                     ' col 13.
                     bModCantServ = True
+                    fgSsn.Rows(e.Row).UserData = True
             End Select
         End If
 
@@ -173,7 +175,7 @@ Partial Public Class frmCierreEdit
             dblIva = 0
         End If
         '------------------------------------------------------------
-        If bModCantServ = False Then
+        If Not True.Equals(fgSsn.Rows(intRow).UserData) Then
             If fgSsn.GetData(intRow, 13) IsNot Nothing Then
                 If IsNumeric(fgSsn.GetData(intRow, 13)) Then
                     dblComis = dblTotal * (fgSsn.GetData(intRow, 13) / 100)

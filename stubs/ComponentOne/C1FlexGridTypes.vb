@@ -217,6 +217,9 @@ Namespace C1.Win.C1FlexGrid
         Friend Styles As Dictionary(Of Column, CellStyle)
         Friend DataRow As DataRow
 
+        ''' <summary>Any value the program keeps with the row.</summary>
+        Public Property UserData() As Object
+
         Friend Sub New(ByVal dr As DataRow)
             DataRow = dr
         End Sub

@@ -172,6 +172,7 @@ Partial Public Class frmCierreEdit
                         ' The row totals are still recalculated even when the lookup cannot run.
                         GoTo salirAV
                     End If
+                    Try
                     Dim cmd As New SqlCommand
                     cmd.Connection = cnn
 
@@ -184,7 +185,9 @@ Partial Public Class frmCierreEdit
                         cmd.Parameters.AddWithValue("@serv_id", fgAV.GetData(e.Row, e.Col))
                         fgAV.SetData(e.Row, 22, CDbl(cmd.ExecuteScalar))
                     End If
-                    cnn.Close()
+                    Finally
+                        cnn.Close()
+                    End Try
 
                 Case 4 'moneda
                     Dim cnn As SqlConnection
@@ -192,6 +195,7 @@ Partial Public Class frmCierreEdit
                     If cnn Is Nothing Then
                         GoTo salirAV
                     End If
+                    Try
                     Dim cmd As New SqlCommand
                     cmd.Connection = cnn
 
@@ -208,7 +212,9 @@ Partial Public Class frmCierreEdit
                     strCodMoneda = cmd.ExecuteScalar
                     'obtiene el tipo de cambio
                     fgAV.SetData(e.Row, 5, modTELROVIK.TipoCambioXe(strCodMoneda, strCodigoMonEvento))
-                    cnn.Close()
+                    Finally
+                        cnn.Close()
+                    End Try
 
                 Case 13 'porc servicio
                     ' This flag belongs to the form, not the row. It tells CalculaTotalAV whether

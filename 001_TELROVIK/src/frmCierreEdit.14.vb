@@ -61,12 +61,14 @@ Partial Public Class frmCierreEdit
                         strSqlEdo = strSqlEdo & "moneda "
                         strSqlEdo = strSqlEdo & "WHERE "
                         strSqlEdo = strSqlEdo & "mon_id = @mon_id"
-                        cmdEdo.CommandText = strSqlEdo
-                        cmdEdo.Parameters.AddWithValue("@mon_id", Me.fgTT.GetData(e.Row, e.Col))
-                        strNomEdo = cmdEdo.ExecuteScalar
-                        ' Column 5 gets the rate from TipoCambioXe for the row currency's code
-                        ' against the event currency code.
-                        Me.fgTT.SetData(e.Row, 5, TipoCambioXe(strNomEdo, strCodigoMonEvento))
+                        If Me.fgTT.GetDataDisplay(e.Row, e.Col).Length > 0 Then
+                            cmdEdo.CommandText = strSqlEdo
+                            cmdEdo.Parameters.AddWithValue("@mon_id", Me.fgTT.GetData(e.Row, e.Col))
+                            strNomEdo = cmdEdo.ExecuteScalar
+                            ' Column 5 gets the rate from TipoCambioXe for the row currency's code
+                            ' against the event currency code.
+                            Me.fgTT.SetData(e.Row, 5, TipoCambioXe(strNomEdo, strCodigoMonEvento))
+                        End If
                         cnEdo.Close()
                     End If
                 Case 13

@@ -142,6 +142,7 @@ Partial Public Class frmCierreEdit
         ' are.
         If Me.fgTA.Row > 0 Then
             Me.fgTA.Rows.Remove(Me.fgTA.Row)
+            Call CalculaTotalesTA()
         End If
 
     End Sub

@@ -85,13 +85,18 @@ Partial Public Class frmCierreEdit
                     strSQL = strSQL & "WHERE "
                     strSQL = strSQL & "mon_id = @mon_id"
                     cmd.CommandText = strSQL
-                    cmd.Parameters.AddWithValue("@mon_id", fgOtr.GetData(e.Row, e.Col))
-                    strCodigoMon = cmd.ExecuteScalar
+                    Try
+                        If fgOtr.GetData(e.Row, e.Col) IsNot Nothing AndAlso Not IsDBNull(fgOtr.GetData(e.Row, e.Col)) Then
+                            cmd.Parameters.AddWithValue("@mon_id", fgOtr.GetData(e.Row, e.Col))
+                            strCodigoMon = cmd.ExecuteScalar
 
-                    ' Column 5 is set here, before CalculaTotalOtros runs below, so column 19 uses
-                    ' the new rate.
-                    fgOtr.SetData(e.Row, 5, TipoCambioXe(strCodigoMon, strCodigoMonEvento))
-                    cnn.Close()
+                            ' Column 5 is set here, before CalculaTotalOtros runs below, so column 19 uses
+                            ' the new rate.
+                            fgOtr.SetData(e.Row, 5, TipoCambioXe(strCodigoMon, strCodigoMonEvento))
+                        End If
+                    Finally
+                        cnn.Close()
+                    End Try
                 Case 13
                     ' Editing the percentage in column 13 makes the service amount follow it.
                     ' Editing the amount in column 14 sets the flag so the typed amount is kept.

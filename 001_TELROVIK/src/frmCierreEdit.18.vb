@@ -178,6 +178,7 @@ Partial Public Class frmCierreEdit
                 Case 2
                     Dim cnn As SqlConnection = DbConn()
                     If cnn IsNot Nothing Then
+                        Try
                         Dim cmd As New SqlClient.SqlCommand
                         cmd.Connection = cnn
                         Dim strSql As String
@@ -195,11 +196,14 @@ Partial Public Class frmCierreEdit
                             cmd.CommandText = strSql
                             fgExt.SetData(e.Row, 23, CBool(cmd.ExecuteScalar))
                         End If
+                        Finally
                         cnn.Close()
+                        End Try
                     End If
                 Case 4
                     Dim cnn As SqlConnection = DbConn()
                     If cnn IsNot Nothing Then
+                        Try
                         Dim cmd As New SqlClient.SqlCommand
                         cmd.Connection = cnn
                         Dim strSql As String
@@ -218,7 +222,9 @@ Partial Public Class frmCierreEdit
                         cmd.CommandText = strSql
                         mon_codigo = CStr(cmd.ExecuteScalar())
                         fgExt.SetData(e.Row, 5, TipoCambioXe(mon_codigo, strCodigoMonEvento))
+                        Finally
                         cnn.Close()
+                        End Try
                     End If
                 Case 13
                     ' Records which of columns 13 and 14 was edited last: False for 13, True for

@@ -323,13 +323,15 @@ Partial Public Class frmCierreEdit
 
             daCierre.SelectCommand = cmCierre
 
-            daCierre.Fill(tbCierre)
+            Try
+                daCierre.Fill(tbCierre)
 
-            fgRep.DataSource = tbCierre
+                fgRep.DataSource = tbCierre
 
-            fgRep.AutoSizeCols()
-
-            cnCierre.Close()
+                fgRep.AutoSizeCols()
+            Finally
+                cnCierre.Close()
+            End Try
         End If
     End Sub
 
@@ -347,9 +349,7 @@ Partial Public Class frmCierreEdit
         sfdCierre.FilterIndex = 1
         sfdCierre.Filter = "Archivos de excel (*.xls)|*.xls"
         sfdCierre.AddExtension = True
-        sfdCierre.ShowDialog()
-
-        If Len(sfdCierre.FileName) > 0 Then
+        If sfdCierre.ShowDialog() = System.Windows.Forms.DialogResult.OK AndAlso Len(sfdCierre.FileName) > 0 Then
             ' IncludeFixedCells writes the column headers as the first row of the sheet.
             Me.fgRep.SaveExcel(sfdCierre.FileName, "CIERRE", FileFlags.IncludeFixedCells)
             MessageBox.Show("El archivo se guardó correctamente!", "ARCHIVO GUARDADO", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -397,9 +397,7 @@ Partial Public Class frmCierreEdit
         ofdSoporte.FilterIndex = 1
         ofdSoporte.Filter = "Archivos todos (*.*)|*.*"
         ofdSoporte.AddExtension = True
-        ofdSoporte.ShowDialog()
-
-        If Len(ofdSoporte.FileName) > 0 Then
+        If ofdSoporte.ShowDialog() = System.Windows.Forms.DialogResult.OK AndAlso Len(ofdSoporte.FileName) > 0 Then
             Me.strFileSoporte = ofdSoporte.SafeFileName
             Me.strPathFileSoporte = ofdSoporte.FileName
 
@@ -429,6 +427,7 @@ Partial Public Class frmCierreEdit
             Exit Sub
         End If
 
+        Try
         ' Each folder of the remote path must exist; any step that fails stops the upload and
         ' shows the library's error text.
         success = ftp.ChangeRemoteDir("site.example")
@@ -485,6 +484,7 @@ Partial Public Class frmCierreEdit
                     Exit Sub
                 Else
                     ftp.Disconnect()
+                    e.Result = True
                 End If
             End If
         Else
@@ -495,15 +495,21 @@ Partial Public Class frmCierreEdit
                 Exit Sub
             Else
                 ftp.Disconnect()
+                e.Result = True
             End If
         End If
+        Finally
+            ftp.Disconnect()
+        End Try
     End Sub
 
     Private Sub bgwSoporte_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgwUSoporte.RunWorkerCompleted
-        Dim nNuevo As TreeNode = Me.tvSop.Nodes.Add(Me.ofdSoporte.SafeFileName)
-        ' The node text is the bare file name, which deletion uses. The tag keeps the path built
-        ' from strAgDirFTP, the DK folder and the name.
-        nNuevo.Tag = strAgDirFTP & Me.txtDk.Text & "/" & Me.ofdSoporte.SafeFileName
+        If e.Error Is Nothing AndAlso TypeOf e.Result Is Boolean Then
+            Dim nNuevo As TreeNode = Me.tvSop.Nodes.Add(Me.ofdSoporte.SafeFileName)
+            ' The node text is the bare file name, which deletion uses. The tag keeps the path built
+            ' from strAgDirFTP, the DK folder and the name.
+            nNuevo.Tag = strAgDirFTP & Me.txtDk.Text & "/" & Me.ofdSoporte.SafeFileName
+        End If
         Me.pnlProgress.Visible = False
     End Sub
 
@@ -528,6 +534,7 @@ Partial Public Class frmCierreEdit
                 Exit Sub
             End If
 
+            Try
             success = ftp.ChangeRemoteDir("site.example")
             If success = False Then
                 MessageBox.Show("Ocurrió el siguiente error: '" & ftp.LastErrorText & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -577,10 +584,14 @@ Partial Public Class frmCierreEdit
                 ' delete leaves it listed.
                 Me.tvSop.SelectedNode.Remove()
             End If
+            Finally
+                ftp.Disconnect()
+            End Try
         End If
     End Sub
 
     Private Sub tvSop_NodeMouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles tvSop.NodeMouseDoubleClick
+        If bgwDSoporte.IsBusy Then Exit Sub
         Me.pnlProgress.Visible = True
         ' The download runs in bgwDSoporte, and the panel shows while it works.
         bgwDSoporte.RunWorkerAsync()

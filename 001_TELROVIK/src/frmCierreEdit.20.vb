@@ -15,13 +15,25 @@ Partial Public Class frmCierreEdit
     ''' </summary>
     Private Sub bgwDSoporte_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles bgwDSoporte.DoWork
         Dim stream As MemoryStream
+        Dim bNodo As Boolean = False
+        Dim oTag As Object = Nothing
+        Dim strTexto As String = ""
+        Dim strDk As String = ""
+        Me.Invoke(New System.Windows.Forms.MethodInvoker(Sub()
+                                                             If tvSop.SelectedNode Is Nothing = False Then
+                                                                 bNodo = True
+                                                                 oTag = tvSop.SelectedNode.Tag
+                                                                 strTexto = tvSop.SelectedNode.Text
+                                                             End If
+                                                             strDk = txtDk.Text
+                                                         End Sub))
 
         'Se pasan a una variable global el valor para saber si se descargará el soporte o mostrará en pantalla
-        If tvSop.SelectedNode Is Nothing = False Then
+        If bNodo = True Then
             ' Only the last three characters of the Tag are compared, case-insensitively. For
             ' example, "…/acta.PDF" gives "pdf", so that file is fetched over FTP and every other
             ' file goes to the web view.
-            If LCase(Mid(tvSop.SelectedNode.Tag, Len(tvSop.SelectedNode.Tag) - 2, 3)) = "pdf" Then
+            If LCase(Mid(oTag, Len(oTag) - 2, 3)) = "pdf" Then
                 bDescargarSoporte = False
                 Dim ftpTest As New Chilkat.Ftp2()
                 Dim success As Boolean
@@ -47,6 +59,7 @@ Partial Public Class frmCierreEdit
                 ' Each ChangeRemoteDir is relative to the previous one, so the order builds
                 ' sitio.example/wwwroot/www/TELROVIK/BPM/<txtDk>. Any failing step stops before the
                 ' file is read.
+                Try
                 success = ftpTest.ChangeRemoteDir("sitio.example")
                 If (success <> True) Then
                     MessageBox.Show("Ocurrió el siguiente error: '" & ftpTest.LastErrorText & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -72,7 +85,7 @@ Partial Public Class frmCierreEdit
                     MessageBox.Show("Ocurrió el siguiente error: '" & ftpTest.LastErrorText & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End If
-                success = ftpTest.ChangeRemoteDir(txtDk.Text)
+                success = ftpTest.ChangeRemoteDir(strDk)
                 If (success <> True) Then
                     MessageBox.Show("Ocurrió el siguiente error: '" & ftpTest.LastErrorText & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
@@ -80,10 +93,15 @@ Partial Public Class frmCierreEdit
 
                 ' The remote file is looked up by the node's Text, not its Tag, and is read whole
                 ' into memory before it is shown.
-                stream = New MemoryStream(ftpTest.GetRemoteFileBinaryData(tvSop.SelectedNode.Text))
-                pdfvcSoporte.Load(stream)
-                wbSop.Visible = False
-                pdfvcSoporte.Visible = True
+                stream = New MemoryStream(ftpTest.GetRemoteFileBinaryData(strTexto))
+                Me.Invoke(New System.Windows.Forms.MethodInvoker(Sub()
+                                                                     pdfvcSoporte.Load(stream)
+                                                                     wbSop.Visible = False
+                                                                     pdfvcSoporte.Visible = True
+                                                                 End Sub))
+                Finally
+                    ftpTest.Disconnect()
+                End Try
 
             Else
                 ' This flag is set here in DoWork and read in RunWorkerCompleted. For PDFs it
@@ -138,6 +156,7 @@ Partial Public Class frmCierreEdit
                 Exit Sub
             End If
 
+            Try
             success = ftpTest.ChangeRemoteDir("sitio.example")
             If (success <> True) Then
                 MessageBox.Show("Ocurrió el siguiente error: '" & ftpTest.LastErrorText & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -169,10 +188,10 @@ Partial Public Class frmCierreEdit
                 Exit Sub
             End If
 
-            fbdSoporte.ShowDialog()
-            ' Only a non-empty path triggers the download. The file keeps its remote name inside
+            Dim drSoporte As DialogResult = fbdSoporte.ShowDialog()
+            ' Only a confirmed dialog with a non-empty path triggers the download. The file keeps its remote name inside
             ' the chosen folder.
-            If fbdSoporte.SelectedPath.Length > 0 Then
+            If drSoporte = DialogResult.OK AndAlso fbdSoporte.SelectedPath.Length > 0 Then
                 success = ftpTest.GetFile(tvSop.SelectedNode.Text, fbdSoporte.SelectedPath + "/" + tvSop.SelectedNode.Text)
                 If success <> True Then
                     MessageBox.Show("Ocurrió el siguiente error: '" & ftpTest.LastErrorText & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -183,6 +202,9 @@ Partial Public Class frmCierreEdit
 
 
             End If
+            Finally
+                ftpTest.Disconnect()
+            End Try
         End If
     End Sub
 
@@ -217,6 +239,7 @@ Partial Public Class frmCierreEdit
             If Not cnn Is Nothing Then
                 cmd = New SqlCommand
                 cmd.Connection = cnn
+                Try
 
                 'La carga de datos a la tabla
                 ConfiguraBitacora(True)
@@ -255,7 +278,11 @@ Partial Public Class frmCierreEdit
                 ' the query result, and the converted date column has no name.
                 ConfiguraBitacora(False)
                 fgBit.AutoSizeCols()
-                cnn.Close()
+                Finally
+                    cnn.Close()
+                    If Not da Is Nothing Then da.Dispose()
+                    cmd.Dispose()
+                End Try
             End If
         End If
     End Sub

@@ -372,7 +372,15 @@ Partial Public Class frmCierreEdit
                 ' the box gives 8,500 × 12 / 100 = 1,020. When the flag in column 17 is off, both
                 ' the flag and the fee are stored as 0. The division relies on the box's text
                 ' converting implicitly to a number.
-                strQry += "," & AgregaParametro(cmd, CDbl(fgHosp.GetData(varItm, 10)) * (txtPctMFee.Text / 100))
+                Try
+                    strQry += "," & AgregaParametro(cmd, CDbl(fgHosp.GetData(varItm, 10)) * (txtPctMFee.Text / 100))
+                Catch myerror As Exception
+                    varTran.Rollback()
+                    varConn.Close()
+                    Clave = tmpClave
+                    MessageBox.Show("Ocurrió el siguiente error: '" & myerror.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Exit Sub
+                End Try
             Else
                 strQry += ",0"
                 strQry += ",0"
@@ -1106,6 +1114,7 @@ Partial Public Class frmCierreEdit
         Catch myerror As Exception
             varTran.Rollback()
             varConn.Close()
+            Clave = tmpClave
             MessageBox.Show("Ocurrió el siguiente error: '" & myerror.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End Try
@@ -1140,6 +1149,7 @@ Partial Public Class frmCierreEdit
                 Catch myerror As Exception
                     varTran.Rollback()
                     varConn.Close()
+                    Clave = tmpClave
                     MessageBox.Show("Ocurrió el siguiente error: '" & myerror.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End Try

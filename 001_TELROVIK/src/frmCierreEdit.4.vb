@@ -50,8 +50,8 @@ Partial Public Class frmCierreEdit
             'Llenado de Grid:
             Try
                 ' Any exception from here to the end of the Try jumps straight to the Catch and
-                ' skips every later step. The connections are still closed and the formats still
-                ' generated below, on whatever was loaded up to that point.
+                ' skips every later step. The Catch reports the error, closes the connections and
+                ' leaves without generating the formats.
                 dr = sqlComm.ExecuteReader
                 While dr.Read
                     ' Runs once per header row. Only one row is expected for a given closing id.
@@ -457,16 +457,20 @@ Partial Public Class frmCierreEdit
                 ' 5 give 5, not the line count of 3.
                 strSQL = "SELECT MAX(cierreserv_id) FROM telrovik_agencia_evento_cierre_servicio WHERE agencia_id = " & dblAgSel & " AND evento_id = " & dblEveId & " AND cot_id = " & dblCotId & " AND cierre_id = " & Clave
                 sqlComm.CommandText = strSQL
-                intConsecutivo = sqlComm.ExecuteScalar
+                Dim objConsecutivo As Object = sqlComm.ExecuteScalar
+                If Not IsDBNull(objConsecutivo) Then intConsecutivo = objConsecutivo
 
             Catch ex As Exception
+                MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                sqlConn2.Close()
+                sqlConn.Close()
+                Exit Sub
             End Try
 
-            ' Reached whether or not the Try finished, since the Catch does not rethrow.
+            ' Reached only when the Try finished, since the Catch leaves the method.
             sqlConn2.Close()
             sqlConn.Close()
-            ' Runs after the connections are closed and after the grids and totals are filled,
-            ' including after a load that stopped partway.
+            ' Runs after the connections are closed and after the grids and totals are filled.
             GeneraFormato()
             GeneraFormatoEdoRes()
 

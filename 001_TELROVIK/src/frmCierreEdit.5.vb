@@ -37,6 +37,7 @@ Partial Public Class frmCierreEdit
         cmd1.CommandTimeout = 0
 
         Dim dblTipoCambio As Double = 0
+        Dim blnErrorCarga As Boolean = False
 
         Dim dr As SqlClient.SqlDataReader
         Dim sSQL As String
@@ -55,7 +56,7 @@ Partial Public Class frmCierreEdit
         cmd.CommandText = sSQL
 
         ' Any exception in this block ends the load at the failing step. Later steps are skipped,
-        ' but the connections are still closed and the formats below are still generated.
+        ' the error is shown, the connections are still closed and the formats are not generated.
         Try
             dr = cmd.ExecuteReader
 
@@ -463,20 +464,26 @@ Partial Public Class frmCierreEdit
 
             sSQL = "SELECT MAX(cierreserv_id) FROM telrovik_agencia_evento_cierre_servicio WHERE agencia_id = " & dblAgSel & " AND evento_id = " & dblEveId & " AND cot_id = " & dblCotId & " AND cierre_id = " & Clave
             cmd.CommandText = sSQL
-            ' MAX gives the highest line id in this closing. With no lines it is NULL, CInt
-            ' throws, and intConsecutivo keeps its prior value.
-            intConsecutivo = CInt(cmd.ExecuteScalar)
+            ' MAX gives the highest line id in this closing. With no lines it is NULL, and
+            ' intConsecutivo keeps its prior value.
+            Dim objConsecutivo As Object = cmd.ExecuteScalar
+            If objConsecutivo IsNot Nothing AndAlso Not IsDBNull(objConsecutivo) Then intConsecutivo = CInt(objConsecutivo)
 
         Catch ex As Exception
-
+            blnErrorCarga = True
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
 
         ' Both connections are closed here whether or not the load completed.
         cnx1.Close()
         cnx.Close()
 
-        ' These run after the connections close, even when loading stopped early, so the formats
-        ' reflect whatever the grids and header hold at this point.
+        If blnErrorCarga Then
+            Exit Sub
+        End If
+
+        ' These run after the connections close, only when loading completed, so the formats
+        ' reflect the loaded grids and header.
         GeneraFormato()
         GeneraFormatoEdoRes()
     End Sub

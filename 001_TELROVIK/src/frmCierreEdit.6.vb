@@ -90,7 +90,7 @@ Partial Public Class frmCierreEdit
             Comm.Parameters.AddWithValue("@agencia_id", dblAgSel)
             Comm.Parameters.AddWithValue("@evento_id", dblEveId)
             Comm.Parameters.AddWithValue("@cot_id", dblCotId)
-            ' Any exception from here to Conn.Close is discarded by the empty Catch. The form is
+            ' Any exception from here to Conn.Close is shown to the user by the Catch. The form is
             ' then left filled up to the step that failed.
             Try
                 Rs = Comm.ExecuteReader()
@@ -462,14 +462,16 @@ Partial Public Class frmCierreEdit
                     ' returns DBNull.
                     strSQL = "SELECT MAX(cotserv_id) FROM telrovik_agencia_evento_cotizacion_servicio WHERE agencia_id = @agencia_id AND evento_id = @evento_id AND cot_id = @cot_id"
                     Comm.CommandText = strSQL
-                    intConsecutivo = Comm.ExecuteScalar
+                    Dim objConsecutivo As Object = Comm.ExecuteScalar
+                    If Not IsDBNull(objConsecutivo) Then intConsecutivo = objConsecutivo
                 End If
 
                 ' This closes the connection on the normal path. The second Close below also
-                ' covers the path where the Catch discarded an exception; closing an already
+                ' covers the path where the Catch handled an exception; closing an already
                 ' closed SqlConnection does nothing.
                 Conn.Close()
             Catch ex As Exception
+                System.Windows.Forms.MessageBox.Show(ex.Message, Me.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
             End Try
             Conn.Close()
         End If

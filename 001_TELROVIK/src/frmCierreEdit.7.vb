@@ -332,6 +332,7 @@ Partial Public Class frmCierreEdit
                         If Not sqlConn Is Nothing Then
                             sqlCmd = New SqlCommand
                             sqlCmd.Connection = sqlConn
+                            Try
                             ' No lookup when the cell shows nothing, i.e. no service is chosen.
                             If .GetDataDisplay(e.Row, e.Col).Length > 0 Then
                                 'Obtener tipo de servicio
@@ -351,8 +352,13 @@ Partial Public Class frmCierreEdit
                                 ' This flag drives the edit lock in BeforeEdit. CBool(Nothing)
                                 ' gives False, so an unknown service stays editable.
                                 .SetData(e.Row, 23, CBool(sqlCmd.ExecuteScalar))
+                            Else
+                                .SetData(e.Row, 22, Nothing)
+                                .SetData(e.Row, 23, False)
                             End If
+                            Finally
                             sqlConn.Close()
+                            End Try
                         End If
                     Case 4
                         sqlConn = DbConn()
@@ -360,6 +366,7 @@ Partial Public Class frmCierreEdit
                             sqlCmd = New SqlCommand
                             sqlCmd.Connection = sqlConn
                             Dim strMonVenta As String
+                            Try
 
                             strSql = ""
                             strMonVenta = ""
@@ -377,7 +384,9 @@ Partial Public Class frmCierreEdit
                             ' The rate comes from TipoCambioXe, passed the row currency code first
                             ' and the event currency code second.
                             .SetData(e.Row, 5, TipoCambioXe(strMonVenta, strCodigoMonEvento))
+                            Finally
                             sqlConn.Close()
+                            End Try
                         End If
                     Case 13       'Colocó porcentaje de servicio
                         ' The flag records whether the service charge was last set by percentage

@@ -111,6 +111,7 @@ Partial Public Class frmCierreEdit
                     cmdBuscaTipoServIddd.Connection = cnCat
                     Dim strSelect As String = ""
 
+                    Try
                     If fgAlim.GetDataDisplay(e.Row, e.Col).Length > 0 Then
                         strSelect = "SELECT tipserv_id FROM telrovik_agencia_servicio WHERE serv_id = @serv_id"
                         cmdBuscaTipoServIddd.CommandText = strSelect
@@ -120,7 +121,9 @@ Partial Public Class frmCierreEdit
                         fgAlim.SetData(e.Row, 22, CDbl(cmdBuscaTipoServIddd.ExecuteScalar()))
                     End If
 
-                    cnCat.Close()
+                    Finally
+                        cnCat.Close()
+                    End Try
                 Case 4
                     Dim cn As SqlConnection
                     cn = DbConn()
@@ -137,6 +140,7 @@ Partial Public Class frmCierreEdit
                     strSelect += "WHERE "
                     strSelect += "mon_id = @mon_id"
 
+                    Try
                     cmd.CommandText = strSelect
                     cmd.Parameters.AddWithValue("@mon_id", fgAlim.GetData(e.Row, e.Col))
                     strMonedaEvento = CStr(cmd.ExecuteScalar())
@@ -145,7 +149,9 @@ Partial Public Class frmCierreEdit
                     ' and its result replaces the rate whenever the row's currency changes.
                     fgAlim.SetData(e.Row, 5, TipoCambioXe(strMonedaEvento, strCodigoMonEvento))
 
-                    cn.Close()
+                    Finally
+                        cn.Close()
+                    End Try
 
                 Case 13
                     bModCantServ = False

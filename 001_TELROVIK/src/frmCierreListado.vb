@@ -8,6 +8,8 @@ Public Class frmCierreListado
     Private strQryListado As String = ""
     Private strTabla As String = ""
     Private bHabilitarBusqueda As Boolean = False
+    Private bRecargar As Boolean = False
+    Private bListadoActivo As Boolean = False
 
     Public Property CatId() As Double
         Get
@@ -58,6 +60,7 @@ Public Class frmCierreListado
                 Loop
                 dr.Close()
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation)
             End Try
             cnn.Close()
         End If
@@ -78,8 +81,8 @@ Public Class frmCierreListado
                 sTitulo = DescripcionColumna(strTabla, dc.ColumnName)
                 If sTitulo.Length > 0 Then
                     fgListado.Cols(iPos).Caption = sTitulo
-                    iPos += 1
                 End If
+                iPos += 1
             Next
         End If
 
@@ -92,29 +95,33 @@ Public Class frmCierreListado
             If txtBuscar.Text.Length > 0 Then
                 fgListado.Redraw = False
                 strCondicion = CondicionBusqueda(dtObj, txtBuscar.Text)
-                ConfiguraListado(True)
-                bgwListado.RunWorkerAsync()
+                IniciarListado()
             Else
                 fgListado.Redraw = False
-                ConfiguraListado(True)
-                bgwListado.RunWorkerAsync()
+                IniciarListado()
             End If
         End If
     End Sub
 
     Private Sub Listado()
-        If bgwListado.IsBusy Then bgwListado.CancelAsync()
-        ConfiguraListado(True)
-        bgwListado.RunWorkerAsync()
+        IniciarListado()
+    End Sub
+
+    Private Sub IniciarListado()
+        If bgwListado.IsBusy Then
+            bRecargar = True
+        Else
+            ConfiguraListado(True)
+            bListadoActivo = rbListado.Checked
+            bgwListado.RunWorkerAsync()
+        End If
     End Sub
 
     Private Sub rbListado_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbListado.CheckedChanged
         If rbListado.Checked And bHabilitarBusqueda Then
             fgListado.Visible = True
             tvListado.Visible = False
-            If bgwListado.IsBusy Then bgwListado.CancelAsync()
-            ConfiguraListado(True)
-            bgwListado.RunWorkerAsync()
+            IniciarListado()
         End If
     End Sub
 
@@ -172,6 +179,9 @@ Public Class frmCierreListado
                             ndUsuario.Tag = ""
                             ndUsuario.SelectedImageIndex = 0
                             strUsuario = dr("Capturado Por")
+                            strAno = ""
+                            strMes = ""
+                            strEvento = ""
                         End If
 
                         'Nuevo año
@@ -181,6 +191,8 @@ Public Class frmCierreListado
                                 ndAno.Tag = ""
                                 ndAno.SelectedImageIndex = 0
                                 strAno = dr("Año")
+                                strMes = ""
+                                strEvento = ""
                             End If
                         End If
 
@@ -191,6 +203,7 @@ Public Class frmCierreListado
                                 ndMes.Tag = ""
                                 ndMes.SelectedImageIndex = 0
                                 strMes = dr("Mes")
+                                strEvento = ""
                             End If
                         End If
 
@@ -212,6 +225,7 @@ Public Class frmCierreListado
                     Loop
                     dr.Close()
                 Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Exclamation)
                 End Try
                 cnn.Close()
             End If
@@ -227,7 +241,7 @@ Public Class frmCierreListado
             Dim da As New SqlClient.SqlDataAdapter
             Dim strQuery As String = ""
 
-            If rbListado.Checked Then
+            If bListadoActivo Then
                 strQuery = strQryListado
                 cmd.CommandText = strQuery
                 If InStr(strQuery, "WHERE") > 0 Then
@@ -251,18 +265,9 @@ Public Class frmCierreListado
 
                     da.SelectCommand = cmd
                     da.Fill(dtObj)
-                    fgListado.DataSource = dtObj
-
-                    'Establecer Formato en Celdas
-                    Dim i As Integer
-                    For i = 1 To fgListado.Rows.Count - 1
-                        If fgListado.GetData(i, 16) = "CANCELADO" Then
-                            Dim crComment As CellRange = New CellRange()
-                            crComment = fgListado.GetCellRange(i, 0, i, fgListado.Cols.Count - 1)
-                            crComment.Style = fgListado.Styles("CustomStyle1")
-                        End If
-                    Next
+                    e.Result = True
                 Catch ex As Exception
+                    e.Result = ex
                 End Try
             End If
             cnn.Close()
@@ -270,6 +275,32 @@ Public Class frmCierreListado
     End Sub
 
     Private Sub bgwListado_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgwListado.RunWorkerCompleted
+        If bRecargar Then
+            bRecargar = False
+            IniciarListado()
+            Return
+        End If
+        If e.Error IsNot Nothing Then
+            MsgBox(e.Error.Message, MsgBoxStyle.Exclamation)
+        ElseIf TypeOf e.Result Is Exception Then
+            MsgBox(CType(e.Result, Exception).Message, MsgBoxStyle.Exclamation)
+        ElseIf e.Result IsNot Nothing Then
+            Try
+                fgListado.DataSource = dtObj
+
+                'Establecer Formato en Celdas
+                Dim i As Integer
+                For i = 1 To fgListado.Rows.Count - 1
+                    If fgListado.GetData(i, 16) = "CANCELADO" Then
+                        Dim crComment As CellRange = New CellRange()
+                        crComment = fgListado.GetCellRange(i, 0, i, fgListado.Cols.Count - 1)
+                        crComment.Style = fgListado.Styles("CustomStyle1")
+                    End If
+                Next
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            End Try
+        End If
         ConfiguraListado(False)
         Me.fgListado.AutoSizeCols()
         fgListado.Redraw = True
@@ -277,8 +308,7 @@ Public Class frmCierreListado
 
     Private Sub biActualizar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles biActualizar.Click
         fgListado.Redraw = False
-        ConfiguraListado(True)
-        bgwListado.RunWorkerAsync()
+        IniciarListado()
     End Sub
 
     Private Sub fgListado_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles fgListado.DoubleClick

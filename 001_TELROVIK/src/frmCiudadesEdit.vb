@@ -510,6 +510,8 @@ Public Class frmCiudadesEdit
             strValores = ""
 
             Dim bBandera As Boolean = False
+            Dim dblPaisOriginal As Double = ClavePais
+            Dim dblEstadoOriginal As Double = ClaveEstado
 
             ' ClavePais and ClaveEstado are taken from the combos before anything else, because
             ' both the new-key query and the UPDATE filter depend on them. If there is no pais_id
@@ -581,6 +583,8 @@ Public Class frmCiudadesEdit
                     Dim oDR As SqlDataReader
                     oDR = oCmd.ExecuteReader
                     While oDR.Read
+                        Dim strCamposPrev As String = strCampos
+                        Dim strValoresPrev As String = strValores
                         ' strCampos and strValores are built in step, one entry per column. The
                         ' first entry has no leading comma. For columns a, b, c the result is
                         ' "a,b,c" against something like "@p0,@p1,1". Each column added here needs
@@ -718,6 +722,9 @@ Public Class frmCiudadesEdit
                                 End Select
                             Next
                         End If
+                        If strValores = strValoresPrev Then
+                            strCampos = strCamposPrev
+                        End If
                     End While
                     oDR.Close()
 
@@ -768,8 +775,8 @@ Public Class frmCiudadesEdit
                             Case "InputTextBox"
                                 Dim itmText As New InputTextBox
                                 itmText = itm
-                                ' Every control except the key column adds one SET item. i counts
-                                ' the items, so only the first has no leading comma.
+                                ' Every control except the key column adds at most one SET item. i
+                                ' counts the items added, so only the first has no leading comma.
                                 If itmText.Name <> strCampoId Then
                                     i = i + 1
                                     Dim strQTipo As String = ""
@@ -789,7 +796,7 @@ Public Class frmCiudadesEdit
                                     strTipo = oCmd.ExecuteScalar
 
                                     Select Case strTipo
-                                        Case "numeric"
+                                        Case "numeric", "tinyint", "int"
                                             If i = 1 Then
                                                 strQ += itmText.Name & " = " & AgregaParametro(oCmd, itmText.Text)
                                             Else
@@ -802,6 +809,8 @@ Public Class frmCiudadesEdit
                                             Else
                                                 strQ += "," & itmText.Name & " = " & AgregaParametro(oCmd, itmText.Text)
                                             End If
+                                        Case Else
+                                            i = i - 1
                                     End Select
                                 End If
 
@@ -827,7 +836,7 @@ Public Class frmCiudadesEdit
                                     strTipo = oCmd.ExecuteScalar
 
                                     Select Case strTipo
-                                        Case "numeric"
+                                        Case "numeric", "tinyint", "int"
                                             If i = 1 Then
                                                 strQ += itmCmb.Name & " = " & itmCmb.SelectedValue
                                             Else
@@ -840,6 +849,8 @@ Public Class frmCiudadesEdit
                                             Else
                                                 strQ += "," & itmCmb.Name & " = " & AgregaParametro(oCmd, Convert.ToString(itmCmb.SelectedValue))
                                             End If
+                                        Case Else
+                                            i = i - 1
                                     End Select
                                 End If
 
@@ -916,16 +927,18 @@ Public Class frmCiudadesEdit
                     Next
 
                     ' The UPDATE targets the same key plus country and state that the record was
-                    ' loaded with. The country and state are taken from the combos at save time.
+                    ' loaded with. The country and state are the values held before the combos were read.
                     strQ += " WHERE "
                     strQ += strCampoId & " = " & Clave & " AND "
-                    strQ += "pais_id = " & ClavePais & " AND "
-                    strQ += "edo_id = " & ClaveEstado
+                    strQ += "pais_id = " & dblPaisOriginal & " AND "
+                    strQ += "edo_id = " & dblEstadoOriginal
                     oCmd.CommandText = strQ
 
                     Try
                         oCmd.ExecuteScalar()
                     Catch ex As Exception
+                        ClavePais = dblPaisOriginal
+                        ClaveEstado = dblEstadoOriginal
                         oTran.Rollback()
                         oConn.Close()
                         MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -984,18 +997,18 @@ Public Class frmCiudadesEdit
                                         ' The first text box named after the key column supplies
                                         ' the key. A numeric key uses Clave, and an nvarchar key
                                         ' uses the typed text as a parameter.
-                                        If itmText.Name = strCampoId And Not bBandera Then
+                                        If itmText.Name = strCampoId And itmText.Name = oDR.Item("COLUMN_NAME") And Not bBandera Then
                                             bBandera = True
                                             If strValores.Length = 0 Then
                                                 Select Case oDR.Item("DATA_TYPE")
-                                                    Case "numeric"
+                                                    Case "numeric", "tinyint", "int"
                                                         strValores = Clave
                                                     Case "nvarchar"
                                                         strValores = AgregaParametro(oCmd, itmText.Text)
                                                 End Select
                                             Else
                                                 Select Case oDR.Item("DATA_TYPE")
-                                                    Case "numeric"
+                                                    Case "numeric", "tinyint", "int"
                                                         strValores = strValores & "," & Clave
                                                     Case "nvarchar"
                                                         strValores = strValores & "," & AgregaParametro(oCmd, itmText.Text)
@@ -1004,14 +1017,14 @@ Public Class frmCiudadesEdit
                                         ElseIf itmText.Name = oDR.Item("COLUMN_NAME") Then
                                             If strValores.Length = 0 Then
                                                 Select Case oDR.Item("DATA_TYPE")
-                                                    Case "numeric"
+                                                    Case "numeric", "tinyint", "int"
                                                         strValores = AgregaParametro(oCmd, itmText.Text)
                                                     Case "nvarchar"
                                                         strValores = AgregaParametro(oCmd, itmText.Text)
                                                 End Select
                                             Else
                                                 Select Case oDR.Item("DATA_TYPE")
-                                                    Case "numeric"
+                                                    Case "numeric", "tinyint", "int"
                                                         strValores = strValores & "," & AgregaParametro(oCmd, itmText.Text)
                                                     Case "nvarchar"
                                                         strValores = strValores & "," & AgregaParametro(oCmd, itmText.Text)
@@ -1024,14 +1037,14 @@ Public Class frmCiudadesEdit
                                         If itmCmb.Name = oDR.Item("COLUMN_NAME") Then
                                             If strValores.Length = 0 Then
                                                 Select Case oDR.Item("DATA_TYPE")
-                                                    Case "numeric"
+                                                    Case "numeric", "tinyint", "int"
                                                         strValores = itmCmb.SelectedValue
                                                     Case "nvarchar"
                                                         strValores = AgregaParametro(oCmd, Convert.ToString(itmCmb.SelectedValue))
                                                 End Select
                                             Else
                                                 Select Case oDR.Item("DATA_TYPE")
-                                                    Case "numeric"
+                                                    Case "numeric", "tinyint", "int"
                                                         strValores = strValores & "," & itmCmb.SelectedValue
                                                     Case "nvarchar"
                                                         strValores = strValores & "," & AgregaParametro(oCmd, Convert.ToString(itmCmb.SelectedValue))
@@ -1110,7 +1123,7 @@ Public Class frmCiudadesEdit
                                 Dim itmText As New InputTextBox
                                 itmText = itm
                                 If itmText.Name = strCampoId Then
-                                    itmText.Text = Clave
+                                    ClaveStr = itmText.Text
                                     Exit For
                                 End If
                         End Select

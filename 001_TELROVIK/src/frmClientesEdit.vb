@@ -85,6 +85,7 @@ Public Class frmClientesEdit
             Select Case iXc.GetType.Name
                 Case "InputTextBox"
                     iXc2 = iXc
+                    iXc2.Text = ""
                 Case "InputDatePicker"
                     iXc3 = iXc
                     iXc3.Value = Now
@@ -535,6 +536,7 @@ Public Class frmClientesEdit
                     Try
                         dblAge = cmd.ExecuteScalar()
                     Catch ex As Exception
+                        Clave = 0
                         tran.Rollback()
                         Conn.Close()
 

@@ -78,11 +78,13 @@ Partial Public Class frmCotizacionEdit
                 Case 13 '% servicio
                     ' Marks the service amount as derived from the percentage from now on.
                     bModCantServ = False
+                    fgSsn.Rows(e.Row).UserData = False
 
                 Case 14 'Servicio
                     ' Marks the service amount as typed by hand, so the percentage no longer
                     ' overwrites it.
                     bModCantServ = True
+                    fgSsn.Rows(e.Row).UserData = True
 
 
             End Select
@@ -188,7 +190,7 @@ Partial Public Class frmCotizacionEdit
 
 
         'SERV
-        If bModCantServ = False Then
+        If Not True.Equals(fgSsn.Rows(intRow).UserData) Then
             If fgSsn.GetData(intRow, 13) IsNot Nothing Then
 
                 If IsNumeric(fgSsn.GetData(intRow, 13)) Then

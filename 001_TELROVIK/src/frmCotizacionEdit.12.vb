@@ -171,6 +171,7 @@ Partial Public Class frmCotizacionEdit
                     End If
 
                     Dim cmd As New SqlClient.SqlCommand
+                    Try
                     cmd.Connection = connection
                     Dim sql As String
                     sql = ""
@@ -186,7 +187,9 @@ Partial Public Class frmCotizacionEdit
 
                     End If
 
-                    connection.Close()
+                    Finally
+                        connection.Close()
+                    End Try
 
                 Case 4
 
@@ -200,6 +203,7 @@ Partial Public Class frmCotizacionEdit
                     End If
 
                     Dim cmd As New SqlClient.SqlCommand
+                    Try
                     cmd.Connection = connection
 
                     sql = ""
@@ -220,7 +224,9 @@ Partial Public Class frmCotizacionEdit
                     ' event's currency code. Column 19 is multiplied by it.
                     fgAV.SetData(e.Row, 5, TipoCambioXe(strAbrMoneda, strCodigoMonEvento))
 
-                    connection.Close()
+                    Finally
+                        connection.Close()
+                    End Try
 
                 ' Editing the service percentage makes the amount follow the percentage again.
                 ' Editing the amount itself makes the typed amount win.

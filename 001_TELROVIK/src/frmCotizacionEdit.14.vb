@@ -34,6 +34,7 @@ Partial Public Class frmCotizacionEdit
                     Dim cnx As SqlConnection
                     cnx = DbConn()
                     If cnx Is Nothing Then Exit Select
+                    Try
                     Dim cmm As New SqlCommand
                     cmm.Connection = cnx
                     Dim strSQL As String
@@ -48,7 +49,9 @@ Partial Public Class frmCotizacionEdit
                         ' Column 22 keeps the service type looked up from the chosen service.
                         fgTT.SetData(e.Row, 22, CDbl(cmm.ExecuteScalar))
                     End If
+                    Finally
                     cnx.Close()
+                    End Try
 
                 Case 4 'Moneda
                     Dim cnx As SqlConnection
@@ -289,14 +292,18 @@ Partial Public Class frmCotizacionEdit
             strSQL = "SELECT serv_id, serv_nombre FROM telrovik_agencia_servicio WHERE agencia_id = @agencia_id AND tipserv_id = 4"
             cmm.CommandText = strSQL
             cmm.Parameters.AddWithValue("@agencia_id", dblAgSel)
+            dr = Nothing
+            Try
             dr = cmm.ExecuteReader()
             While dr.Read
                 ' The key is converted to Double to match the numeric value stored in column 2. A
                 ' repeated serv_id would make Add throw.
                 lstDic.Add(CDbl(dr("serv_id")), dr("serv_nombre"))
             End While
-            dr.Close()
+            Finally
+            If dr IsNot Nothing Then dr.Close()
             cnx.Close()
+            End Try
         End If
 
         fgTA.Cols(0).Caption = "Fecha Inicia"

@@ -245,6 +245,7 @@ Partial Public Class frmCotizacionEdit
 
                     Else
 
+                        Try
                         cmd = New SqlCommand
 
                         cmd.Connection = dbConnN
@@ -268,8 +269,9 @@ Partial Public Class frmCotizacionEdit
 
                         fgTA.SetData(e.Row, 5, modTELROVIK.TipoCambioXe(strCodigo, strCodigoMonEvento))
 
-
+                        Finally
                         dbConnN.Close()
+                        End Try
 
                     End If
 

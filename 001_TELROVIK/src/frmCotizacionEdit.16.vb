@@ -84,7 +84,10 @@ Partial Public Class frmCotizacionEdit
             'IVA
             If fgTA.GetData(intRow, 12) IsNot Nothing Then
                 If IsNumeric(fgTA.GetData(intRow, 12)) Then
-                    decPctIva = (fgTA.GetData(intRow, 12) / dblNeto) * 100
+                    dblIva = fgTA.GetData(intRow, 12)
+                    If dblNeto <> 0 Then
+                        decPctIva = (fgTA.GetData(intRow, 12) / dblNeto) * 100
+                    End If
                 Else
                     decPctIva = 0
                 End If
@@ -94,6 +97,7 @@ Partial Public Class frmCotizacionEdit
         Else
             If fgTA.GetData(intRow, 11) IsNot Nothing Then
                 If IsNumeric(fgTA.GetData(intRow, 11)) Then
+                    decPctIva = fgTA.GetData(intRow, 11)
                     dblIva = dblNeto * (fgTA.GetData(intRow, 11) / 100)
                 Else
                     dblIva = 0
@@ -136,6 +140,7 @@ Partial Public Class frmCotizacionEdit
         dblTotal = dblNeto + dblIva + dblServ + dblIsh
         fgTA.SetData(intRow, 10, dblNeto)
         fgTA.SetData(intRow, 11, decPctIva)
+        fgTA.SetData(intRow, 12, dblIva)
         fgTA.SetData(intRow, 14, dblServ)
         fgTA.SetData(intRow, 16, dblIsh)
         fgTA.SetData(intRow, 18, dblTotal)

@@ -234,10 +234,8 @@ Public Class EventoCotizacionTests
         f.rbFormatoExcel.Checked = True
         Assert.Equal(8, f.fgRep.Rows.Count)
         Dim strArchivo As String = IO.Path.Combine(IO.Path.GetTempPath(), "cotizacion1204.xls")
-        Usuario(Sub() Pulsa(f, "Exportar a Excel"), New Action(Of Form)(Sub(d As Form)
-                                                                              f.sfdCotizacion.FileName = strArchivo
-                                                                              d.DialogResult = DialogResult.OK
-                                                                          End Sub))
+        f.sfdCotizacion.FileName = strArchivo
+        Usuario(Sub() Pulsa(f, "Exportar a Excel"), New Action(Of Form)(Sub(d) d.AcceptButton.PerformClick()))
         Assert.True(IO.File.Exists(strArchivo))
         f.Close()
     End Sub

@@ -487,8 +487,7 @@ Partial Public Class frmCotizacionEdit
         sfdCotizacion.FilterIndex = 1
         sfdCotizacion.Filter = "Archivos de excel (*.xls)|*.xls"
         sfdCotizacion.AddExtension = True
-        sfdCotizacion.ShowDialog()
-        If Len(sfdCotizacion.FileName) > 0 Then
+        If sfdCotizacion.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso Len(sfdCotizacion.FileName) > 0 Then
             ' IncludeFixedCells writes the header row too, so the column captions reach the sheet.
             fgRep.SaveExcel(sfdCotizacion.FileName, "COTIZACION", C1.Win.C1FlexGrid.FileFlags.IncludeFixedCells)
             MessageBox.Show("El archivo se guardó correctamente!", "ARCHIVO GUARDADO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

@@ -92,17 +92,19 @@ Partial Public Class frmCotizacionEdit
                 Dim oDt As New DataTable
 
                 oDa.SelectCommand = oCmd
-                ' Fill restores the connection to the state it found, so the Close below still
-                ' applies.
-                oDa.Fill(oDt)
+                Try
+                    ' Fill restores the connection to the state it found, so the Close below still
+                    ' applies.
+                    oDa.Fill(oDt)
 
-                Me.fgBit.DataSource = oDt
-                ConfiguraBitacora(False)
+                    Me.fgBit.DataSource = oDt
+                    ConfiguraBitacora(False)
 
-                Me.fgBit.AutoSizeCols()
-
-                ' Cerrar conexión
-                oDbConn.Close()
+                    Me.fgBit.AutoSizeCols()
+                Finally
+                    ' Cerrar conexión
+                    oDbConn.Close()
+                End Try
             End If
         End If
 

@@ -144,6 +144,14 @@ Partial Public Class frmCotizacionEdit
                                 cn.Close()
                                 Exit Sub
                             End If
+                        Else
+                            intInciso = intInciso + 1
+                            strReferencia = txtFileCotizacion.Text
+                            dtFechaCaptura.Value = Now()
+
+                            Clave = 0
+
+                            strBitacora = "GENERA EL INCISO " & intInciso
                         End If
                     Else
                         intInciso = txtInciso.Text
@@ -179,6 +187,7 @@ Partial Public Class frmCotizacionEdit
                 Catch ex As Exception
                     trn.Rollback()
                     cn.Close()
+                    Clave = dblId
                     MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End Try
@@ -249,7 +258,7 @@ Partial Public Class frmCotizacionEdit
                 strCons &= ",'" & Replace(txtOrdenCompra.Text, "'", "''") & "'"
 
                 If IsNumeric(txtPctMFee.Text) Then
-                    strCons &= "," & txtPctMFee.Text
+                    strCons &= "," & AgregaParametro(cmd, CDbl(txtPctMFee.Text))
                 Else
                     strCons &= ",0"
                 End If
@@ -494,7 +503,7 @@ Partial Public Class frmCotizacionEdit
                 strCons &= "," & AgregaParametro(cmd, fgHosp.GetData(i, 16))
                 If fgHosp.GetData(i, 17) = True Then
                     strCons &= "," & "1"
-                    strCons &= "," & CDbl(fgHosp.GetData(i, 10)) * (CDbl(txtPctMFee.Text) / 100)
+                    strCons &= "," & CDbl(fgHosp.GetData(i, 10)) * (If(IsNumeric(txtPctMFee.Text), CDbl(txtPctMFee.Text), 0) / 100)
                 Else
                     strCons &= "," & "0"
                     strCons &= "," & "0"

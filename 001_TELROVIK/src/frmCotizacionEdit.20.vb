@@ -129,6 +129,7 @@ Partial Public Class frmCotizacionEdit
                             ' the later log insert rolls the quotation changes back.
                             Dim cnBO As SqlConnection = DbBO()
                             If Not IsNothing(cnBO) Then
+                                Try
                                 Dim cmdBO As SqlCommand
                                 cmdBO = New SqlCommand
                                 cmdBO.Connection = cnBO
@@ -178,9 +179,12 @@ Partial Public Class frmCotizacionEdit
                                     Try
                                         cmdBO.ExecuteScalar()
                                     Catch ex As Exception
+                                        Throw
                                     End Try
                                 End If
-                                cnBO.Close()
+                                Finally
+                                    cnBO.Close()
+                                End Try
                             End If
                         End If
                     Catch ex As Exception
@@ -190,7 +194,7 @@ Partial Public Class frmCotizacionEdit
                         Exit Sub
                     End Try
                 Else
-                    Dim strReferenciaEvento As String = Format(dtFechaInicia.Value, "yyMMdd") & UCase(Mid(strUsrCentroCosto, 1, 1)) & strResultado & strUsrIniciales
+                    Dim strReferenciaEvento As String = Format(dtFechaInicia.Value, "yyMMdd") & UCase(Mid(strUsrCentroCosto, 1, 1)) & strDkEvento & strUsrIniciales
                     strSQL = "UPDATE telrovik_agencia_evento_cotizacion "
                     strSQL += "SET "
                     strSQL += "cot_dk = @cot_dk, "
@@ -206,6 +210,7 @@ Partial Public Class frmCotizacionEdit
                     cmd.Parameters.AddWithValue("@agencia_id", dblAgSel)
                     cmd.Parameters.AddWithValue("@evento_id", dblEveId)
                     cmd.Parameters.AddWithValue("@cot_id", Clave)
+                    Try
                     cmd.ExecuteScalar()
 
                     txtDK.Text = strDkEvento
@@ -215,6 +220,7 @@ Partial Public Class frmCotizacionEdit
                         ' This connection is separate from tnTelrovik, as in the branch above.
                         Dim cnBO As SqlConnection = DbBO()
                         If Not IsNothing(cnBO) Then
+                            Try
                             Dim cmdBO As SqlCommand
                             cmdBO = New SqlCommand
                             cmdBO.Connection = cnBO
@@ -258,9 +264,17 @@ Partial Public Class frmCotizacionEdit
                                 Catch ex As Exception
                                 End Try
                             End If
-                            cnBO.Close()
+                            Finally
+                                cnBO.Close()
+                            End Try
                         End If
                     End If
+                    Catch ex As Exception
+                        tnTelrovik.Rollback()
+                        cnTelrovik.Close()
+                        MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        Exit Sub
+                    End Try
                 End If
 
                 'Registra en la bitacora del evento

@@ -13,7 +13,7 @@ Partial Public Class frmCotizacionEdit
     ''' Loads the quote dblId of event dblEvId for agency dblAgSel into the form, fills its change
     ''' log and the seven service grids, recalculates the totals, and sets intConsecutivo to the
     ''' highest stored cotserv_id. If any step inside the Try throws, the remaining steps are
-    ''' skipped without a message, but both connections are still closed and GeneraFormato still
+    ''' skipped and the error message is shown, but both connections are still closed and GeneraFormato still
     ''' runs.
     ''' </summary>
     Private Sub ObtieneInformacion(ByVal dblEvId As Double, ByVal dblId As Double)
@@ -475,9 +475,10 @@ Partial Public Class frmCotizacionEdit
                 cmm.Parameters.AddWithValue("@agencia_id", dblAgSel)
                 cmm.Parameters.AddWithValue("@evento_id", dblEveId)
                 cmm.Parameters.AddWithValue("@cot_id", Clave)
-                intConsecutivo = cmm.ExecuteScalar
+                Dim objConsecutivo As Object = cmm.ExecuteScalar
+                If Not IsDBNull(objConsecutivo) Then intConsecutivo = objConsecutivo
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             ' Both connections are closed whether the Try block finished or failed.

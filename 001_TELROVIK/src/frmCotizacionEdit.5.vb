@@ -46,8 +46,8 @@ Partial Public Class frmCotizacionEdit
             cmdComm.Parameters.AddWithValue("@cot_id", dblId)
             sSQL = "SELECT * FROM telrovik_agencia_evento_cotizacion a, agencia_usuario b WHERE a.agencia_id = b.agencia_id AND a.ageusr_email = b.ageusr_email AND a.agencia_id = @agencia_id AND evento_id = @evento_id AND a.cot_id = @cot_id"
             cmdComm.CommandText() = sSQL
-            ' An exception anywhere in this block stops the load at that point and is ignored. The
-            ' connections after End Try are still closed.
+            ' An exception anywhere in this block stops the load at that point, is shown to the user
+            ' and hides the save button. The connections after End Try are still closed.
             Try
                 rData = cmdComm.ExecuteReader
                 ' If no header row matches, the loop body never runs and the controls keep the
@@ -93,7 +93,7 @@ Partial Public Class frmCotizacionEdit
                     chbInvitados.Checked = rData("cot_asiste_invitados")
                     chbStaffAgencia.Checked = rData("cot_asiste_staffagencia")
                     chbStaffCliente.Checked = rData("cot_asiste_staffcliente")
-                    txtOrdenCompra.Text = rData("cot_orden_compra")
+                    txtOrdenCompra.Text = rData("cot_orden_compra").ToString
                     txtPctMFee.Text = rData("cot_pct_mgnt_fee")
                     txtPctServicio.Text = rData("cot_pct_servicio")
                     txtPctIva.Text = rData("cot_pct_iva")
@@ -377,8 +377,11 @@ Partial Public Class frmCotizacionEdit
                 'OBTENER CONSECUTIVO
                 sSQL = "SELECT MAX(cotserv_id) FROM telrovik_agencia_evento_cotizacion_servicio WHERE agencia_id = @agencia_id AND evento_id = @evento_id AND cot_id = @cot_id"
                 cmdComm.CommandText() = sSQL
-                intConsecutivo = cmdComm.ExecuteScalar
+                Dim objConsecutivo As Object = cmdComm.ExecuteScalar
+                If Not IsDBNull(objConsecutivo) Then intConsecutivo = objConsecutivo
             Catch ex As Exception
+                biGuardar.Visible = False
+                System.Windows.Forms.MessageBox.Show(ex.Message)
             End Try
             ' Closing a connection also closes any reader left open on it when the load stopped
             ' early.

@@ -284,6 +284,7 @@ Partial Public Class frmCotizacionEdit
 
                 oCon.Close()
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation)
 
             End Try
 
@@ -524,6 +525,17 @@ Partial Public Class frmCotizacionEdit
                         cmbDatoAd5.Visibility = C1.Win.C1InputPanel.Visibility.Collapsed
                     End If
                 Catch ex As Exception
+                    lblDatoAd1.Visibility = C1.Win.C1InputPanel.Visibility.Collapsed
+                    cmbDatoAd1.Visibility = C1.Win.C1InputPanel.Visibility.Collapsed
+                    lblDatoAd2.Visibility = C1.Win.C1InputPanel.Visibility.Collapsed
+                    cmbDatoAd2.Visibility = C1.Win.C1InputPanel.Visibility.Collapsed
+                    lblDatoAd3.Visibility = C1.Win.C1InputPanel.Visibility.Collapsed
+                    cmbDatoAd3.Visibility = C1.Win.C1InputPanel.Visibility.Collapsed
+                    lblDatoAd4.Visibility = C1.Win.C1InputPanel.Visibility.Collapsed
+                    cmbDatoAd4.Visibility = C1.Win.C1InputPanel.Visibility.Collapsed
+                    lblDatoAd5.Visibility = C1.Win.C1InputPanel.Visibility.Collapsed
+                    cmbDatoAd5.Visibility = C1.Win.C1InputPanel.Visibility.Collapsed
+                    MsgBox(ex.Message, MsgBoxStyle.Exclamation)
 
                 End Try
 

@@ -19,7 +19,7 @@ Partial Public Class frmCotizacionEdit
         Dim cmConsulta As SqlClient.SqlCommand
         Dim daConsulta As SqlClient.SqlDataAdapter
         Dim dsConsulta As DataSet
-        Dim drConsulta As SqlDataReader
+        Dim drConsulta As SqlDataReader = Nothing
 
         If Me.cmbSede.SelectedValue IsNot Nothing Then
             ' The old places list is unbound and emptied before the new venue's places are loaded,
@@ -56,7 +56,10 @@ Partial Public Class frmCotizacionEdit
                     ' connection, because a connection allows only one open reader at a time.
                     drConsulta.Close()
                 Catch ex As Exception
-
+                    If drConsulta IsNot Nothing Then drConsulta.Close()
+                    cnConsulta.Close()
+                    MessageBox.Show(ex.Message, "SEDE", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Exit Sub
                 End Try
 
                 ' LEER LUGARES DE LA SEDE
@@ -82,15 +85,17 @@ Partial Public Class frmCotizacionEdit
                 ' venue-dates query, and this query uses them too, so keep both queries on the
                 ' same command or add all three parameters again.
 
-                daConsulta = New SqlClient.SqlDataAdapter()
-                daConsulta.SelectCommand = cmConsulta
-                dsConsulta = New DataSet()
-                daConsulta.Fill(dsConsulta, "Lugar")
-                Me.cmbLugar.ValueMember = "id"
-                Me.cmbLugar.DisplayMember = "nombre"
-                Me.cmbLugar.DataSource = dsConsulta.Tables("Lugar")
-
-                cnConsulta.Close()
+                Try
+                    daConsulta = New SqlClient.SqlDataAdapter()
+                    daConsulta.SelectCommand = cmConsulta
+                    dsConsulta = New DataSet()
+                    daConsulta.Fill(dsConsulta, "Lugar")
+                    Me.cmbLugar.ValueMember = "id"
+                    Me.cmbLugar.DisplayMember = "nombre"
+                    Me.cmbLugar.DataSource = dsConsulta.Tables("Lugar")
+                Finally
+                    cnConsulta.Close()
+                End Try
 
             End If
 

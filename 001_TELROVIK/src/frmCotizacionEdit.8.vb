@@ -12,6 +12,7 @@ Partial Public Class frmCotizacionEdit
                 Case 2
                     Dim cnnServ As SqlConnection = DbConn()
                     If cnnServ IsNot Nothing Then
+                        Try
                         Dim cmdServ As New SqlCommand()
                         cmdServ.Connection = cnnServ
                         Dim strSQLServ As String = ""
@@ -31,7 +32,9 @@ Partial Public Class frmCotizacionEdit
                             cmdServ.CommandText = strSQLServ
                             fgHosp.SetData(e.Row, 23, CBool(cmdServ.ExecuteScalar()))      '==>Campo 23 - Motivo Servicio solo
                         End If
+                        Finally
                         cnnServ.Close()
+                        End Try
                     End If
                 Case 4
                     Dim cnnMon As SqlConnection = DbConn()
@@ -47,12 +50,14 @@ Partial Public Class frmCotizacionEdit
                         strSQLMon &= "moneda "
                         strSQLMon &= "WHERE "
                         strSQLMon = strSQLMon & "mon_id = @mon_id"
+                        If fgHosp.GetDataDisplay(e.Row, e.Col).Length > 0 Then
                         cmdMon.Parameters.AddWithValue("@mon_id", fgHosp.GetData(e.Row, e.Col))
                         cmdMon.CommandText = strSQLMon
                         strCodigoMoneda = CStr(cmdMon.ExecuteScalar())
                         ' Column 5 holds the rate from the line's currency to the event currency.
                         ' CalculaTotalHosp multiplies the line total by it to fill column 19.
                         fgHosp.SetData(e.Row, 5, TipoCambioXe(strCodigoMoneda, strCodigoMonEvento))   '==>Campo 5 - Tipo de cambio
+                        End If
                         cnnMon.Close()
                     End If
                 Case 13
@@ -284,7 +289,8 @@ Partial Public Class frmCotizacionEdit
         cnn2 = DbConn()
         If cnn2 IsNot Nothing Then
             Dim cmd As New SqlCommand()
-            Dim sqlreaderServ As SqlDataReader
+            Dim sqlreaderServ As SqlDataReader = Nothing
+            Try
             cmd.Connection = cnn2
             ' Only services of the selected agency with tipserv_id = 1 go into the column 2 list.
             strSQLServicios = "SELECT serv_id, serv_nombre FROM telrovik_agencia_servicio WHERE agencia_id = @agencia_id AND tipserv_id = 1"
@@ -296,8 +302,10 @@ Partial Public Class frmCotizacionEdit
                 ' ListDictionary.Add throws on a repeated key.
                 ldServicios.Add(CDbl(sqlreaderServ("serv_id")), sqlreaderServ("serv_nombre"))
             Loop
-            sqlreaderServ.Close()
+            Finally
+            If sqlreaderServ IsNot Nothing Then sqlreaderServ.Close()
             cnn2.Close()
+            End Try
         End If
 
         With fgAlim

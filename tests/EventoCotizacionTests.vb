@@ -371,10 +371,8 @@ Public Class EventoCotizacionTests
         l.rbListado.Checked = True
         Espera(l.fgListado)
         Dim strArchivo As String = IO.Path.Combine(IO.Path.GetTempPath(), "listado1208.xls")
-        Usuario(Sub() Pulsa(l, "Exportar a Excel"), New Action(Of Form)(Sub(d As Form)
-                                                                              l.sfdExportar.FileName = strArchivo
-                                                                              d.DialogResult = DialogResult.OK
-                                                                          End Sub))
+        l.sfdExportar.FileName = strArchivo
+        Usuario(Sub() Pulsa(l, "Exportar a Excel"), New Action(Of Form)(Sub(d) d.AcceptButton.PerformClick()))
         Assert.True(IO.File.Exists(strArchivo))
         l.Close()
         Dim sel As New frmCotizacionListado With {.CatId = 13, .SoloAprobadas = True}

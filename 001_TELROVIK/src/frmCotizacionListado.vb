@@ -120,7 +120,7 @@ Public Class frmCotizacionListado
                 drMenu.Close()
 
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             cnn.Close()
@@ -140,9 +140,9 @@ Public Class frmCotizacionListado
 
                 If (strColummDesc.Length > 0) Then
                     fgListado.Cols(i).Caption = strColummDesc
-
-                    i += 1
                 End If
+
+                i += 1
             Next
         End If
 
@@ -191,7 +191,7 @@ Public Class frmCotizacionListado
 
             ''DATOS
             If (bgwListado.IsBusy) Then
-                bgwListado.CancelAsync()
+                Return
             End If
 
             Call ConfiguraListado(True)
@@ -261,6 +261,9 @@ Public Class frmCotizacionListado
                             ndCapturo.SelectedImageIndex = 0
 
                             strCapturo = drLista("Capturado Por")
+                            strAnio = ""
+                            strMes = ""
+                            strEvento = ""
                         End If
 
                         If (strAnio <> CStr(drLista("Año")) And Not ndCapturo Is Nothing) Then
@@ -270,6 +273,8 @@ Public Class frmCotizacionListado
                             ndAnio.SelectedImageIndex = 0
 
                             strAnio = drLista("Año")
+                            strMes = ""
+                            strEvento = ""
                         End If
 
                         If (strMes <> CStr(drLista("Mes")) And Not ndAnio Is Nothing) Then
@@ -279,6 +284,7 @@ Public Class frmCotizacionListado
                             ndMes.SelectedImageIndex = 0
 
                             strMes = drLista("Mes")
+                            strEvento = ""
                         End If
 
                         If (strEvento <> CStr(drLista("evento")) And Not ndMes Is Nothing) Then
@@ -301,6 +307,7 @@ Public Class frmCotizacionListado
                 Catch ex As Exception
                     Dim strError As String = ex.Message
 
+                    MessageBox.Show(strError, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
 
                 cnn.Close()
@@ -317,7 +324,8 @@ Public Class frmCotizacionListado
             Dim sdaLista As New SqlClient.SqlDataAdapter()
 
             Dim strQry As String = ""
-            If (rbListado.Checked = True) Then
+            Dim strAnioSel As String = CStr(Val(Me.Invoke(New Func(Of String)(Function() cmbAnio.Text))))
+            If (CBool(Me.Invoke(New Func(Of Boolean)(Function() rbListado.Checked)))) Then
                 strQry = strQryListado
 
                 sqlComm.CommandText = strQry
@@ -325,29 +333,29 @@ Public Class frmCotizacionListado
                 If (InStr(strQry, "WHERE", CompareMethod.Binary) > 0) Then
                     If (InStr(strQry, "ORDER BY", CompareMethod.Binary) > 0) Then
                         If (SoloAprobadas = True) Then
-                            strQry = Mid(strQry, 1, InStr(strQry, "ORDER BY", CompareMethod.Binary) - 1) & " AND [ID Agencia] = " & modTELROVIK.dblAgSel & " AND CHARINDEX(@UsrEmail, [Responsables]) > 0 AND [Estatus] = 'APROBADA' AND YEAR([Fecha Inicia]) = " & cmbAnio.Text & " " & strCondicion & " " & Mid(strQry, InStr(strQry, "ORDER BY", CompareMethod.Binary))
+                            strQry = Mid(strQry, 1, InStr(strQry, "ORDER BY", CompareMethod.Binary) - 1) & " AND [ID Agencia] = " & modTELROVIK.dblAgSel & " AND CHARINDEX(@UsrEmail, [Responsables]) > 0 AND [Estatus] = 'APROBADA' AND YEAR([Fecha Inicia]) = " & strAnioSel & " " & strCondicion & " " & Mid(strQry, InStr(strQry, "ORDER BY", CompareMethod.Binary))
                         Else
-                            strQry = Mid(strQry, 1, InStr(strQry, "ORDER BY", CompareMethod.Binary) - 1) & " AND [ID Agencia] = " & modTELROVIK.dblAgSel & " AND CHARINDEX(@UsrEmail, [Responsables]) > 0 AND YEAR([Fecha Inicia]) = " & cmbAnio.Text & " " & strCondicion & " " & Mid(strQry, InStr(strQry, "ORDER BY", CompareMethod.Binary))
+                            strQry = Mid(strQry, 1, InStr(strQry, "ORDER BY", CompareMethod.Binary) - 1) & " AND [ID Agencia] = " & modTELROVIK.dblAgSel & " AND CHARINDEX(@UsrEmail, [Responsables]) > 0 AND YEAR([Fecha Inicia]) = " & strAnioSel & " " & strCondicion & " " & Mid(strQry, InStr(strQry, "ORDER BY", CompareMethod.Binary))
                         End If
                     Else
                         If (SoloAprobadas = True) Then
-                            strQry = strQry & " AND [ID Agencia] = " & modTELROVIK.dblAgSel & " AND CHARINDEX(@UsrEmail, [Responsables]) > 0 AND [Estatus] = 'APROBADA' AND YEAR([Fecha Inicia]) = " & cmbAnio.Text & " " & strCondicion
+                            strQry = strQry & " AND [ID Agencia] = " & modTELROVIK.dblAgSel & " AND CHARINDEX(@UsrEmail, [Responsables]) > 0 AND [Estatus] = 'APROBADA' AND YEAR([Fecha Inicia]) = " & strAnioSel & " " & strCondicion
                         Else
-                            strQry = strQry & " AND [ID Agencia] = " & modTELROVIK.dblAgSel & " AND CHARINDEX(@UsrEmail, [Responsables]) > 0 AND YEAR([Fecha Inicia]) = " & cmbAnio.Text & " " & strCondicion
+                            strQry = strQry & " AND [ID Agencia] = " & modTELROVIK.dblAgSel & " AND CHARINDEX(@UsrEmail, [Responsables]) > 0 AND YEAR([Fecha Inicia]) = " & strAnioSel & " " & strCondicion
                         End If
                     End If
                 Else
                     If (InStr(strQry, "ORDER BY", CompareMethod.Binary) > 0) Then
                         If (SoloAprobadas = True) Then
-                            strQry = Mid(strQry, 1, InStr(strQry, "ORDER BY", CompareMethod.Binary) - 1) & " WHERE [ID Agencia] = " & modTELROVIK.dblAgSel & " AND CHARINDEX(@UsrEmail, [Responsables]) > 0 AND [Estatus] = 'APROBADA' AND YEAR([Fecha Inicia]) = " & cmbAnio.Text & " " & strCondicion & " " & Mid(strQry, InStr(strQry, "ORDER BY", CompareMethod.Binary))
+                            strQry = Mid(strQry, 1, InStr(strQry, "ORDER BY", CompareMethod.Binary) - 1) & " WHERE [ID Agencia] = " & modTELROVIK.dblAgSel & " AND CHARINDEX(@UsrEmail, [Responsables]) > 0 AND [Estatus] = 'APROBADA' AND YEAR([Fecha Inicia]) = " & strAnioSel & " " & strCondicion & " " & Mid(strQry, InStr(strQry, "ORDER BY", CompareMethod.Binary))
                         Else
-                            strQry = Mid(strQry, 1, InStr(strQry, "ORDER BY", CompareMethod.Binary) - 1) & " WHERE [ID Agencia] = " & modTELROVIK.dblAgSel & " AND CHARINDEX(@UsrEmail, [Responsables]) > 0 AND YEAR([Fecha Inicia]) = " & cmbAnio.Text & " " & strCondicion & " " & Mid(strQry, InStr(strQry, "ORDER BY", CompareMethod.Binary))
+                            strQry = Mid(strQry, 1, InStr(strQry, "ORDER BY", CompareMethod.Binary) - 1) & " WHERE [ID Agencia] = " & modTELROVIK.dblAgSel & " AND CHARINDEX(@UsrEmail, [Responsables]) > 0 AND YEAR([Fecha Inicia]) = " & strAnioSel & " " & strCondicion & " " & Mid(strQry, InStr(strQry, "ORDER BY", CompareMethod.Binary))
                         End If
                     Else
                         If (SoloAprobadas = True) Then
-                            strQry = strQry & " WHERE [ID Agencia] = " & modTELROVIK.dblAgSel & " AND CHARINDEX(@UsrEmail, [Responsables]) > 0 AND [Estatus] = 'APROBADA' AND YEAR([Fecha Inicia]) = " & cmbAnio.Text & " " & strCondicion
+                            strQry = strQry & " WHERE [ID Agencia] = " & modTELROVIK.dblAgSel & " AND CHARINDEX(@UsrEmail, [Responsables]) > 0 AND [Estatus] = 'APROBADA' AND YEAR([Fecha Inicia]) = " & strAnioSel & " " & strCondicion
                         Else
-                            strQry = strQry & " WHERE [ID Agencia] = " & modTELROVIK.dblAgSel & " AND CHARINDEX(@UsrEmail, [Responsables]) > 0 AND YEAR([Fecha Inicia]) = " & cmbAnio.Text & " " & strCondicion
+                            strQry = strQry & " WHERE [ID Agencia] = " & modTELROVIK.dblAgSel & " AND CHARINDEX(@UsrEmail, [Responsables]) > 0 AND YEAR([Fecha Inicia]) = " & strAnioSel & " " & strCondicion
                         End If
                     End If
                 End If
@@ -358,20 +366,10 @@ Public Class frmCotizacionListado
                 Try
                     sdaLista.SelectCommand = sqlComm
                     sdaLista.Fill(dtObj)
-
-                    fgListado.DataSource = dtObj
-
-                    Dim rCancelado As C1.Win.C1FlexGrid.CellRange
-                    For i As Integer = 1 To fgListado.Rows.Count - 1
-                        If (fgListado.GetData(i, 15) = "CANCELADA") Then
-                            rCancelado = Nothing
-                            rCancelado = fgListado.GetCellRange(i, 0, i, fgListado.Cols.Count - 1)
-                            rCancelado.Style = fgListado.Styles("CustomStyle1")
-                        End If
-                    Next
                 Catch ex As Exception
                     Dim strError As String = ex.Message
 
+                    e.Result = strError
                 End Try
             End If
 
@@ -380,6 +378,25 @@ Public Class frmCotizacionListado
     End Sub
 
     Private Sub bgwListado_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgwListado.RunWorkerCompleted
+        Try
+            fgListado.DataSource = dtObj
+
+            Dim rCancelado As C1.Win.C1FlexGrid.CellRange
+            For i As Integer = 1 To fgListado.Rows.Count - 1
+                If (fgListado.GetData(i, 15) = "CANCELADA") Then
+                    rCancelado = Nothing
+                    rCancelado = fgListado.GetCellRange(i, 0, i, fgListado.Cols.Count - 1)
+                    rCancelado.Style = fgListado.Styles("CustomStyle1")
+                End If
+            Next
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+
+        If (e.Error Is Nothing AndAlso Not e.Cancelled AndAlso TypeOf e.Result Is String) Then
+            MessageBox.Show(CStr(e.Result), "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End If
+
         Call ConfiguraListado(False)
 
         fgListado.AutoSizeCols()
@@ -427,9 +444,7 @@ Public Class frmCotizacionListado
         sfdExportar.FilterIndex = 1
         sfdExportar.Filter = "Archivos de excel (*.xls)|*.xls"
         sfdExportar.AddExtension = True
-        sfdExportar.ShowDialog()
-
-        If Len(sfdExportar.FileName) > 0 Then
+        If sfdExportar.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso Len(sfdExportar.FileName) > 0 Then
             fgListado.SaveExcel(sfdExportar.FileName, "Listado Eventos", C1.Win.C1FlexGrid.FileFlags.IncludeFixedCells)
 
             MessageBox.Show("El archivo se exportó correctamente!", "ARCHIVO EXPORTADO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

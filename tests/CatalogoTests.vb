@@ -130,6 +130,16 @@ Public Class CatalogoTests
                                                   End Sub))
         Guardado()
         Assert.Equal("NEW MEXICO", Ejecuta("SELECT edo_nombre FROM estado WHERE pais_id = 70 AND edo_id = @p0", siguiente))
+
+        ' A state moved to another country keeps its key there.
+        Ejecuta("INSERT INTO estado (pais_id, edo_id, edo_nombre) VALUES (70, 77, @p0)", "ESTADO VIAJERO")
+        f.txtBusqueda.Text = "ESTADO VIAJERO"
+        f.btnBuscar.PerformClick()
+        Espera(f)
+        f.fgListado.Row = 1
+        Usuario(Sub() Pulsa(f, "Editar"), "Yes", Captura(Sub(d As Form) Combo(d, "pais_id").SelectedValue = 146D))
+        Guardado()
+        Assert.Equal("ESTADO VIAJERO", Ejecuta("SELECT edo_nombre FROM estado WHERE pais_id = 146 AND edo_id = 77"))
         f.Close()
     End Sub
 

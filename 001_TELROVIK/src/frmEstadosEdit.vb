@@ -329,10 +329,10 @@ Public Class frmEstadosEdit
 
             Catch exc As Exception
                 ' Algo paso ...
-
+                MessageBox.Show("Ocurrió el siguiente error: '" & exc.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
-            ' Any error above is swallowed. The form opens with whatever fields were added before
+            ' Any error above is reported. The form opens with whatever fields were added before
             ' it, and the connection is closed here either way.
             cnn.Close()
         End If
@@ -427,10 +427,9 @@ Public Class frmEstadosEdit
                             Select Case obj.GetType.Name
                                 Case "InputTextBox"
                                     txt = obj
-                                    If txt.Name = dtrReader.GetName(iCampos) Then
-                                        ' A NULL in a matched column cannot be converted to text.
-                                        ' It ends the load through the Catch below, leaving the
-                                        ' later fields as NuevaCaptura set them.
+                                    If txt.Name = dtrReader.GetName(iCampos) And Not dtrReader.IsDBNull(iCampos) Then
+                                        ' A NULL in a matched column is skipped, leaving the
+                                        ' field as NuevaCaptura set it.
                                         txt.Text = dtrReader.Item(iCampos)
                                     End If
                                 Case "InputComboBox"
@@ -440,12 +439,12 @@ Public Class frmEstadosEdit
                                     End If
                                 Case "InputDatePicker"
                                     dtp = obj
-                                    If dtp.Name = dtrReader.GetName(iCampos) Then
+                                    If dtp.Name = dtrReader.GetName(iCampos) And Not dtrReader.IsDBNull(iCampos) Then
                                         dtp.Value = dtrReader.Item(iCampos)
                                     End If
                                 Case "InputCheckBox"
                                     chk = obj
-                                    If chk.Name = dtrReader.GetName(iCampos) Then
+                                    If chk.Name = dtrReader.GetName(iCampos) And Not dtrReader.IsDBNull(iCampos) Then
                                         chk.Checked = dtrReader.Item(iCampos)
                                     End If
                             End Select
@@ -499,7 +498,7 @@ Public Class frmEstadosEdit
                             Select Case obj.GetType.Name
                                 Case "InputTextBox"
                                     txt = obj
-                                    If txt.Name = dtrReader.GetName(iCampos) Then
+                                    If txt.Name = dtrReader.GetName(iCampos) And Not dtrReader.IsDBNull(iCampos) Then
                                         txt.Text = dtrReader.Item(iCampos)
                                     End If
                                 Case "InputComboBox"
@@ -509,12 +508,12 @@ Public Class frmEstadosEdit
                                     End If
                                 Case "InputDatePicker"
                                     dtp = obj
-                                    If dtp.Name = dtrReader.GetName(iCampos) Then
+                                    If dtp.Name = dtrReader.GetName(iCampos) And Not dtrReader.IsDBNull(iCampos) Then
                                         dtp.Value = dtrReader.Item(iCampos)
                                     End If
                                 Case "InputCheckBox"
                                     chk = obj
-                                    If chk.Name = dtrReader.GetName(iCampos) Then
+                                    If chk.Name = dtrReader.GetName(iCampos) And Not dtrReader.IsDBNull(iCampos) Then
                                         chk.Checked = dtrReader.Item(iCampos)
                                     End If
                             End Select
@@ -558,6 +557,7 @@ Public Class frmEstadosEdit
         Dim dtp As InputDatePicker
         Dim chk As InputCheckBox
         Dim bCampoId As Boolean = False
+        Dim dblPaisOriginal As Double = ClavePais
 
         cnn = modTELROVIK.DbConn()
         If Not cnn Is Nothing Then
@@ -571,7 +571,7 @@ Public Class frmEstadosEdit
             ' Obtenemos el pais seleccionado
             For Each objeto In ipModulo.Items
                 ' ClavePais is taken from the pais_id combo before anything else, because the
-                ' new-key query and the UPDATE filter both use it. Without such a combo it keeps
+                ' new-key query uses it. Without such a combo it keeps
                 ' the value the caller set. A combo with no selection gives Nothing, which becomes
                 ' 0.
                 If objeto.GetType.Name = "InputComboBox" Then
@@ -831,10 +831,9 @@ Public Class frmEstadosEdit
                                     Dim strDataType As String = cmmd.ExecuteScalar
 
                                     Select Case strDataType
-                                        ' Only numeric and nvarchar text fields are written. A
-                                        ' text box on an int or tinyint column is left out of the
-                                        ' SET list, although the INSERT accepts those types.
-                                        Case "numeric"
+                                        ' Numeric, tinyint, int and nvarchar text fields are
+                                        ' written, the same types the INSERT accepts.
+                                        Case "numeric", "tinyint", "int"
                                             If i = 1 Then
                                                 strQuery += txt.Name & " = " & AgregaParametro(cmmd, txt.Text)
                                             Else
@@ -956,11 +955,10 @@ Public Class frmEstadosEdit
                     Next
 
                     strQuery += " WHERE "
-                    ' ClavePais here is the country now selected in the combo, not the one the
-                    ' record was loaded with. If the country was changed, the row with the same id
-                    ' under the new country is the one updated.
+                    ' The row is matched by the country it had before this save, so a change of
+                    ' country in the combo updates this record rather than another one.
                     strQuery += strCampoId & " = " & Clave & " AND "
-                    strQuery += "pais_id = " & ClavePais
+                    strQuery += "pais_id = " & dblPaisOriginal
                     cmmd.CommandText = strQuery
 
                     Try
@@ -968,6 +966,7 @@ Public Class frmEstadosEdit
                         ' reported as successful.
                         cmmd.ExecuteScalar()
                     Catch excError As Exception
+                        ClavePais = dblPaisOriginal
                         trans.Rollback()
                         cnn.Close()
                         MessageBox.Show("Ocurrió el siguiente error: '" & excError.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -1000,10 +999,8 @@ Public Class frmEstadosEdit
                     strQuery += "information_schema.columns a,"
                     strQuery += "dbo.columna_descripcion b "
                     strQuery += "WHERE "
-                    ' Unlike the numeric branch, rows are matched on column name only, without
-                    ' a.TABLE_NAME = b.coldesc_tabla. A description row for the same column name
-                    ' under another table also yields a row, and the column is then repeated in
-                    ' the INSERT list.
+                    ' As in the numeric branch, rows are matched on table and column name.
+                    strQuery += "a.TABLE_NAME = b.coldesc_tabla AND "
                     strQuery += "a.COLUMN_NAME = b.coldesc_nombre AND "
                     strQuery += "a.TABLE_NAME = '" & strTabla & "' "
                     strQuery += "ORDER BY "
@@ -1160,7 +1157,7 @@ Public Class frmEstadosEdit
                             Case "InputTextBox"
                                 txt = objeto
                                 If txt.Name = strCampoId Then
-                                    txt.Text = Clave
+                                    ClaveStr = txt.Text
                                     Exit For
                                 End If
                         End Select

@@ -63,7 +63,7 @@ Public Class frmEventoListado
                 End While
                 drCat.Close()
             Catch ex As Exception
-
+                MsgBox(ex.Message)
             End Try
             cnCat.Close()
         End If
@@ -83,6 +83,7 @@ Public Class frmEventoListado
 
 #Region " Eventos "
     Private Sub btnBuscar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnBuscar.Click
+        If bgwListado.IsBusy Then Exit Sub
         strCondicion = ""
         If dtObj IsNot Nothing Then
             If txtBusqueda.Text.Length > 0 Then
@@ -108,7 +109,7 @@ Public Class frmEventoListado
         If rbListado.Checked And bHabilitarBusqueda Then
             fgListado.Visible = True
             tvListado.Visible = False
-            If bgwListado.IsBusy Then bgwListado.CancelAsync()
+            If bgwListado.IsBusy Then Exit Sub
             Call ConfiguraListado(True)
             bgwListado.RunWorkerAsync()
         End If
@@ -186,7 +187,7 @@ Public Class frmEventoListado
                     End While
                     drObj.Close()
                 Catch ex As Exception
-
+                    MsgBox(ex.Message)
                 End Try
                 cnObj.Close()
             End If
@@ -226,19 +227,8 @@ Public Class frmEventoListado
                 Try
                     daObj.SelectCommand = cmObj
                     daObj.Fill(dtObj)
-                    fgListado.DataSource = dtObj
-
-                    'Aplicando estilo al renglon 
-                    Dim rgStyle As C1.Win.C1FlexGrid.CellRange
-                    For iRow = 1 To fgListado.Rows.Count - 1
-                        If fgListado.GetData(iRow, 6) = "CANCELADO" Then
-                            rgStyle = New C1.Win.C1FlexGrid.CellRange
-                            rgStyle = fgListado.GetCellRange(iRow, 0, iRow, fgListado.Cols.Count - 1)
-                            rgStyle.Style = fgListado.Styles.Item("CustomStyle1")
-                        End If
-                    Next
                 Catch ex As Exception
-
+                    e.Result = ex
                 End Try
             End If
             cnObj.Close()
@@ -246,12 +236,27 @@ Public Class frmEventoListado
     End Sub
 
     Private Sub bgwListado_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgwListado.RunWorkerCompleted
+        If TypeOf e.Result Is Exception Then MsgBox(CType(e.Result, Exception).Message)
+        fgListado.DataSource = dtObj
+
+        'Aplicando estilo al renglon 
+        Dim iRow As Integer
+        Dim rgStyle As C1.Win.C1FlexGrid.CellRange
+        For iRow = 1 To fgListado.Rows.Count - 1
+            If fgListado.GetData(iRow, 6) = "CANCELADO" Then
+                rgStyle = New C1.Win.C1FlexGrid.CellRange
+                rgStyle = fgListado.GetCellRange(iRow, 0, iRow, fgListado.Cols.Count - 1)
+                rgStyle.Style = fgListado.Styles.Item("CustomStyle1")
+            End If
+        Next
         ConfiguraListado(False)
         fgListado.AutoSizeCols()
         fgListado.Redraw = True
+        If rbExplorador.Checked Then Call rbExplorador_CheckedChanged(sender, EventArgs.Empty)
     End Sub
 
     Private Sub biActualizar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles biActualizar.Click
+        If bgwListado.IsBusy Then Exit Sub
         fgListado.Redraw = False
         Call ConfiguraListado(True)
         bgwListado.RunWorkerAsync()

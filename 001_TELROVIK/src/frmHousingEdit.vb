@@ -199,7 +199,7 @@ Public Class frmHousingEdit
                 dr.Close()
 
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             oConn.Close()
@@ -296,9 +296,12 @@ Public Class frmHousingEdit
 
     Private Sub biAddHot_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles biAddHot.Click
 
+        ' Start and end default to the event dates, so an event must be imported first.
+        If Not IsDate(txtFechaIni.Text) OrElse Not IsDate(txtFechaFin.Text) Then
+            MessageBox.Show("Importe primero un evento.", "AVISO", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
+        End If
         Me.fgHot.Rows.Add()
-        ' Start and end default to the event dates. CDate fails on the empty text boxes when no
-        ' event has been imported.
         Me.fgHot.SetData(Me.fgHot.Rows.Count - 1, 1, CDate(txtFechaIni.Text))
         Me.fgHot.SetData(Me.fgHot.Rows.Count - 1, 2, CDate(txtFechaFin.Text))
 
@@ -383,10 +386,12 @@ Public Class frmHousingEdit
 
         Dim cmbData As New ListDictionary
 
-        ' The hotel list is rebuilt from fgHot on every added block row. ListDictionary.Add throws
-        ' if two hotel rows share a sede, or if a row has no sede yet.
+        ' The hotel list is rebuilt from fgHot on every added block row. Rows with no sede yet are
+        ' skipped, and a sede shared by several rows is listed once.
         For i = 1 To Me.fgHot.Rows.Count - 1
-            cmbData.Add(Me.fgHot.GetData(i, 0), Me.fgHot.GetDataDisplay(i, 0))
+            If Not Me.fgHot.GetData(i, 0) Is Nothing AndAlso Not cmbData.Contains(Me.fgHot.GetData(i, 0)) Then
+                cmbData.Add(Me.fgHot.GetData(i, 0), Me.fgHot.GetDataDisplay(i, 0))
+            End If
         Next
 
         With Me.fgBloq
@@ -466,7 +471,7 @@ Public Class frmHousingEdit
                                         ' A date earlier than an existing column is inserted in
                                         ' front of it, so the columns stay in ascending order.
                                         ' yDate then moves on to the next night.
-                                        If yDate < CDate(Me.fgBloq.Cols(d).Caption) Then
+                                        If yDate < postDate AndAlso yDate < CDate(Me.fgBloq.Cols(d).Caption) Then
                                             bIgu = True
                                             Me.fgBloq.Cols.Insert(d)
                                             ' Captions are read back with IsDate and CDate under

@@ -305,6 +305,7 @@ Public Class frmImagenes
                     Exit Sub
                 End If
 
+                Try
                 'Cambia de carpeta hasta llegar a IMG
                 ok = ftp.ChangeRemoteDir("sitio.example")
                 If (ok = False) Then
@@ -362,8 +363,10 @@ Public Class frmImagenes
                     Exit Sub
                 End If
 
+                Finally
                 'Disconnect from the FTP server.
                 ftp.Disconnect()
+                End Try
 
                 'Elimina el registro de la BD
                 Dim sSQL As String
@@ -501,6 +504,7 @@ Public Class frmImagenes
                                     Exit Sub
                                 End If
 
+                                Try
                                 'Cambia de carpeta hasta llegar a IMG
                                 ok = ftp.ChangeRemoteDir("sitio.example")
                                 If (ok = False) Then
@@ -609,8 +613,10 @@ Public Class frmImagenes
                                     Exit Sub
                                 End If
 
+                                Finally
                                 'Disconnect from the FTP server.
                                 ftp.Disconnect()
+                                End Try
 
                                 'Registra solo el nombre del archivo en la BD
                                 sSQL = "INSERT INTO telrovik_agencia_evento_imagen "

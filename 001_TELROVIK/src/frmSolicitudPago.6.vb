@@ -134,9 +134,7 @@ Partial Public Class frmSolicitudPago
         ofdSoporte.FilterIndex = 1
         ofdSoporte.Filter = "Archivos todos (*.*)|*.*"
         ofdSoporte.AddExtension = True
-        ofdSoporte.ShowDialog()
-
-        If Len(ofdSoporte.FileName) > 0 Then
+        If ofdSoporte.ShowDialog() = DialogResult.OK AndAlso Len(ofdSoporte.FileName) > 0 Then
             Me.strFileSoporte = ofdSoporte.SafeFileName
             Me.strPathFileSoporte = ofdSoporte.FileName
 
@@ -156,9 +154,9 @@ Partial Public Class frmSolicitudPago
         If ftp.PutFile(Me.strPathFileSoporte, Me.strFileSoporte) = False Then
             MessageBox.Show("Ocurrió el siguiente error: '" & ftp.LastErrorText & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Else
-            ftp.Disconnect()
             e.Result = True
         End If
+        ftp.Disconnect()
     End Sub
 
     Private Sub bgwUSoporte_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgwUSoporte.RunWorkerCompleted
@@ -177,13 +175,14 @@ Partial Public Class frmSolicitudPago
             If ftp.DeleteRemoteFile(Me.tvSop.SelectedNode.Text) = False Then
                 MessageBox.Show("Ocurrió el siguiente error: '" & ftp.LastErrorText & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Else
-                ftp.Disconnect()
                 Me.tvSop.SelectedNode.Remove()
             End If
+            ftp.Disconnect()
         End If
     End Sub
 
     Private Sub tvSop_NodeMouseDoubleClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles tvSop.NodeMouseDoubleClick
+        If bgwDSoporte.IsBusy Then Exit Sub
         Me.pnlProgress.Visible = True
         bgwDSoporte.RunWorkerAsync()
     End Sub
@@ -199,9 +198,13 @@ Partial Public Class frmSolicitudPago
                 Dim ftp As Chilkat.Ftp2 = FtpSoporte(False)
                 If ftp Is Nothing Then Exit Sub
 
-                pdfvcSoporte.Load(New IO.MemoryStream(ftp.GetRemoteFileBinaryData(tvSop.SelectedNode.Text)))
-                wbSop.Visible = False
-                pdfvcSoporte.Visible = True
+                Dim stream As New IO.MemoryStream(ftp.GetRemoteFileBinaryData(tvSop.SelectedNode.Text))
+                ftp.Disconnect()
+                Me.Invoke(New MethodInvoker(Sub()
+                                                pdfvcSoporte.Load(stream)
+                                                wbSop.Visible = False
+                                                pdfvcSoporte.Visible = True
+                                            End Sub))
             Else
                 bDescargarSoporte = True
             End If
@@ -222,14 +225,14 @@ Partial Public Class frmSolicitudPago
             Dim ftp As Chilkat.Ftp2 = FtpSoporte(False)
             If ftp Is Nothing Then Exit Sub
 
-            fbdSoporte.ShowDialog()
-            If fbdSoporte.SelectedPath.Length > 0 Then
+            If fbdSoporte.ShowDialog() = DialogResult.OK AndAlso fbdSoporte.SelectedPath.Length > 0 Then
                 If ftp.GetFile(tvSop.SelectedNode.Text, fbdSoporte.SelectedPath + "/" + tvSop.SelectedNode.Text) = False Then
                     MessageBox.Show("Ocurrió el siguiente error: '" & ftp.LastErrorText & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Else
                     MessageBox.Show("El archivo se descargó correctamente.", "ARCHIVO DESCARGADO", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
             End If
+            ftp.Disconnect()
         End If
     End Sub
 #End Region

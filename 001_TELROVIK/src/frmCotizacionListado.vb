@@ -405,6 +405,10 @@ Public Class frmCotizacionListado
     End Sub
 
     Private Sub tsbActualizar_Click(sender As System.Object, e As System.EventArgs) Handles biActualizar.Click
+        If (bgwListado.IsBusy) Then
+            Return
+        End If
+
         fgListado.Redraw = False
         Call ConfiguraListado(True)
 

@@ -77,6 +77,7 @@ Public Class frmSolicitudPagoListado
                 DbReader.Close()
 
             Catch ex As Exception
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
             DbConn.Close()
         End If
@@ -99,8 +100,8 @@ Public Class frmSolicitudPagoListado
                 'Ponemos titulo y formato a solo las columnas que sean necesarias:
                 If strDesc.Length > 0 Then
                     fgListado.Cols(intCol).Caption = strDesc
-                    intCol = intCol + 1
                 End If
+                intCol = intCol + 1
             Next
         End If
         'Ajustamos el tamaño de las columnas al titulo:
@@ -108,6 +109,7 @@ Public Class frmSolicitudPagoListado
     End Sub
 
     Private Sub btnBuscar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBuscar.Click
+        If bgwListado.IsBusy Then Exit Sub
         strCondicion = ""
         If Not dtObj Is Nothing Then
             If txtBusqueda.Text.Length > 0 Then
@@ -137,7 +139,7 @@ Public Class frmSolicitudPagoListado
             Me.fgListado.Visible = True
             Me.tvListado.Visible = False
             'Comenzamos el "BackGroundWorker" para llenar el listado:
-            If bgwListado.IsBusy Then bgwListado.CancelAsync()
+            If bgwListado.IsBusy Then Exit Sub
             ConfiguraListado(True)
             bgwListado.RunWorkerAsync()
         End If
@@ -248,6 +250,7 @@ Public Class frmSolicitudPagoListado
                     DbReader.Close()
 
                 Catch ex As Exception
+                    MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
 
                 DbConn.Close()
@@ -297,19 +300,8 @@ Public Class frmSolicitudPagoListado
                     'Ejecutamos y llenamos el DataTable para mostrar en forma de listado las cotizaciones de la agencia:
                     DbData.SelectCommand = DbCommand
                     DbData.Fill(dtObj)
-                    fgListado.DataSource = (dtObj)
-
-                    'Ponemos color de fila para casos de cancelados:
-                    Dim intRow As Integer
-                    For intRow = 1 To (fgListado.Rows.Count - 1)
-                        'Si la columna 15 contiene "CANCELADA" marcamos la fila con color:
-                        If fgListado.GetData(intRow, 14) = "CANCELADA" Then
-                            Dim crCelda As New C1.Win.C1FlexGrid.CellRange
-                            crCelda = fgListado.GetCellRange(intRow, 0, intRow, fgListado.Cols.Count - 1)
-                            crCelda.Style = fgListado.Styles("CustomStyle1")
-                        End If
-                    Next
                 Catch ex As Exception
+                    e.Result = ex
                 End Try
             End If
             DbConn.Close()
@@ -317,6 +309,19 @@ Public Class frmSolicitudPagoListado
     End Sub
 
     Private Sub bgwListado_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgwListado.RunWorkerCompleted
+        If TypeOf e.Result Is Exception Then MessageBox.Show(CType(e.Result, Exception).Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        fgListado.DataSource = (dtObj)
+
+        'Ponemos color de fila para casos de cancelados:
+        Dim intRow As Integer
+        For intRow = 1 To (fgListado.Rows.Count - 1)
+            'Si la columna 15 contiene "CANCELADA" marcamos la fila con color:
+            If fgListado.GetData(intRow, 14) = "CANCELADA" Then
+                Dim crCelda As New C1.Win.C1FlexGrid.CellRange
+                crCelda = fgListado.GetCellRange(intRow, 0, intRow, fgListado.Cols.Count - 1)
+                crCelda.Style = fgListado.Styles("CustomStyle1")
+            End If
+        Next
         'Para dar formato de titulos y anchos de columnas después de haber llenado el listado en el grid:
         ConfiguraListado(False)
         fgListado.AutoSizeCols()
@@ -324,6 +329,7 @@ Public Class frmSolicitudPagoListado
     End Sub
 
     Private Sub tsbActualizar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbActualizar.Click
+        If bgwListado.IsBusy Then Exit Sub
         Me.fgListado.Redraw = False
         'Comenzamos el "BackGroundWorker" para llenar el listado:
         ConfiguraListado(True)
@@ -337,10 +343,8 @@ Public Class frmSolicitudPagoListado
         sfdExportar.Filter = "Archivos de excel (*.xls)|*.xls"
         sfdExportar.AddExtension = True
         'Mostramos el diálogo "Guardar Archivo", que nos permite elegir al usuario el directorio y archivo a exportar:
-        sfdExportar.ShowDialog()
-
         'Validamos que el usuario realmente haya elegido un nombre de archivo y proceder:
-        If Len(sfdExportar.FileName) > 0 Then
+        If sfdExportar.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso Len(sfdExportar.FileName) > 0 Then
             'Exportamos el reporte desde el listado:
             fgListado.SaveExcel(sfdExportar.FileName, "Solicitudes de Pago", C1.Win.C1FlexGrid.FileFlags.IncludeFixedCells)
 

@@ -91,7 +91,7 @@ Public Class frmSolicitudCobroListado
                 End While
                 dtr.Close()
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
             cnn.Close()
         End If
@@ -112,8 +112,8 @@ Public Class frmSolicitudCobroListado
                 Dim strDescrip As String = DescripcionColumna(strTabla, dc.ColumnName)
                 If strDescrip.Length > 0 Then
                     fgListado.Cols(inCol).Caption = strDescrip
-                    inCol += 1
                 End If
+                inCol += 1
             Next
         End If
 
@@ -123,6 +123,7 @@ Public Class frmSolicitudCobroListado
 
 
     Private Sub btnBuscar_Click(sender As Object, e As System.EventArgs) Handles btnBuscar.Click
+        If bgwListado.IsBusy Then Exit Sub
 
         strCondicion = ""
 
@@ -156,7 +157,7 @@ Public Class frmSolicitudCobroListado
             fgListado.Visible = True
             tvListado.Visible = False
 
-            If bgwListado.IsBusy Then bgwListado.CancelAsync()
+            If bgwListado.IsBusy Then Exit Sub
 
             Call ConfiguraListado(True)
             bgwListado.RunWorkerAsync()
@@ -213,6 +214,7 @@ Public Class frmSolicitudCobroListado
                 cmd.Parameters.AddWithValue("@usrEmail", strUsrEmail)
                 Try
                     dtr = cmd.ExecuteReader()
+                    tvListado.Nodes.Clear()
 
                     Dim strNodeUsr As String = ""
                     Dim strNodeAnio As String = ""
@@ -231,6 +233,7 @@ Public Class frmSolicitudCobroListado
                             nodeUsr.Tag = ""
                             nodeUsr.SelectedImageIndex = 0
                             strNodeUsr = CStr(dtr("ageusr_nombre"))
+                            strNodeAnio = ""
                         End If
                         '=========================================================================================
                         If strNodeAnio <> CStr(dtr("anio")) Then
@@ -239,6 +242,7 @@ Public Class frmSolicitudCobroListado
                                 nodeAnio.Tag = ""
                                 nodeAnio.SelectedImageIndex = 0
                                 strNodeAnio = CStr(dtr("anio"))
+                                strNodeMes = ""
                             End If
                         End If
                         '=========================================================================================
@@ -248,6 +252,7 @@ Public Class frmSolicitudCobroListado
                                 nodeMes.Tag = ""
                                 nodeMes.SelectedImageIndex = 0
                                 strNodeMes = CStr(dtr("mes"))
+                                strNodeEvento = ""
                             End If
                         End If
                         '=========================================================================================
@@ -275,7 +280,7 @@ Public Class frmSolicitudCobroListado
                     dtr.Close()
 
                 Catch ex As Exception
-
+                    MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
                 cnn.Close()
             End If
@@ -335,20 +340,8 @@ Public Class frmSolicitudCobroListado
                 Try
                     da.SelectCommand = cmd
                     da.Fill(dtObj)
-
-                    fgListado.DataSource = dtObj
-
-                    'Para Cada Registro
-                    For i As Integer = 1 To fgListado.Rows.Count - 1
-                        If fgListado.GetData(i, 11) = "CANCELADA" Then
-                            Dim rgFil As CellRange = New CellRange
-                            rgFil = fgListado.GetCellRange(i, 0, i, fgListado.Cols.Count - 1)
-                            rgFil.Style = fgListado.Styles("CustomStyle1")
-                        End If
-                    Next
-
                 Catch ex As Exception
-
+                    e.Result = ex
                 End Try
             End If
             cnn.Close()
@@ -358,6 +351,18 @@ Public Class frmSolicitudCobroListado
     Private Sub bgwListado_RunWorkerCompleted(ByVal sender As Object, _
        ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) _
        Handles bgwListado.RunWorkerCompleted
+        If TypeOf e.Result Is Exception Then MessageBox.Show(CType(e.Result, Exception).Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        fgListado.DataSource = dtObj
+
+        'Para Cada Registro
+        For i As Integer = 1 To fgListado.Rows.Count - 1
+            If fgListado.GetData(i, 11) = "CANCELADA" Then
+                Dim rgFil As CellRange = New CellRange
+                rgFil = fgListado.GetCellRange(i, 0, i, fgListado.Cols.Count - 1)
+                rgFil.Style = fgListado.Styles("CustomStyle1")
+            End If
+        Next
+
         Call ConfiguraListado(False)
         fgListado.AutoSizeCols()
 
@@ -366,6 +371,7 @@ Public Class frmSolicitudCobroListado
     End Sub
 
     Private Sub tsbActualizar_Click(sender As Object, e As System.EventArgs) Handles tsbActualizar.Click
+        If bgwListado.IsBusy Then Exit Sub
         fgListado.Redraw = False
         Call ConfiguraListado(True)
         bgwListado.RunWorkerAsync()
@@ -378,9 +384,7 @@ Public Class frmSolicitudCobroListado
         sfdExportar.FilterIndex = 1
         sfdExportar.Filter = "Archivos de excel (*.xls)|*.xls"
         sfdExportar.AddExtension = True
-        sfdExportar.ShowDialog()
-
-        If Len(sfdExportar.FileName) > 0 Then
+        If sfdExportar.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso Len(sfdExportar.FileName) > 0 Then
             fgListado.SaveExcel(sfdExportar.FileName, "Solicitudes de Pago", FileFlags.IncludeFixedCells)
             MessageBox.Show("El archivo se exportó correctamente!", "ARCHIVO EXPORTADO", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If

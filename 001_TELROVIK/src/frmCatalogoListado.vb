@@ -81,7 +81,7 @@ Public Class frmCatalogoListado
                 drPeriodo.Close()
 
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             cn.Close()
@@ -106,8 +106,8 @@ Public Class frmCatalogoListado
 
                 If Caption.Length > 0 Then
                     fgListado.Cols(c).Caption = Caption
-                    c += 1
                 End If
+                c += 1
 
             Next
         End If
@@ -116,6 +116,7 @@ Public Class frmCatalogoListado
     End Sub
 
     Private Sub btnBuscar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBuscar.Click
+        If bgwListado.IsBusy Then Exit Sub
         strCondicion = ""
         If dtObj IsNot Nothing Then
 
@@ -195,20 +196,23 @@ Public Class frmCatalogoListado
                 adoListado = New SqlClient.SqlDataAdapter
                 adoListado.SelectCommand = cmd
                 adoListado.Fill(dtObj)
-                fgListado.DataSource = dtObj
             Catch ex As Exception
+                e.Result = ex
             End Try
 
             cn.Close()
         End If
     End Sub
     Private Sub bgwListado_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgwListado.RunWorkerCompleted
+        If TypeOf e.Result Is Exception Then MessageBox.Show(CType(e.Result, Exception).Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        fgListado.DataSource = dtObj
         ConfiguraListado(False)
         fgListado.AutoSizeCols()
         fgListado.Redraw = True
     End Sub
 
     Private Sub tsbActualizar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbActualizar.Click
+        If bgwListado.IsBusy Then Exit Sub
         fgListado.Redraw = False
         ConfiguraListado(True)
         bgwListado.RunWorkerAsync()

@@ -102,7 +102,7 @@ Partial Public Class frmCotizacionEdit
                     chbInvitados.Checked = rs("cot_asiste_invitados")
                     chbStaffAgencia.Checked = rs("cot_asiste_staffagencia")
                     chbStaffCliente.Checked = rs("cot_asiste_staffcliente")
-                    txtOrdenCompra.Text = rs("cot_orden_compra")
+                    txtOrdenCompra.Text = rs("cot_orden_compra").ToString
                     txtPctMFee.Text = rs("cot_pct_mgnt_fee")
                     txtPctServicio.Text = rs("cot_pct_servicio")
                     txtPctIva.Text = rs("cot_pct_iva")

@@ -370,6 +370,7 @@ Partial Public Class frmCotizacionEdit
         ' Row 0 is the header and -1 means no selection, and neither is removed.
         If Me.fgHosp.Row > 0 Then
             Me.fgHosp.Rows.Remove(Me.fgHosp.Row)
+            CalculaTotalesHosp()
         End If
     End Sub
 

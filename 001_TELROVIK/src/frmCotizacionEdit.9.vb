@@ -132,6 +132,7 @@ Partial Public Class frmCotizacionEdit
         ' Row 0 is the header row and must not be removed.
         If fgAlim.Row > 0 Then
             fgAlim.Rows.Remove(fgAlim.Row)
+            CalculaTotalesAlim()
         End If
 
     End Sub

@@ -290,6 +290,7 @@ Partial Public Class frmCotizacionEdit
         ' Removes only the row under the cursor; the caption row is never removed.
         If fgSsn.Row > 0 Then
             fgSsn.Rows.Remove(fgSsn.Row)
+            CalculaTotalesSsn()
         End If
     End Sub
 #End Region

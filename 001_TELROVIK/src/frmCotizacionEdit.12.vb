@@ -138,6 +138,7 @@ Partial Public Class frmCotizacionEdit
         ' Row 0 is never removed.
         If fgAV.Row > 0 Then
             fgAV.Rows.Remove(fgAV.Row)
+            CalculaTotalesAV()
         End If
     End Sub
 

@@ -288,6 +288,7 @@ Partial Public Class frmCotizacionEdit
         ' The header row can never be removed.
         If fgTT.Row > 0 Then
             fgTT.Rows.Remove(fgTT.Row)
+            CalculaTotalesTT()
         End If
     End Sub
 

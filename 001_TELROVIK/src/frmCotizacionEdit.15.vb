@@ -168,6 +168,7 @@ Partial Public Class frmCotizacionEdit
         ' The header row is never removed.
         If fgTA.Row > 0 Then
             fgTA.Rows.Remove(fgTA.Row)
+            CalculaTotalesTA()
         End If
     End Sub
 

@@ -90,6 +90,7 @@ Partial Public Class frmCotizacionEdit
             Exit Sub
         Else
             fgOtr.Rows.Remove(fgOtr.Row)
+            CalculaTotalesOtros()
         End If
 
     End Sub

@@ -211,11 +211,13 @@ Partial Public Class frmCotizacionEdit
                         cmdTelrovik.CommandText = strSQL
                         ' The currency id in column 4 is turned into its code, because the rate
                         ' lookup works with codes for both the line and the event currency.
+                        If fgAlim.GetDataDisplay(e.Row, e.Col).Length > 0 Then
                         cmdTelrovik.Parameters.AddWithValue("@mon_id", fgAlim.GetData(e.Row, e.Col))
                         strCodigo = CStr(cmdTelrovik.ExecuteScalar)
 
                         ' Changing a line's currency replaces any rate typed in column 5.
                         fgAlim.SetData(e.Row, 5, TipoCambioXe(strCodigo, strCodigoMonEvento))
+                        End If
 
                         cnTelrovik.Close()
                     End If

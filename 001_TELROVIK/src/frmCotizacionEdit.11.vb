@@ -65,12 +65,14 @@ Partial Public Class frmCotizacionEdit
                         str &= "WHERE "
                         str &= "mon_id = @mon_id"
                         cmd.CommandText = str
+                        If fgSsn.GetDataDisplay(e.Row, e.Col).Length > 0 Then
                         cmd.Parameters.AddWithValue("@mon_id", fgSsn.GetData(e.Row, e.Col))
 
                         strCodigoMoneda = cmd.ExecuteScalar()
                         ' Column 5 is the rate from the line's currency to the event currency,
                         ' used by column 19.
                         fgSsn.SetData(e.Row, 5, TipoCambioXe(strCodigoMoneda, strCodigoMonEvento))
+                        End If
 
                         conn.Close()
                     End If

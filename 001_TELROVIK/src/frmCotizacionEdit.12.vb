@@ -218,12 +218,14 @@ Partial Public Class frmCotizacionEdit
                     sql &= "mon_id = @mon_id"
 
                     cmd.CommandText = sql
+                    If fgAV.GetDataDisplay(e.Row, e.Col).Length > 0 Then
                     cmd.Parameters.AddWithValue("@mon_id", CStr(fgAV.GetData(e.Row, e.Col)))
                     strAbrMoneda = cmd.ExecuteScalar
 
                     ' Column 5 receives the rate returned for this row's currency code and the
                     ' event's currency code. Column 19 is multiplied by it.
                     fgAV.SetData(e.Row, 5, TipoCambioXe(strAbrMoneda, strCodigoMonEvento))
+                    End If
 
                     Finally
                         connection.Close()

@@ -71,12 +71,14 @@ Partial Public Class frmCotizacionEdit
                     strSQL = strSQL & "WHERE "
                     strSQL = strSQL & "mon_id = @mon_id"
                     cmm.CommandText = strSQL
+                    If fgTT.GetDataDisplay(e.Row, e.Col).Length > 0 Then
                     cmm.Parameters.AddWithValue("@mon_id", fgTT.GetData(e.Row, e.Col))
                     strMoneda = cmm.ExecuteScalar()
 
                     ' Column 5 holds the rate from the row's currency code to the quotation
                     ' currency. Column 19 multiplies by it.
                     fgTT.SetData(e.Row, 5, TipoCambioXe(strMoneda, strCodigoMonEvento))
+                    End If
 
                     cnx.Close()
 

@@ -262,6 +262,7 @@ Partial Public Class frmCotizacionEdit
                         strSQL = strSQL & "mon_id = @mon_id"
 
                         cmd.CommandText = strSQL
+                        If fgTA.GetDataDisplay(e.Row, e.Col).Length > 0 Then
                         cmd.Parameters.AddWithValue("@mon_id", fgTA.GetData(e.Row, e.Col))
                         ' The line currency's code is looked up so the rate to the event currency
                         ' can be fetched. Changing the currency overwrites any rate typed in
@@ -269,6 +270,7 @@ Partial Public Class frmCotizacionEdit
                         strCodigo = cmd.ExecuteScalar
 
                         fgTA.SetData(e.Row, 5, modTELROVIK.TipoCambioXe(strCodigo, strCodigoMonEvento))
+                        End If
 
                         Finally
                         dbConnN.Close()

@@ -155,12 +155,14 @@ Partial Public Class frmCotizacionEdit
                         strSQL += "mon_id = @mon_id"
 
                         cdCot.CommandText = strSQL
+                        If fgOtr.GetDataDisplay(e.Row, e.Col).Length > 0 Then
                         cdCot.Parameters.AddWithValue("@mon_id", fgOtr.GetData(e.Row, e.Col))
                         strCodigo = CStr(cdCot.ExecuteScalar)
 
                         ' Column 5 becomes the rate from the line's currency code to the event
                         ' currency code.
                         fgOtr.SetData(e.Row, 5, modTELROVIK.TipoCambioXe(strCodigo, strCodigoMonEvento))
+                        End If
                         cnCot.Close()
                     End If
                 ' Editing the percentage makes the service charge percentage based, while editing

@@ -61,12 +61,14 @@ Partial Public Class frmCotizacionEdit
                         cnnMon.Close()
                     End If
                 Case 13
-                    ' bModCantServ is form-wide, not per row. Editing the service percentage or
-                    ' the service amount sets the mode for every later recalculation on any row,
-                    ' until column 13 or 14 is edited again.
+                    ' The row's UserData keeps the mode for that row only. Editing the service
+                    ' percentage or the service amount sets it for every later recalculation of
+                    ' the row, until column 13 or 14 is edited again.
                     bModCantServ = False
+                    fgHosp.Rows(e.Row).UserData = False
                 Case 14
                     bModCantServ = True
+                    fgHosp.Rows(e.Row).UserData = True
             End Select
         End If
 
@@ -184,7 +186,7 @@ Partial Public Class frmCotizacionEdit
             dblIva = 0
         End If
 
-        If Not bModCantServ Then            '==>Bandera si es falsa es que no se modifica la cantidad de servicio, 
+        If Not True.Equals(fgHosp.Rows(intRow).UserData) Then            '==>Bandera si es falsa es que no se modifica la cantidad de servicio, 
             '==>en caso contrario se actualiza 
             'se calcula el Servicio (para el caso en que se cobra del lado del hotel)
             'Se asume, que es para el caso de soloservicio = 0 es decir. Cuando no tenga un checked 

@@ -224,8 +224,10 @@ Partial Public Class frmCotizacionEdit
 
                 Case 13
                      bModCantServ = False   'Se modificó el Porcentaje del servicio Linea 2266
+                     fgAlim.Rows(e.Row).UserData = False
                 Case 14
                      bModCantServ = True   'Se modificó la cantidad del servicio Linea 2266
+                     fgAlim.Rows(e.Row).UserData = True
 
             End Select
         End If
@@ -331,10 +333,10 @@ Partial Public Class frmCotizacionEdit
             dblIva = 0
         End If
 
-        ' The flag is kept for the whole form, not per row. After an edit in column 14 the service
+        ' The flag is kept per row in its UserData. After an edit in column 14 the service
         ' amount is taken as typed, and after an edit in column 13 it is recomputed from the
         ' percentage.
-        If Not bModCantServ Then
+        If Not True.Equals(fgAlim.Rows(intRow).UserData) Then
             If fgAlim.GetData(intRow, 13) IsNot Nothing Then 'Porcentaje servicio
                 If IsNumeric(fgAlim.GetData(intRow, 13)) Then
                     dblServicio = dblTotalCosto * (fgAlim.GetData(intRow, 13) / 100)

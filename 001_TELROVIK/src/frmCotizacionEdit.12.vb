@@ -235,8 +235,10 @@ Partial Public Class frmCotizacionEdit
                 ' Editing the amount itself makes the typed amount win.
                 Case 13
                     bModCantServ = False
+                    fgAV.Rows(e.Row).UserData = False
                 Case 14
                     bModCantServ = True
+                    fgAV.Rows(e.Row).UserData = True
 
             End Select
 
@@ -361,9 +363,9 @@ Salida:
             dblIva = 0
         End If
 
-        ' bModCantServ is one flag for the whole form, not one per row. The last edit to column 13
-        ' or 14 in any row decides how every later recalculation gets the service amount.
-        If Not bModCantServ Then
+        ' The row's UserData is its own flag. The last edit to column 13 or 14 in this row decides
+        ' how every later recalculation of the row gets the service amount.
+        If Not True.Equals(fgAV.Rows(intRow).UserData) Then
 
             If fgAV.GetData(intRow, 13) IsNot Nothing Then
                 If IsNumeric(fgAV.GetData(intRow, 13)) Then

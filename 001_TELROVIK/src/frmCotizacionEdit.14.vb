@@ -84,9 +84,11 @@ Partial Public Class frmCotizacionEdit
 
                 Case 13 'Flag modificación cantidades de servicio
                     bModCantServ = False
+                    fgTT.Rows(e.Row).UserData = False
 
                 Case 14 'Flag modificación cantidades de Servicio
                     bModCantServ = True
+                    fgTT.Rows(e.Row).UserData = True
 
                 Case Else
 
@@ -182,9 +184,9 @@ Partial Public Class frmCotizacionEdit
             dIVA = 0
         End If
 
-        ' This form-wide flag, not a per-row one, picks the service charge. Editing column 13
+        ' The row's own flag in its UserData picks the service charge. Editing column 13
         ' computes the charge from the percentage. Editing column 14 keeps the typed amount.
-        If bModCantServ = False Then
+        If Not True.Equals(fgTT.Rows(intRow).UserData) Then
             If fgTT.GetData(intRow, 13) IsNot Nothing Then
                 If IsNumeric(fgTT.GetData(intRow, 13)) Then
                     dServicio = (dSubtotal * (fgTT.GetData(intRow, 13) / 100))

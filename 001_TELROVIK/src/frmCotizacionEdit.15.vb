@@ -287,11 +287,13 @@ Partial Public Class frmCotizacionEdit
 
                     ' Editing the service percent switches the calculation back to percent mode.
                     bModCantServ = False
+                    fgTA.Rows(e.Row).UserData = False
 
                 Case 14
 
                     ' Typing a service charge amount makes it override the percent.
                     bModCantServ = True
+                    fgTA.Rows(e.Row).UserData = True
 
             End Select
 
@@ -411,9 +413,9 @@ Partial Public Class frmCotizacionEdit
         End If
 
         ' When the last edit was to column 14, the service charge typed there is kept instead of
-        ' being recomputed from the percent in column 13. The flag is form-wide, so it stays set
-        ' across rows until column 13 is edited again.
-        If bModCantServ = False Then
+        ' being recomputed from the percent in column 13. The flag is the row's UserData, so it
+        ' stays set for that row until its column 13 is edited again.
+        If Not True.Equals(fgTA.Rows(intRow).UserData) Then
             If fgTA.GetData(intRow, 13) Is Nothing Then
                 dblPctServ = 0
             Else

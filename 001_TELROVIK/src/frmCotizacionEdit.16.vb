@@ -108,7 +108,7 @@ Partial Public Class frmCotizacionEdit
         End If
 
         'SERVICIO
-        If bModCantServ = False Then
+        If Not True.Equals(fgTA.Rows(intRow).UserData) Then
             If fgTA.GetData(intRow, 13) IsNot Nothing Then
                 If IsNumeric(fgTA.GetData(intRow, 13)) Then
                     dblServ = dblNeto * (fgTA.GetData(intRow, 13) / 100)

@@ -169,8 +169,10 @@ Partial Public Class frmCotizacionEdit
                 ' the amount in column 14 keeps the typed value.
                 Case 13
                     bModCantServ = False
+                    fgOtr.Rows(e.Row).UserData = False
                 Case 14
                     bModCantServ = True
+                    fgOtr.Rows(e.Row).UserData = True
             End Select
         End If
 
@@ -269,9 +271,9 @@ Partial Public Class frmCotizacionEdit
             End If
         End If
 
-        ' bModCantServ is one form-wide flag, not per row. Once column 14 is edited, later
-        ' recalculations of any row keep the typed service amount until column 13 is edited again.
-        If bModCantServ = False Then
+        ' The flag is the row's UserData. Once column 14 is edited, later recalculations of that
+        ' row keep the typed service amount until its column 13 is edited again.
+        If Not True.Equals(fgOtr.Rows(intRow).UserData) Then
             If fgOtr.GetData(intRow, 13) Is Nothing Then
                 dblTotalSrv = 0
             Else

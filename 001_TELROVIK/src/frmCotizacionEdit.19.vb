@@ -582,7 +582,7 @@ Partial Public Class frmCotizacionEdit
                 strCons &= "," & AgregaParametro(cmd, fgAlim.GetData(i, 16))
                 If fgAlim.GetData(i, 17) = True Then
                     strCons &= "," & "1"
-                    strCons &= "," & CDbl(fgAlim.GetData(i, 10)) * (CDbl(txtPctMFee.Text) / 100)
+                    strCons &= "," & CDbl(fgAlim.GetData(i, 10)) * (If(IsNumeric(txtPctMFee.Text), CDbl(txtPctMFee.Text), 0) / 100)
                 Else
                     strCons &= "," & "0"
                     strCons &= "," & "0"
@@ -661,7 +661,7 @@ Partial Public Class frmCotizacionEdit
                 strCons &= "," & AgregaParametro(cmd, fgSsn.GetData(i, 16))
                 If fgSsn.GetData(i, 17) = True Then
                     strCons &= "," & "1"
-                    strCons &= "," & CDbl(fgSsn.GetData(i, 10)) * (CDbl(txtPctMFee.Text) / 100)
+                    strCons &= "," & CDbl(fgSsn.GetData(i, 10)) * (If(IsNumeric(txtPctMFee.Text), CDbl(txtPctMFee.Text), 0) / 100)
                 Else
                     strCons &= "," & "0"
                     strCons &= "," & "0"
@@ -740,7 +740,7 @@ Partial Public Class frmCotizacionEdit
                 strCons &= "," & AgregaParametro(cmd, fgAV.GetData(i, 16))
                 If fgAV.GetData(i, 17) = True Then
                     strCons &= "," & "1"
-                    strCons &= "," & CDbl(fgAV.GetData(i, 10)) * (CDbl(txtPctMFee.Text) / 100)
+                    strCons &= "," & CDbl(fgAV.GetData(i, 10)) * (If(IsNumeric(txtPctMFee.Text), CDbl(txtPctMFee.Text), 0) / 100)
                 Else
                     strCons &= "," & "0"
                     strCons &= "," & "0"
@@ -819,7 +819,7 @@ Partial Public Class frmCotizacionEdit
                 strCons &= "," & AgregaParametro(cmd, fgTT.GetData(i, 16))
                 If fgTT.GetData(i, 17) = True Then
                     strCons &= "," & "1"
-                    strCons &= "," & CDbl(fgTT.GetData(i, 10)) * (CDbl(txtPctMFee.Text) / 100)
+                    strCons &= "," & CDbl(fgTT.GetData(i, 10)) * (If(IsNumeric(txtPctMFee.Text), CDbl(txtPctMFee.Text), 0) / 100)
                 Else
                     strCons &= "," & "0"
                     strCons &= "," & "0"
@@ -898,7 +898,7 @@ Partial Public Class frmCotizacionEdit
                 strCons &= "," & AgregaParametro(cmd, fgTA.GetData(i, 16))
                 If fgTA.GetData(i, 17) = True Then
                     strCons &= "," & "1"
-                    strCons &= "," & CDbl(fgTA.GetData(i, 10)) * (CDbl(txtPctMFee.Text) / 100)
+                    strCons &= "," & CDbl(fgTA.GetData(i, 10)) * (If(IsNumeric(txtPctMFee.Text), CDbl(txtPctMFee.Text), 0) / 100)
                 Else
                     strCons &= "," & "0"
                     strCons &= "," & "0"
@@ -977,7 +977,7 @@ Partial Public Class frmCotizacionEdit
                 strCons &= "," & AgregaParametro(cmd, fgOtr.GetData(i, 16))
                 If fgOtr.GetData(i, 17) = True Then
                     strCons &= "," & "1"
-                    strCons &= "," & CDbl(fgOtr.GetData(i, 10)) * (CDbl(txtPctMFee.Text) / 100)
+                    strCons &= "," & CDbl(fgOtr.GetData(i, 10)) * (If(IsNumeric(txtPctMFee.Text), CDbl(txtPctMFee.Text), 0) / 100)
                 Else
                     strCons &= "," & "0"
                     strCons &= "," & "0"

@@ -263,17 +263,17 @@ Partial Public Class frmCotizacionEdit
                     strCons &= ",0"
                 End If
                 If IsNumeric(txtPctServicio.Text) Then
-                    strCons &= "," & txtPctServicio.Text
+                    strCons &= "," & AgregaParametro(cmd, CDbl(txtPctServicio.Text))
                 Else
                     strCons &= ",0"
                 End If
                 If IsNumeric(txtPctIva.Text) Then
-                    strCons &= "," & txtPctIva.Text
+                    strCons &= "," & AgregaParametro(cmd, CDbl(txtPctIva.Text))
                 Else
                     strCons &= ",0"
                 End If
                 If IsNumeric(txtPctIsh.Text) Then
-                    strCons &= "," & txtPctIsh.Text
+                    strCons &= "," & AgregaParametro(cmd, CDbl(txtPctIsh.Text))
                 Else
                     strCons &= ",0"
                 End If
@@ -336,22 +336,22 @@ Partial Public Class frmCotizacionEdit
                 strCons &= ",[cot_orden_compra] = '" & Replace(txtOrdenCompra.Text, "'", "''") & "'"
 
                 If IsNumeric(txtPctMFee.Text) Then
-                    strCons &= ",[cot_pct_mgnt_fee] = " & txtPctMFee.Text
+                    strCons &= ",[cot_pct_mgnt_fee] = " & AgregaParametro(cmd, CDbl(txtPctMFee.Text))
                 Else
                     strCons &= ",[cot_pct_mgnt_fee] = 0"
                 End If
                 If IsNumeric(txtPctServicio.Text) Then
-                    strCons &= ",[cot_pct_servicio] = " & txtPctServicio.Text
+                    strCons &= ",[cot_pct_servicio] = " & AgregaParametro(cmd, CDbl(txtPctServicio.Text))
                 Else
                     strCons &= ",[cot_pct_servicio] = 0"
                 End If
                 If IsNumeric(txtPctIva.Text) Then
-                    strCons &= ",[cot_pct_iva] = " & txtPctIva.Text
+                    strCons &= ",[cot_pct_iva] = " & AgregaParametro(cmd, CDbl(txtPctIva.Text))
                 Else
                     strCons &= ",[cot_pct_iva] = 0"
                 End If
                 If IsNumeric(txtPctIsh.Text) Then
-                    strCons &= ",[cot_pct_ish] = " & txtPctIsh.Text
+                    strCons &= ",[cot_pct_ish] = " & AgregaParametro(cmd, CDbl(txtPctIsh.Text))
                 Else
                     strCons &= ",[cot_pct_ish] = 0"
                 End If

@@ -262,6 +262,7 @@ Partial Public Class frmCotizacionEdit
                                 Try
                                     cmdBO.ExecuteScalar()
                                 Catch ex As Exception
+                                    Throw
                                 End Try
                             End If
                             Finally

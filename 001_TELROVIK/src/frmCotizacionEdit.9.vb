@@ -167,6 +167,7 @@ Partial Public Class frmCotizacionEdit
                     cnTelrovik = DbConn()
 
                     If Not cnTelrovik Is Nothing Then
+                        Try
                         cmdTelrovik = New SqlClient.SqlCommand
                         cmdTelrovik.Connection = cnTelrovik
 
@@ -187,14 +188,17 @@ Partial Public Class frmCotizacionEdit
 
                         End If
 
+                        Finally
                         ' Each lookup opens and closes its own connection.
                         cnTelrovik.Close()
+                        End Try
                     End If
 
                 Case 4
                     cnTelrovik = DbConn()
 
                     If Not cnTelrovik Is Nothing Then
+                        Try
                         cmdTelrovik = New SqlClient.SqlCommand
                         cmdTelrovik.Connection = cnTelrovik
 
@@ -219,7 +223,9 @@ Partial Public Class frmCotizacionEdit
                         fgAlim.SetData(e.Row, 5, TipoCambioXe(strCodigo, strCodigoMonEvento))
                         End If
 
+                        Finally
                         cnTelrovik.Close()
+                        End Try
                     End If
 
                 Case 13

@@ -34,6 +34,7 @@ Partial Public Class frmCotizacionEdit
 
                     conn = DbConn()
                     If Not conn Is Nothing Then
+                        Try
                         cmd = New SqlCommand
                         cmd.Connection = conn
                         Dim str As String = ""
@@ -45,7 +46,9 @@ Partial Public Class frmCotizacionEdit
                             ' Keeps the service type in column 22. A service with no row yields 0.
                             fgSsn.SetData(e.Row, 22, CDbl(cmd.ExecuteScalar()))
                         End If
+                        Finally
                         conn.Close()
+                        End Try
                     End If
 
                 Case 4 'moneda(tipo de cambio)
@@ -54,6 +57,7 @@ Partial Public Class frmCotizacionEdit
 
                     conn = DbConn()
                     If Not conn Is Nothing Then
+                        Try
                         cmd = New SqlCommand
                         cmd.Connection = conn
                         Dim str As String = ""
@@ -74,7 +78,9 @@ Partial Public Class frmCotizacionEdit
                         fgSsn.SetData(e.Row, 5, TipoCambioXe(strCodigoMoneda, strCodigoMonEvento))
                         End If
 
+                        Finally
                         conn.Close()
+                        End Try
                     End If
 
                 Case 13 '% servicio

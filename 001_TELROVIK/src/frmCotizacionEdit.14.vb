@@ -57,6 +57,7 @@ Partial Public Class frmCotizacionEdit
                     Dim cnx As SqlConnection
                     cnx = DbConn()
                     If cnx Is Nothing Then Exit Select
+                    Try
                     Dim cmm As New SqlCommand
                     cmm.Connection = cnx
                     Dim strSQL As String
@@ -80,7 +81,9 @@ Partial Public Class frmCotizacionEdit
                     fgTT.SetData(e.Row, 5, TipoCambioXe(strMoneda, strCodigoMonEvento))
                     End If
 
+                    Finally
                     cnx.Close()
+                    End Try
 
                 Case 13 'Flag modificación cantidades de servicio
                     bModCantServ = False

@@ -216,6 +216,7 @@ Partial Public Class frmCotizacionEdit
 
                     Else
 
+                        Try
                         cmd = New SqlCommand
 
                         cmd.Connection = dbConnN
@@ -234,7 +235,9 @@ Partial Public Class frmCotizacionEdit
 
                         End If
 
+                        Finally
                         dbConnN.Close()
+                        End Try
 
                     End If
 

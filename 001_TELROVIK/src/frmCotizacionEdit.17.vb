@@ -124,6 +124,7 @@ Partial Public Class frmCotizacionEdit
                 Case 2  'Servicio
                     cnCot = DbConn()
                     If cnCot IsNot Nothing Then
+                        Try
                         cdCot = New SqlCommand
                         cdCot.Connection = cnCot
 
@@ -136,12 +137,15 @@ Partial Public Class frmCotizacionEdit
                             fgOtr.SetData(e.Row, 22, CDbl(cdCot.ExecuteScalar))
                         End If
 
+                        Finally
                         cnCot.Close()
+                        End Try
                     End If
 
                 Case 4  'Moneda
                     cnCot = DbConn()
                     If cnCot IsNot Nothing Then
+                        Try
                         cdCot = New SqlCommand
                         cdCot.Connection = cnCot
                         Dim strCodigo As String = ""
@@ -163,7 +167,9 @@ Partial Public Class frmCotizacionEdit
                         ' currency code.
                         fgOtr.SetData(e.Row, 5, modTELROVIK.TipoCambioXe(strCodigo, strCodigoMonEvento))
                         End If
+                        Finally
                         cnCot.Close()
+                        End Try
                     End If
                 ' Editing the percentage makes the service charge percentage based, while editing
                 ' the amount in column 14 keeps the typed value.

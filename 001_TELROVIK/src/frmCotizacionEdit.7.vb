@@ -164,6 +164,8 @@ Partial Public Class frmCotizacionEdit
             sSql = "SELECT serv_id, serv_nombre FROM telrovik_agencia_servicio WHERE agencia_id = @agencia_id AND tipserv_id = 2"
             cmFee.CommandText = sSql
             cmFee.Parameters.AddWithValue("@agencia_id", dblAgSel)
+            drFee = Nothing
+            Try
             drFee = cmFee.ExecuteReader()
 
             Do While drFee.Read
@@ -172,8 +174,10 @@ Partial Public Class frmCotizacionEdit
                 ' throw.
                 mapServ.Add(CDbl(drFee("serv_id")), drFee("serv_nombre"))
             Loop
-            drFee.Close()
+            Finally
+            If drFee IsNot Nothing Then drFee.Close()
             cnFee.Close()
+            End Try
         End If
 
         Me.fgHosp.Cols(0).Caption = "Fecha Inicia"

@@ -77,6 +77,8 @@ Partial Public Class frmCotizacionEdit
             'Obtiene los proveedores
             cmCat.CommandText = "SELECT serv_id, serv_nombre FROM telrovik_agencia_servicio WHERE agencia_id = @agencia_id AND tipserv_id = 5"
             cmCat.Parameters.AddWithValue("@agencia_id", dblAgSel)
+            drCat = Nothing
+            Try
             drCat = cmCat.ExecuteReader
 
             Do While drCat.Read
@@ -84,9 +86,11 @@ Partial Public Class frmCotizacionEdit
                 ' for this agency.
                 ldSesiones.Add(CDbl(drCat!serv_id), drCat!serv_nombre)
             Loop
-            drCat.Close()
+            Finally
+            If drCat IsNot Nothing Then drCat.Close()
 
             cnCat.Close()
+            End Try
         End If
 
 

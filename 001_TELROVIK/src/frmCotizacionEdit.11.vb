@@ -306,14 +306,18 @@ Partial Public Class frmCotizacionEdit
             Dim str As String = "SELECT serv_id, serv_nombre FROM telrovik_agencia_servicio WHERE agencia_id = @agencia_id AND tipserv_id = 6"
             cmd.CommandText = str
             cmd.Parameters.AddWithValue("@agencia_id", dblAgSel)
+            dbReader = Nothing
+            Try
             dbReader = cmd.ExecuteReader
             Do While dbReader.Read
                 ' Keys are converted to Double to match values stored in the cell.
                 ' ListDictionary.Add throws if a serv_id repeats.
                 listD.Add(CDbl(dbReader("serv_id")), dbReader("serv_nombre"))
             Loop
-            dbReader.Close()
+            Finally
+            If dbReader IsNot Nothing Then dbReader.Close()
             conn.Close()
+            End Try
         End If
 
         Me.fgAV.Cols(0).Caption = "Fecha Inicia"

@@ -79,6 +79,8 @@ Partial Public Class frmCotizacionEdit
             sSql = "SELECT serv_id, serv_nombre FROM telrovik_agencia_servicio WHERE agencia_id = @agencia_id AND tipserv_id = 3"
             objCmd.CommandText = sSql
             objCmd.Parameters.AddWithValue("@agencia_id", dblAgSel)
+            dr = Nothing
+            Try
             dr = objCmd.ExecuteReader
 
             While dr.Read
@@ -87,8 +89,10 @@ Partial Public Class frmCotizacionEdit
                 mapServ.Add(CDbl(dr.Item("serv_id")), dr.Item("serv_nombre"))
             End While
 
-            dr.Close()
+            Finally
+            If dr IsNot Nothing Then dr.Close()
             dbConn.Close()
+            End Try
 
         End If
 

@@ -205,13 +205,17 @@ Partial Public Class frmCotizacionEdit
             strSQL = "SELECT serv_id, serv_nombre FROM telrovik_agencia_servicio WHERE agencia_id = @agencia_id AND tipserv_id = 99"
             cmd.CommandText = strSQL
             cmd.Parameters.AddWithValue("@agencia_id", dblAgSel)
+            dread = Nothing
+            Try
             dread = cmd.ExecuteReader
             Do While dread.Read
                 ' Keys are stored as Double. A repeated serv_id makes ListDictionary.Add throw.
                 mapServicio.Add(CDbl(dread.Item("serv_id")), dread.Item("serv_nombre"))
             Loop
-            dread.Close()
+            Finally
+            If dread IsNot Nothing Then dread.Close()
             conn.Close()
+            End Try
         End If
         fgOtr.Cols(0).Caption = "Fecha Inicia"
         fgOtr.Cols(0).DataType = GetType(System.DateTime)

@@ -656,7 +656,7 @@ Public Class frmCatalogoEdit
                                     Dim strDataType As String
                                     strDataType = cmdSql.ExecuteScalar()
                                     Select Case strDataType
-                                        Case "numeric"
+                                        Case "numeric", "int", "tinyint"
                                             If i = 1 Then
                                                 strSQLUp &= icbItem.Name & " = " & icbItem.SelectedValue
                                             Else
@@ -767,7 +767,8 @@ Public Class frmCatalogoEdit
                     strSQLUp &= "WHERE "
                     strSQLUp &= "a.COLUMN_NAME = b.coldesc_nombre AND "
                     strSQLUp &= "a.TABLE_NAME = b.coldesc_tabla AND "
-                    strSQLUp &= "a.TABLE_NAME = '" & strTabla & "' "
+                    strSQLUp &= "a.TABLE_NAME = '" & strTabla & "' AND "
+                    strSQLUp &= "(LEN(b.coldesc_descripcion) > 0 OR a.COLUMN_NAME = 'agencia_id') "
                     strSQLUp &= "ORDER BY "
                     strSQLUp &= "a.ORDINAL_POSITION"
                     cmdSql.CommandText = strSQLUp
@@ -794,18 +795,18 @@ Public Class frmCatalogoEdit
                                 Select Case icItem.GetType.Name()
                                     Case "InputTextBox"
                                         itbItem = icItem
-                                        If itbItem.Name = strCampoId And bIdG = False Then
+                                        If itbItem.Name = strCampoId And itbItem.Name = dtrConsulta("COLUMN_NAME") And bIdG = False Then
                                             bIdG = True
                                             If strSQLVls.Length = 0 Then
                                                 Select Case dtrConsulta("DATA_TYPE")
-                                                    Case "numeric"
+                                                    Case "numeric", "int", "tinyint"
                                                         strSQLVls = Clave
                                                     Case "nvarchar"
                                                         strSQLVls = "'" & Replace(itbItem.Text, "'", "''") & "'"
                                                 End Select
                                             Else
                                                 Select Case dtrConsulta("DATA_TYPE")
-                                                    Case "numeric"
+                                                    Case "numeric", "int", "tinyint"
                                                         strSQLVls &= "," & Clave
                                                     Case "nvarchar"
                                                         strSQLVls &= ",'" & Replace(itbItem.Text, "'", "''") & "'"
@@ -815,14 +816,14 @@ Public Class frmCatalogoEdit
                                             If itbItem.Name = dtrConsulta("COLUMN_NAME") Then
                                                 If strSQLVls.Length = 0 Then
                                                     Select Case dtrConsulta("DATA_TYPE")
-                                                        Case "numeric"
+                                                        Case "numeric", "int", "tinyint"
                                                             strSQLVls = ParametroValor(cmdSql, itbItem.Text)
                                                         Case "nvarchar"
                                                             strSQLVls = "'" & Replace(itbItem.Text, "'", "''") & "'"
                                                     End Select
                                                 Else
                                                     Select Case dtrConsulta("DATA_TYPE")
-                                                        Case "numeric"
+                                                        Case "numeric", "int", "tinyint"
                                                             strSQLVls &= "," & ParametroValor(cmdSql, itbItem.Text)
                                                         Case "nvarchar"
                                                             strSQLVls &= ",'" & Replace(itbItem.Text, "'", "''") & "'"
@@ -835,14 +836,14 @@ Public Class frmCatalogoEdit
                                         If icbItem.Name = dtrConsulta("COLUMN_NAME") Then
                                             If strSQLVls.Length = 0 Then
                                                 Select Case dtrConsulta("DATA_TYPE")
-                                                    Case "numeric"
+                                                    Case "numeric", "int", "tinyint"
                                                         strSQLVls = icbItem.SelectedValue
                                                     Case "nvarchar"
                                                         strSQLVls = "'" & icbItem.SelectedValue & "'"
                                                 End Select
                                             Else
                                                 Select Case dtrConsulta("DATA_TYPE")
-                                                    Case "numeric"
+                                                    Case "numeric", "int", "tinyint"
                                                         strSQLVls &= "," & icbItem.SelectedValue
                                                     Case "nvarchar"
                                                         strSQLVls &= ",'" & icbItem.SelectedValue & "'"
@@ -950,7 +951,7 @@ Public Class frmCatalogoEdit
                                     Dim strDataType As String
                                     strDataType = cmdSql.ExecuteScalar()
                                     Select Case strDataType
-                                        Case "numeric"
+                                        Case "numeric", "int", "tinyint"
                                             If i = 1 Then
                                                 strSQLUp &= itbItem.Name & " = " & ParametroValor(cmdSql, itbItem.Text)
                                             Else
@@ -982,7 +983,7 @@ Public Class frmCatalogoEdit
                                     Dim strDataType As String
                                     strDataType = cmdSql.ExecuteScalar()
                                     Select Case strDataType
-                                        Case "numeric"
+                                        Case "numeric", "int", "tinyint"
                                             If i = 1 Then
                                                 strSQLUp &= icbItem.Name & " = " & icbItem.SelectedValue
                                             Else

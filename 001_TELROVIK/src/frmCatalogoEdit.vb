@@ -297,7 +297,7 @@ Public Class frmCatalogoEdit
                             Select Case icItem.GetType.Name()
                                 Case "InputTextBox"
                                     itbItem = icItem
-                                    If itbItem.Name = dtrConsulta.GetName(i) Then
+                                    If itbItem.Name = dtrConsulta.GetName(i) And Not dtrConsulta.IsDBNull(i) Then
                                         itbItem.Text = dtrConsulta(i)
                                     End If
                                 Case "InputComboBox"
@@ -307,12 +307,12 @@ Public Class frmCatalogoEdit
                                     End If
                                 Case "InputDatePicker"
                                     idpItem = icItem
-                                    If idpItem.Name = dtrConsulta.GetName(i) Then
+                                    If idpItem.Name = dtrConsulta.GetName(i) And Not dtrConsulta.IsDBNull(i) Then
                                         idpItem.Value = dtrConsulta(i)
                                     End If
                                 Case "InputCheckBox"
                                     icbxItem = icItem
-                                    If icbxItem.Name = dtrConsulta.GetName(i) Then
+                                    If icbxItem.Name = dtrConsulta.GetName(i) And Not dtrConsulta.IsDBNull(i) Then
                                         icbxItem.Checked = dtrConsulta(i)
                                     End If
                             End Select
@@ -361,7 +361,7 @@ Public Class frmCatalogoEdit
                             Select Case icItem.GetType.Name()
                                 Case "InputTextBox"
                                     itbItem = icItem
-                                    If itbItem.Name = dtrConsulta.GetName(i) Then
+                                    If itbItem.Name = dtrConsulta.GetName(i) And Not dtrConsulta.IsDBNull(i) Then
                                         itbItem.Text = dtrConsulta(i)
                                     End If
                                 Case "InputComboBox"
@@ -371,12 +371,12 @@ Public Class frmCatalogoEdit
                                     End If
                                 Case "InputDatePicker"
                                     idpItem = icItem
-                                    If idpItem.Name = dtrConsulta.GetName(i) Then
+                                    If idpItem.Name = dtrConsulta.GetName(i) And Not dtrConsulta.IsDBNull(i) Then
                                         idpItem.Value = dtrConsulta(i)
                                     End If
                                 Case "InputCheckBox"
                                     icbxItem = icItem
-                                    If icbxItem.Name = dtrConsulta.GetName(i) Then
+                                    If icbxItem.Name = dtrConsulta.GetName(i) And Not dtrConsulta.IsDBNull(i) Then
                                         icbxItem.Checked = dtrConsulta(i)
                                     End If
                             End Select

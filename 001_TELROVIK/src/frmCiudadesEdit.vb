@@ -122,7 +122,7 @@ Public Class frmCiudadesEdit
             strQuery += "productocat_id = " & CatId
             oCmd.CommandText = strQuery
             ' Any exception while reading the catalogue or building the controls ends the build
-            ' here without a message. The controls added so far stay on the panel.
+            ' here with a message. The controls added so far stay on the panel.
             Try
                 oDR = oCmd.ExecuteReader
                 ' If several catalogue rows match, the values of the last row read are kept. If no
@@ -303,7 +303,7 @@ Public Class frmCiudadesEdit
                     oDR.Close()
                 End If
             Catch ex As Exception
-
+                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
             ' The connection is closed after the Try block, so it is closed whether or not
             ' building failed.

@@ -435,7 +435,7 @@ Public Class frmCiudadesEdit
                                 Case "InputTextBox"
                                     Dim itmTextBox As New InputTextBox
                                     itmTextBox = itm
-                                    If itmTextBox.Name = oDR.GetName(i) Then
+                                    If itmTextBox.Name = oDR.GetName(i) And Not oDR.IsDBNull(i) Then
                                         ' Each column is matched to the control of the same name.
                                         ' Columns without a control are ignored.
                                         itmTextBox.Text = CType(oDR.Item(i), String)
@@ -455,13 +455,13 @@ Public Class frmCiudadesEdit
                                 Case "InputDatePicker"
                                     Dim itmDate As New InputDatePicker
                                     itmDate = itm
-                                    If itmDate.Name = oDR.GetName(i) Then
+                                    If itmDate.Name = oDR.GetName(i) And Not oDR.IsDBNull(i) Then
                                         itmDate.Value = CType(oDR.Item(i), DateTime)
                                     End If
                                 Case "InputCheckBox"
                                     Dim itmChkBox As New InputCheckBox
                                     itmChkBox = itm
-                                    If itmChkBox.Name = oDR.GetName(i) Then
+                                    If itmChkBox.Name = oDR.GetName(i) And Not oDR.IsDBNull(i) Then
                                         itmChkBox.Checked = CBool(oDR.Item(i))
                                     End If
                             End Select

@@ -968,6 +968,7 @@ Public Class frmCiudadesEdit
                     strQ += "information_schema.columns a,"
                     strQ += "dbo.columna_descripcion b "
                     strQ += "WHERE "
+                    strQ += "a.TABLE_NAME = b.coldesc_tabla AND "
                     strQ += "a.COLUMN_NAME = b.coldesc_nombre AND "
                     strQ += "a.TABLE_NAME = '" & strTabla & "' "
                     strQ += "ORDER BY "
@@ -977,6 +978,8 @@ Public Class frmCiudadesEdit
                     Dim oDR As SqlDataReader
                     oDR = oCmd.ExecuteReader
                     While oDR.Read
+                        Dim strCamposPrev As String = strCampos
+                        Dim strValoresPrev As String = strValores
                         If strCampos.Length = 0 Then
                             strCampos = oDR.Item("COLUMN_NAME")
                         Else
@@ -1094,6 +1097,9 @@ Public Class frmCiudadesEdit
                                 End Select
                             Next
                         End If
+                        If strValores = strValoresPrev Then
+                            strCampos = strCamposPrev
+                        End If
                     End While
                     oDR.Close()
 
@@ -1157,7 +1163,7 @@ Public Class frmCiudadesEdit
                                     strTipo = oCmd.ExecuteScalar
 
                                     Select Case strTipo
-                                        Case "numeric"
+                                        Case "numeric", "tinyint", "int"
                                             If i = 1 Then
                                                 strQ += itmText.Name & " = " & AgregaParametro(oCmd, itmText.Text)
                                             Else
@@ -1170,6 +1176,8 @@ Public Class frmCiudadesEdit
                                             Else
                                                 strQ += "," & itmText.Name & " = " & AgregaParametro(oCmd, itmText.Text)
                                             End If
+                                        Case Else
+                                            i = i - 1
                                     End Select
                                 End If
 
@@ -1195,7 +1203,7 @@ Public Class frmCiudadesEdit
                                     strTipo = oCmd.ExecuteScalar
 
                                     Select Case strTipo
-                                        Case "numeric"
+                                        Case "numeric", "tinyint", "int"
                                             If i = 1 Then
                                                 strQ += itmCmb.Name & " = " & itmCmb.SelectedValue
                                             Else
@@ -1208,6 +1216,8 @@ Public Class frmCiudadesEdit
                                             Else
                                                 strQ += "," & itmCmb.Name & " = " & AgregaParametro(oCmd, Convert.ToString(itmCmb.SelectedValue))
                                             End If
+                                        Case Else
+                                            i = i - 1
                                     End Select
                                 End If
 

@@ -630,10 +630,11 @@ Public Class frmEstadosEdit
 
                     dtrReader = cmmd.ExecuteReader
 
-                    ' Each row adds exactly one column name. The INSERT works only if each row
-                    ' also adds exactly one value. A described column with no control of a handled
-                    ' type adds a name but no value, and the INSERT then fails and is rolled back.
+                    ' Each row adds one column name and one value. A described column with no control
+                    ' of a handled type adds no value, and its name is taken back out of the list.
                     While dtrReader.Read()
+                        Dim strColumnasPrev As String = strColumnas
+                        Dim strValoresPrev As String = strValores
                         If strColumnas.Length = 0 Then
                             strColumnas = dtrReader.Item("COLUMN_NAME")
                         Else
@@ -654,12 +655,9 @@ Public Class frmEstadosEdit
                                 Select Case objeto.GetType.Name
                                     Case "InputTextBox"
                                         txt = objeto
-                                        ' The ID value is appended while the first column other
-                                        ' than agencia_id is being read, not when the ID column
-                                        ' itself comes up, and it is quoted by that first column's
-                                        ' DATA_TYPE. Values line up with strColumnas only when the
-                                        ' ID column is the first column after any agencia_id.
-                                        If txt.Name = strCampoId And Not bCampoId Then      ' Es el campo ID
+                                        ' The ID value is appended when the ID column itself is read,
+                                        ' and it is quoted by that column's DATA_TYPE.
+                                        If txt.Name = strCampoId And txt.Name = dtrReader.Item("COLUMN_NAME") And Not bCampoId Then      ' Es el campo ID
                                             bCampoId = True
                                             If strValores.Length = 0 Then
                                                 Select Case dtrReader.Item("DATA_TYPE")
@@ -760,6 +758,9 @@ Public Class frmEstadosEdit
                                 End Select
 
                             Next
+                        End If
+                        If strValores = strValoresPrev Then
+                            strColumnas = strColumnasPrev
                         End If
 
                     End While
@@ -1010,6 +1011,8 @@ Public Class frmEstadosEdit
                     dtrReader = cmmd.ExecuteReader
 
                     While dtrReader.Read()
+                        Dim strColumnasPrev As String = strColumnas
+                        Dim strValoresPrev As String = strValores
                         If strColumnas.Length = 0 Then
                             strColumnas = dtrReader.Item("COLUMN_NAME")
                         Else
@@ -1028,12 +1031,9 @@ Public Class frmEstadosEdit
                                 Select Case objeto.GetType.Name
                                     Case "InputTextBox"
                                         txt = objeto
-                                        ' The ID value is added while the first column other than
-                                        ' agencia_id is read. The ElseIf below does not exclude
-                                        ' strCampoId, so when the ID column comes up later it adds
-                                        ' its typed text as well. Values match strColumnas one to
-                                        ' one only when the ID column is that first column.
-                                        If txt.Name = strCampoId And Not bCampoId Then
+                                        ' The ID value is added when the ID column itself is read. An
+                                        ' nvarchar key takes the typed text as a parameter.
+                                        If txt.Name = strCampoId And txt.Name = dtrReader.Item("COLUMN_NAME") And Not bCampoId Then
                                             ' Es el campo ID
                                             bCampoId = True
                                             If strValores.Length = 0 Then
@@ -1130,6 +1130,9 @@ Public Class frmEstadosEdit
                                         End If
                                 End Select
                             Next
+                        End If
+                        If strValores = strValoresPrev Then
+                            strColumnas = strColumnasPrev
                         End If
 
                     End While

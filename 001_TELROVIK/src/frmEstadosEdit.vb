@@ -870,7 +870,7 @@ Public Class frmEstadosEdit
                                     Dim strDataType As String = cmmd.ExecuteScalar
 
                                     Select Case strDataType
-                                        Case "numeric"
+                                        Case "numeric", "tinyint", "int"
                                             If i = 1 Then
                                                 ' Combo values go into the statement as literals,
                                                 ' quoted only for nvarchar.
@@ -1038,7 +1038,7 @@ Public Class frmEstadosEdit
                                             bCampoId = True
                                             If strValores.Length = 0 Then
                                                 Select Case dtrReader.Item("DATA_TYPE")
-                                                    Case "numeric"
+                                                    Case "numeric", "tinyint", "int"
                                                         ' A numeric ID column takes Clave. An nvarchar one
                                                         ' takes the typed key as a parameter.
                                                         strValores = Clave
@@ -1047,7 +1047,7 @@ Public Class frmEstadosEdit
                                                 End Select
                                             Else
                                                 Select Case dtrReader.Item("DATA_TYPE")
-                                                    Case "numeric"
+                                                    Case "numeric", "tinyint", "int"
                                                         strValores += "," & Clave
                                                     Case "nvarchar"
                                                         strValores += "," & AgregaParametro(cmmd, txt.Text)
@@ -1056,14 +1056,14 @@ Public Class frmEstadosEdit
                                         ElseIf txt.Name = dtrReader.Item("COLUMN_NAME") Then
                                             If strValores.Length = 0 Then
                                                 Select Case dtrReader.Item("DATA_TYPE")
-                                                    Case "numeric"
+                                                    Case "numeric", "tinyint", "int"
                                                         strValores = AgregaParametro(cmmd, txt.Text)
                                                     Case "nvarchar"
                                                         strValores = AgregaParametro(cmmd, txt.Text)
                                                 End Select
                                             Else
                                                 Select Case dtrReader.Item("DATA_TYPE")
-                                                    Case "numeric"
+                                                    Case "numeric", "tinyint", "int"
                                                         strValores += "," & AgregaParametro(cmmd, txt.Text)
                                                     Case "nvarchar"
                                                         strValores += "," & AgregaParametro(cmmd, txt.Text)
@@ -1076,14 +1076,14 @@ Public Class frmEstadosEdit
                                         If cbo.Name = dtrReader.Item("COLUMN_NAME") Then
                                             If strValores.Length = 0 Then
                                                 Select Case dtrReader.Item("DATA_TYPE")
-                                                    Case "numeric"
+                                                    Case "numeric", "tinyint", "int"
                                                         strValores = cbo.SelectedValue
                                                     Case "nvarchar"
                                                         strValores = "'" & cbo.SelectedValue & "'"
                                                 End Select
                                             Else
                                                 Select Case dtrReader.Item("DATA_TYPE")
-                                                    Case "numeric"
+                                                    Case "numeric", "tinyint", "int"
                                                         strValores += "," & cbo.SelectedValue
                                                     Case "nvarchar"
                                                         strValores += ",'" & cbo.SelectedValue & "'"
@@ -1191,7 +1191,7 @@ Public Class frmEstadosEdit
                                     Dim strDataType As String = cmmd.ExecuteScalar
 
                                     Select Case strDataType
-                                        Case "numeric"
+                                        Case "numeric", "tinyint", "int"
                                             If i = 1 Then
                                                 strQuery += txt.Name & " = " & AgregaParametro(cmmd, txt.Text)
                                             Else
@@ -1226,7 +1226,7 @@ Public Class frmEstadosEdit
                                     Dim strDataType As String = cmmd.ExecuteScalar
 
                                     Select Case strDataType
-                                        Case "numeric"
+                                        Case "numeric", "tinyint", "int"
                                             If i = 1 Then
                                                 strQuery += cbo.Name & " = " & cbo.SelectedValue
                                             Else

@@ -276,6 +276,7 @@ Partial Public Class frmCierreEdit
         ' The same guard keeps the header row from being removed.
         If fgSsn.Row > 0 Then
             fgSsn.Rows.Remove(fgSsn.Row)
+            CalculaTotalesSsn()
         End If
     End Sub
 End Class

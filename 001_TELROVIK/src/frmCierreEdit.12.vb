@@ -131,6 +131,7 @@ Partial Public Class frmCierreEdit
         ' Row 0 is the header, so it is never removed.
         If fgAV.Row > 0 Then
             fgAV.Rows.Remove(fgAV.Row)
+            CalculaTotalesAV()
         End If
     End Sub
 

@@ -296,6 +296,7 @@ Partial Public Class frmCierreEdit
         ' Only data rows can be removed. The header row 0 is never deleted.
         If fgTT.Row > 0 Then
             fgTT.Rows.Remove(fgTT.Row)
+            CalculaTotalesTT()
         End If
     End Sub
 End Class

@@ -294,6 +294,7 @@ Partial Public Class frmCierreEdit
         ' Row 0 is never removed, and intConsecutivo is not decreased.
         If fgOtr.Row > 0 Then
             fgOtr.Rows.Remove(fgOtr.Row)
+            CalculaTotalesOtros()
         End If
     End Sub
 

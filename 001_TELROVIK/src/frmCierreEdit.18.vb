@@ -125,6 +125,7 @@ Partial Public Class frmCierreEdit
         ' The header row is never removed, and the remaining rows keep their column 21 numbers.
         If fgExt.Row > 0 Then
             fgExt.Rows.Remove(fgExt.Row)
+            CalculaTotalesExtras()
         End If
     End Sub
 

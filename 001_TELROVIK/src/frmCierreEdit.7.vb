@@ -287,6 +287,7 @@ Partial Public Class frmCierreEdit
         With fgHosp
             If .Row > 0 Then
                 .Rows.Remove(.Row)
+                CalculaTotalesHosp()
             End If
         End With
     End Sub

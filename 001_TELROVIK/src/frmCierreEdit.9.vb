@@ -78,6 +78,7 @@ Partial Public Class frmCierreEdit
     Private Sub biDelAlim_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles biDelAlim.Click
         If fgAlim.Row > 0 Then
             fgAlim.Rows.Remove(fgAlim.Row)
+            CalculaTotalesAlim()
         End If
     End Sub
 

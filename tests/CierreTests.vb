@@ -129,11 +129,18 @@ Public Class CierreTests
         Assert.Equal(2, CInt(f.fgHosp.GetData(2, 8)))
         Assert.Equal(101.0, CDbl(f.fgHosp.GetData(2, 4)))
         Assert.Equal(Format(1000.0, "c"), f.txtSubtotalHosp.Text)
+        ' A service amount typed on one row leaves the other row's service to its percent.
+        Edita(f.fgHosp, 1, 14, "50")
+        Edita(f.fgHosp, 2, 9, "500")
+        Assert.Equal(25.0, CDbl(f.fgHosp.GetData(2, 14)))
         f.fgHosp.Row = 2
         Pulsa(f.tbHospedaje.Parent, "Insertar concepto")
         Assert.Equal(4, f.fgHosp.Rows.Count)
         Pulsa(f.tbHospedaje.Parent, "Eliminar concepto")
         Assert.Equal(3, f.fgHosp.Rows.Count)
+        f.fgHosp.Row = 1
+        Pulsa(f.tbHospedaje.Parent, "Eliminar concepto")
+        Assert.Equal(Format(CDbl(f.fgHosp.GetData(1, 10)), "c"), f.txtSubtotalHosp.Text)
         f.Close()
     End Sub
 

@@ -218,13 +218,15 @@ Partial Public Class frmCierreEdit
                     End Try
 
                 Case 13 'porc servicio
-                    ' This flag belongs to the form, not the row. It tells CalculaTotalAV whether
-                    ' to compute the service amount from the percentage or keep the typed amount,
-                    ' and it holds for every row until the other column is edited.
+                    ' The row's UserData tells CalculaTotalAV whether to compute the service
+                    ' amount from the percentage or keep the typed amount, and it holds for that
+                    ' row until the other column is edited.
                     bModCantServ = False
+                    fgAV.Rows(e.Row).UserData = Nothing
 
                 Case 14 'cant servicio
                     bModCantServ = True
+                    fgAV.Rows(e.Row).UserData = True
 
             End Select
         End If
@@ -336,7 +338,7 @@ salirAV:
         End If
 
         'cálculo o asignación de servicio
-        If bModCantServ = False Then
+        If Not True.Equals(fgAV.Rows(intRow).UserData) Then
             If fgAV.GetData(intRow, 13) Is Nothing Then
                 dblPctServicio = 0
             Else

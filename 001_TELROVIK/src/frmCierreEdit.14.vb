@@ -72,12 +72,14 @@ Partial Public Class frmCierreEdit
                         cnEdo.Close()
                     End If
                 Case 13
-                    ' The flag is form-wide, not per row. Editing % Servicio makes the service
-                    ' amount follow the percentage, and editing the amount keeps the typed value.
-                    ' Every row recalculated later follows the last of these edits.
+                    ' The flag is kept per row. Editing % Servicio makes the service amount
+                    ' follow the percentage, and editing the amount keeps the typed value.
+                    ' The row recalculated later follows the last of these edits on it.
                     bModCantServ = False
+                    fgTT.Rows(e.Row).UserData = Nothing
                 Case 14
                     bModCantServ = True
+                    fgTT.Rows(e.Row).UserData = True
             End Select
 
         End If
@@ -171,7 +173,7 @@ Partial Public Class frmCierreEdit
             dblIVAComision = 0
         End If
 
-        If Not bModCantServ Then
+        If Not True.Equals(Me.fgTT.Rows(intRow).UserData) Then
             If Not Me.fgTT.GetData(intRow, 13) Is Nothing Then
                 If IsNumeric(Me.fgTT.GetData(intRow, 13)) Then
                     dblIVAServicio = dblSubTotal * (Me.fgTT.GetData(intRow, 13) / 100)

@@ -235,10 +235,12 @@ Partial Public Class frmCierreEdit
                 Case 13
 
                     bModCantServ = False
+                    Me.fgTA.Rows(e.Row).UserData = Nothing
 
                 Case 14
 
                     bModCantServ = True
+                    Me.fgTA.Rows(e.Row).UserData = True
 
             End Select
 
@@ -347,9 +349,9 @@ Partial Public Class frmCierreEdit
         End If
 
         ' The sales commission either comes from the column 13 percentage or is kept as typed in
-        ' column 14, depending on which of the two was edited last. The flag belongs to the form,
-        ' not to a row, so an edit on any row decides it for the next recalculation.
-        If Me.bModCantServ = False Then
+        ' column 14, depending on which of the two was edited last on this row, as kept in the
+        ' row's UserData.
+        If Not True.Equals(Me.fgTA.Rows(intRow).UserData) Then
             If Not Me.fgTA.GetData(intRow, 13) Is Nothing Then
                 If IsNumeric(Me.fgTA.GetData(intRow, 13)) Then
                     dblComVta = dblCant * (Me.fgTA.GetData(intRow, 13) / 100)

@@ -100,11 +100,13 @@ Partial Public Class frmCierreEdit
                 Case 13
                     ' Editing the percentage in column 13 makes the service amount follow it.
                     ' Editing the amount in column 14 sets the flag so the typed amount is kept.
-                    ' The flag belongs to the form, so the last of these edits on any row decides
-                    ' the mode for every later recalculation.
+                    ' The flag is kept in the row's UserData, so the last of these edits on a row
+                    ' decides the mode for that row's later recalculations.
                     bModCantServ = False
+                    fgOtr.Rows(e.Row).UserData = Nothing
                 Case 14
                     bModCantServ = True
+                    fgOtr.Rows(e.Row).UserData = True
             End Select
         End If
         ' La siguiente funcion calcula el total al ingresar cada de fila de gastos , se necesita enviar el numero de fila que se va a procesar
@@ -214,7 +216,7 @@ Partial Public Class frmCierreEdit
         End If
 
         'Calculo de Servicio
-        If Not bModCantServ Then
+        If Not True.Equals(fgOtr.Rows(intRow).UserData) Then
             If fgOtr.GetData(intRow, 13) IsNot Nothing Then
                 If IsNumeric(fgOtr.GetData(intRow, 13)) Then
                     dblCantSer = dblSubtotal * (fgOtr.GetData(intRow, 13) / 100)

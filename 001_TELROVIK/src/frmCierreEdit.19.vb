@@ -115,7 +115,7 @@ Partial Public Class frmCierreEdit
         End If
 
         'Checar si el servicio maneja el servicio
-        If Not bModCantServ Then
+        If Not True.Equals(fgExt.Rows(intRow).UserData) Then
             If fgExt.GetData(intRow, 13) IsNot Nothing Then
                 ' Rows marked in column 23 already got their service amount in the subtotal step,
                 ' so the percentage in column 13 is not applied to them.
@@ -130,7 +130,7 @@ Partial Public Class frmCierreEdit
         Else
             'Si se carga el monto de servicios
             If fgExt.GetData(intRow, 14) IsNot Nothing Then
-                ' With bModCantServ set, the service amount already in column 14 is kept instead
+                ' With the row's UserData set, the service amount already in column 14 is kept instead
                 ' of being recomputed from column 13. If column 14 is empty, the value set by the
                 ' column 23 step, or 0, remains.
                 dblSubtotal = CDbl(fgExt.GetData(intRow, 14))

@@ -393,8 +393,10 @@ Partial Public Class frmCierreEdit
                         ' The flag records whether the service charge was last set by percentage
                         ' (False) or by amount (True).
                         bModCantServ = False
+                        .Rows(e.Row).UserData = Nothing
                     Case 14       'Edita el servicio
                         bModCantServ = True
+                        .Rows(e.Row).UserData = True
                 End Select
             End If
         End With

@@ -113,9 +113,9 @@ Partial Public Class frmCierreEdit
             dblSubIva = 0
         End If
 
-        ' While bModCantServ is set, the amount already in column 14 is kept as typed instead of
+        ' While the row's UserData is set, the amount already in column 14 is kept as typed instead of
         ' being recomputed from the percentage in column 13.
-        If bModCantServ = False Then
+        If Not True.Equals(fgHosp.Rows(intRow).UserData) Then
             If Not fgHosp.GetData(intRow, 13) Is Nothing Then
                 ' With column 23 checked this is skipped, so column 14 keeps the full cost ×
                 ' guests × times amount.

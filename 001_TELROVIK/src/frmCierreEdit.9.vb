@@ -156,8 +156,10 @@ Partial Public Class frmCierreEdit
 
                 Case 13
                     bModCantServ = False
+                    fgAlim.Rows(e.Row).UserData = Nothing
                 Case 14
                     bModCantServ = True
+                    fgAlim.Rows(e.Row).UserData = True
             End Select
         End If
         CalculaTotalAlim(e.Row)
@@ -263,7 +265,7 @@ Partial Public Class frmCierreEdit
         ' it also decides how the service charge is computed when other rows are recalculated.
         ' When it is True, the amount typed in column 14 is kept as is instead of being worked out
         ' from the column 13 percentage.
-        If bModCantServ = False Then
+        If Not True.Equals(fgAlim.Rows(intRow).UserData) Then
             If fgAlim.GetData(intRow, 13) IsNot Nothing Then
                 If IsNumeric(fgAlim.GetData(intRow, 13)) Then
                     dblTarifaServicio = CDbl(dblTarifaSubTotal * (fgAlim.GetData(intRow, 13) / 100))

@@ -69,12 +69,14 @@ Partial Public Class frmCierreEdit
                         strSQL += "moneda "
                         strSQL += "WHERE "
                         strSQL += "mon_id = @mon_id"
-                        cmd.CommandText = strSQL
-                        cmd.Parameters.AddWithValue("@mon_id", fgSsn.GetData(e.Row, e.Col))
-                        strCodigo = CStr(cmd.ExecuteScalar)
-                        ' The rate is from the row's currency code to the event currency, and it
-                        ' is stored in col 5 for CalculaTotalSsn.
-                        fgSsn.SetData(e.Row, 5, TipoCambioXe(strCodigo, strCodigoMonEvento))
+                        If fgSsn.GetDataDisplay(e.Row, e.Col).Length > 0 Then
+                            cmd.CommandText = strSQL
+                            cmd.Parameters.AddWithValue("@mon_id", fgSsn.GetData(e.Row, e.Col))
+                            strCodigo = CStr(cmd.ExecuteScalar)
+                            ' The rate is from the row's currency code to the event currency, and it
+                            ' is stored in col 5 for CalculaTotalSsn.
+                            fgSsn.SetData(e.Row, 5, TipoCambioXe(strCodigo, strCodigoMonEvento))
+                        End If
                         cnn.Close()
                     End If
                 Case 13

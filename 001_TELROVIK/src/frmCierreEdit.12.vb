@@ -208,11 +208,13 @@ Partial Public Class frmCierreEdit
                     strSql = strSql & "moneda "
                     strSql = strSql & "WHERE "
                     strSql = strSql & "mon_id = @mon_id"
-                    cmd.CommandText = strSql
-                    cmd.Parameters.AddWithValue("@mon_id", fgAV.GetData(e.Row, e.Col))
-                    strCodMoneda = cmd.ExecuteScalar
-                    'obtiene el tipo de cambio
-                    fgAV.SetData(e.Row, 5, modTELROVIK.TipoCambioXe(strCodMoneda, strCodigoMonEvento))
+                    If fgAV.GetDataDisplay(e.Row, e.Col).Length > 0 Then
+                        cmd.CommandText = strSql
+                        cmd.Parameters.AddWithValue("@mon_id", fgAV.GetData(e.Row, e.Col))
+                        strCodMoneda = cmd.ExecuteScalar
+                        'obtiene el tipo de cambio
+                        fgAV.SetData(e.Row, 5, modTELROVIK.TipoCambioXe(strCodMoneda, strCodigoMonEvento))
+                    End If
                     Finally
                         cnn.Close()
                     End Try

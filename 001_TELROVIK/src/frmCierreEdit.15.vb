@@ -222,11 +222,13 @@ Partial Public Class frmCierreEdit
                     strSQL = strSQL & "WHERE "
                     strSQL = strSQL & "mon_id = @mon_id"
 
-                    cmdTipoCambio.CommandText = strSQL
-                    cmdTipoCambio.Parameters.AddWithValue("@mon_id", CStr(Me.fgTA.GetData(e.Row, e.Col)))
-                    strCodigoMon = cmdTipoCambio.ExecuteScalar
+                    If Me.fgTA.GetDataDisplay(e.Row, e.Col).Length > 0 Then
+                        cmdTipoCambio.CommandText = strSQL
+                        cmdTipoCambio.Parameters.AddWithValue("@mon_id", CStr(Me.fgTA.GetData(e.Row, e.Col)))
+                        strCodigoMon = cmdTipoCambio.ExecuteScalar
 
-                    Me.fgTA.SetData(e.Row, 5, TipoCambioXe(strCodigoMon, Me.strCodigoMonEvento))
+                        Me.fgTA.SetData(e.Row, 5, TipoCambioXe(strCodigoMon, Me.strCodigoMonEvento))
+                    End If
 
                     cnEvento.Close()
 

@@ -219,10 +219,12 @@ Partial Public Class frmCierreEdit
                         strSql = strSql & "mon_id = @mon_id"
                         ' Column 5 gets the rate from the row's currency code to the event's
                         ' currency code, replacing any rate typed in earlier.
-                        cmd.Parameters.AddWithValue("@mon_id", CStr(fgExt.GetData(e.Row, e.Col)))
-                        cmd.CommandText = strSql
-                        mon_codigo = CStr(cmd.ExecuteScalar())
-                        fgExt.SetData(e.Row, 5, TipoCambioXe(mon_codigo, strCodigoMonEvento))
+                        If fgExt.GetDataDisplay(e.Row, e.Col).Length > 0 Then
+                            cmd.Parameters.AddWithValue("@mon_id", CStr(fgExt.GetData(e.Row, e.Col)))
+                            cmd.CommandText = strSql
+                            mon_codigo = CStr(cmd.ExecuteScalar())
+                            fgExt.SetData(e.Row, 5, TipoCambioXe(mon_codigo, strCodigoMonEvento))
+                        End If
                         Finally
                         cnn.Close()
                         End Try

@@ -380,11 +380,13 @@ Partial Public Class frmCierreEdit
                             strSql = strSql & "WHERE "
                             strSql = strSql & "mon_id = " & .GetData(e.Row, e.Col)
 
-                            sqlCmd.CommandText = strSql
-                            strMonVenta = CStr(sqlCmd.ExecuteScalar)
-                            ' The rate comes from TipoCambioXe, passed the row currency code first
-                            ' and the event currency code second.
-                            .SetData(e.Row, 5, TipoCambioXe(strMonVenta, strCodigoMonEvento))
+                            If .GetDataDisplay(e.Row, e.Col).Length > 0 Then
+                                sqlCmd.CommandText = strSql
+                                strMonVenta = CStr(sqlCmd.ExecuteScalar)
+                                ' The rate comes from TipoCambioXe, passed the row currency code first
+                                ' and the event currency code second.
+                                .SetData(e.Row, 5, TipoCambioXe(strMonVenta, strCodigoMonEvento))
+                            End If
                             Finally
                             sqlConn.Close()
                             End Try

@@ -142,13 +142,15 @@ Partial Public Class frmCierreEdit
                     strSelect += "mon_id = @mon_id"
 
                     Try
-                    cmd.CommandText = strSelect
-                    cmd.Parameters.AddWithValue("@mon_id", fgAlim.GetData(e.Row, e.Col))
-                    strMonedaEvento = CStr(cmd.ExecuteScalar())
+                    If fgAlim.GetDataDisplay(e.Row, e.Col).Length > 0 Then
+                        cmd.CommandText = strSelect
+                        cmd.Parameters.AddWithValue("@mon_id", fgAlim.GetData(e.Row, e.Col))
+                        strMonedaEvento = CStr(cmd.ExecuteScalar())
 
-                    ' TipoCambioXe is given the row's currency code and the event currency code,
-                    ' and its result replaces the rate whenever the row's currency changes.
-                    fgAlim.SetData(e.Row, 5, TipoCambioXe(strMonedaEvento, strCodigoMonEvento))
+                        ' TipoCambioXe is given the row's currency code and the event currency code,
+                        ' and its result replaces the rate whenever the row's currency changes.
+                        fgAlim.SetData(e.Row, 5, TipoCambioXe(strMonedaEvento, strCodigoMonEvento))
+                    End If
 
                     Finally
                         cn.Close()

@@ -46,6 +46,7 @@ Partial Public Class frmCierreEdit
                         cmd.Connection = cnn
                         Dim strSQL As String = ""
                         ' With no service shown, col 22 keeps its previous type id.
+                        Try
                         If fgSsn.GetDataDisplay(e.Row, e.Col).Length > 0 Then
                             strSQL = "SELECT tipserv_id FROM telrovik_agencia_servicio WHERE serv_id = @serv_id"
                             cmd.CommandText = strSQL
@@ -54,7 +55,9 @@ Partial Public Class frmCierreEdit
                             ' found, ExecuteScalar returns Nothing, which CDbl turns into 0.
                             fgSsn.SetData(e.Row, 22, CDbl(cmd.ExecuteScalar))
                         End If
-                        cnn.Close()
+                        Finally
+                            cnn.Close()
+                        End Try
                     End If
 
                 Case 4
@@ -69,6 +72,7 @@ Partial Public Class frmCierreEdit
                         strSQL += "moneda "
                         strSQL += "WHERE "
                         strSQL += "mon_id = @mon_id"
+                        Try
                         If fgSsn.GetDataDisplay(e.Row, e.Col).Length > 0 Then
                             cmd.CommandText = strSQL
                             cmd.Parameters.AddWithValue("@mon_id", fgSsn.GetData(e.Row, e.Col))
@@ -77,7 +81,9 @@ Partial Public Class frmCierreEdit
                             ' is stored in col 5 for CalculaTotalSsn.
                             fgSsn.SetData(e.Row, 5, TipoCambioXe(strCodigo, strCodigoMonEvento))
                         End If
-                        cnn.Close()
+                        Finally
+                            cnn.Close()
+                        End Try
                     End If
                 Case 13
                     ' Editing the percent switches back to percent mode, so col 14 gets

@@ -38,6 +38,7 @@ Partial Public Class frmCierreEdit
                         Dim cmdEdo As New SqlClient.SqlCommand
                         cmdEdo.Connection = cnEdo
                         Dim strSqlEdo As String = ""
+                        Try
                         If Me.fgTT.GetDataDisplay(e.Row, e.Col).Length > 0 Then
                             strSqlEdo = "SELECT tipserv_id FROM telrovik_agencia_servicio WHERE serv_id = @serv_id"
                             cmdEdo.CommandText = strSqlEdo
@@ -46,7 +47,9 @@ Partial Public Class frmCierreEdit
                             ' matches, Nothing converts to 0.
                             Me.fgTT.SetData(e.Row, 22, CDbl(cmdEdo.ExecuteScalar))
                         End If
-                        cnEdo.Close()
+                        Finally
+                            cnEdo.Close()
+                        End Try
                     End If
                 Case 4
                     Dim cnEdo As SqlClient.SqlConnection = DbConn()
@@ -61,6 +64,7 @@ Partial Public Class frmCierreEdit
                         strSqlEdo = strSqlEdo & "moneda "
                         strSqlEdo = strSqlEdo & "WHERE "
                         strSqlEdo = strSqlEdo & "mon_id = @mon_id"
+                        Try
                         If Me.fgTT.GetDataDisplay(e.Row, e.Col).Length > 0 Then
                             cmdEdo.CommandText = strSqlEdo
                             cmdEdo.Parameters.AddWithValue("@mon_id", Me.fgTT.GetData(e.Row, e.Col))
@@ -69,7 +73,9 @@ Partial Public Class frmCierreEdit
                             ' against the event currency code.
                             Me.fgTT.SetData(e.Row, 5, TipoCambioXe(strNomEdo, strCodigoMonEvento))
                         End If
-                        cnEdo.Close()
+                        Finally
+                            cnEdo.Close()
+                        End Try
                     End If
                 Case 13
                     ' The flag is kept per row. Editing % Servicio makes the service amount

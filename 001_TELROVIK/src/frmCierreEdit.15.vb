@@ -188,6 +188,7 @@ Partial Public Class frmCierreEdit
 
                     ' When serv_id has no match, ExecuteScalar returns Nothing and CDbl turns it
                     ' into 0 in column 22.
+                    Try
                     If Me.fgTA.GetDataDisplay(e.Row, e.Col).Length > 0 Then
                         '--- captura Tipo de servicio
                         strSQL = "SELECT tipserv_id FROM telrovik_agencia_servicio WHERE serv_id = @serv_id"
@@ -196,7 +197,9 @@ Partial Public Class frmCierreEdit
                         Me.fgTA.SetData(e.Row, 22, CDbl(cmdBuscaDatos.ExecuteScalar()))
                     End If
 
-                    cnEvento.Close()
+                    Finally
+                        cnEvento.Close()
+                    End Try
 
                 ' A change of currency refreshes the column 5 rate from the line's currency code
                 ' and the event's currency code. If no connection is available the old rate stays
@@ -222,6 +225,7 @@ Partial Public Class frmCierreEdit
                     strSQL = strSQL & "WHERE "
                     strSQL = strSQL & "mon_id = @mon_id"
 
+                    Try
                     If Me.fgTA.GetDataDisplay(e.Row, e.Col).Length > 0 Then
                         cmdTipoCambio.CommandText = strSQL
                         cmdTipoCambio.Parameters.AddWithValue("@mon_id", CStr(Me.fgTA.GetData(e.Row, e.Col)))
@@ -230,7 +234,9 @@ Partial Public Class frmCierreEdit
                         Me.fgTA.SetData(e.Row, 5, TipoCambioXe(strCodigoMon, Me.strCodigoMonEvento))
                     End If
 
-                    cnEvento.Close()
+                    Finally
+                        cnEvento.Close()
+                    End Try
 
                 ' Editing the percentage makes the sales commission follow it again. Editing the
                 ' amount in column 14 makes the typed amount stick.

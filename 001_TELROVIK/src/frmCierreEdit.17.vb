@@ -53,6 +53,7 @@ Partial Public Class frmCierreEdit
                     cmd.Connection = cnn
                     strSQL = ""
                     'El campo tipserv_id guarda informacion  
+                    Try
                     If fgOtr.GetDataDisplay(e.Row, e.Col).Length > 0 Then
                         ' Clearing the service cell skips this lookup and leaves the previous
                         ' value in hidden column 22.
@@ -65,7 +66,9 @@ Partial Public Class frmCierreEdit
                     End If
 
                     '//////////////////////////////////////////////////////////////////
-                    cnn.Close()
+                    Finally
+                        cnn.Close()
+                    End Try
 
                     'Obtiene el tipo de cambio
                 Case 4

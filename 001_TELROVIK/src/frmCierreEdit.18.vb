@@ -184,8 +184,8 @@ Partial Public Class frmCierreEdit
                         cmd.Connection = cnn
                         Dim strSql As String
                         strSql = ""
-                        ' If the service cell shows no text, columns 22 and 23 keep whatever
-                        ' values they had before.
+                        ' If the service cell shows no text, columns 22 and 23 are cleared, so
+                        ' columns 10 to 16 are no longer locked.
                         If fgExt.GetDataDisplay(e.Row, e.Col).Length > 0 Then
                             cmd.Parameters.AddWithValue("@serv_id", CStr(fgExt.GetData(e.Row, e.Col)))
                             strSql = "SELECT tipserv_id FROM telrovik_agencia_servicio WHERE serv_id = @serv_id"
@@ -196,6 +196,9 @@ Partial Public Class frmCierreEdit
                             strSql = "SELECT serv_solo_servicio FROM telrovik_agencia_servicio WHERE serv_id = @serv_id"
                             cmd.CommandText = strSql
                             fgExt.SetData(e.Row, 23, CBool(cmd.ExecuteScalar))
+                        Else
+                            fgExt.SetData(e.Row, 22, Nothing)
+                            fgExt.SetData(e.Row, 23, False)
                         End If
                         Finally
                         cnn.Close()

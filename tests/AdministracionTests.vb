@@ -5,7 +5,7 @@ Public Class AdministracionTests
     ''' <summary>An event with one quote (DK) of the seeded agency, as the request forms leave it.</summary>
     Private Shared Sub Evento(ByVal eventoId As Integer, ByVal dk As String)
         Ejecuta("INSERT INTO telrovik_agencia_evento (agencia_id, evento_id, evento_file, evento_fecha_captura, evento_nombre, evento_no_asistentes, ageusr_email, evento_estatus) VALUES (1, @p0, @p1, GETDATE(), @p2, 120, @p3, 1)", eventoId, "F" & eventoId, "Congreso " & dk, Correo)
-        Ejecuta("INSERT INTO telrovik_agencia_evento_cotizacion (agencia_id, evento_id, cot_id, cot_inciso, cot_fecha, cot_nombre_evento, cot_fecha_inicia, cot_fecha_termina, ageusr_email, cot_dk, cot_estatus) VALUES (1, @p0, 1, 1, GETDATE(), @p1, '20260310', '20260312', @p2, @p3, 2)", eventoId, "Cena " & dk, Correo, dk)
+        Ejecuta("INSERT INTO telrovik_agencia_evento_cotizacion (agencia_id, evento_id, cot_id, cot_inciso, cot_fecha, cot_nombre_evento, cot_fecha_inicia, cot_fecha_termina, ageusr_email, cot_dk, cot_estatus, cot_file) VALUES (1, @p0, 1, 1, GETDATE(), @p1, '20260310', '20260312', @p2, @p3, 2, @p4)", eventoId, "Cena " & dk, Correo, dk, "F" & eventoId & "-01")
     End Sub
 
     Private Shared Sub SolicitudPago(ByVal eventoId As Integer, ByVal folio As Integer, ByVal dk As String, ByVal monto As Decimal)

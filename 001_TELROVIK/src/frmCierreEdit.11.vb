@@ -88,12 +88,10 @@ Partial Public Class frmCierreEdit
                 Case 13
                     ' Editing the percent switches back to percent mode, so col 14 gets
                     ' recalculated.
-                    bModCantServ = False
                     fgSsn.Rows(e.Row).UserData = Nothing
                 Case 14 ' Si tiene el costo del servicio
                     ' Editing the amount keeps the typed value instead of recalculating it from
                     ' col 13.
-                    bModCantServ = True
                     fgSsn.Rows(e.Row).UserData = True
             End Select
         End If

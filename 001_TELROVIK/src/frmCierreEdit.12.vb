@@ -223,11 +223,9 @@ Partial Public Class frmCierreEdit
                     ' The row's UserData tells CalculaTotalAV whether to compute the service
                     ' amount from the percentage or keep the typed amount, and it holds for that
                     ' row until the other column is edited.
-                    bModCantServ = False
                     fgAV.Rows(e.Row).UserData = Nothing
 
                 Case 14 'cant servicio
-                    bModCantServ = True
                     fgAV.Rows(e.Row).UserData = True
 
             End Select

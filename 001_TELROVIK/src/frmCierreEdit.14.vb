@@ -81,10 +81,8 @@ Partial Public Class frmCierreEdit
                     ' The flag is kept per row. Editing % Servicio makes the service amount
                     ' follow the percentage, and editing the amount keeps the typed value.
                     ' The row recalculated later follows the last of these edits on it.
-                    bModCantServ = False
                     fgTT.Rows(e.Row).UserData = Nothing
                 Case 14
-                    bModCantServ = True
                     fgTT.Rows(e.Row).UserData = True
             End Select
 

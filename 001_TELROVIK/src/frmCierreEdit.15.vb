@@ -242,12 +242,10 @@ Partial Public Class frmCierreEdit
                 ' amount in column 14 makes the typed amount stick.
                 Case 13
 
-                    bModCantServ = False
                     Me.fgTA.Rows(e.Row).UserData = Nothing
 
                 Case 14
 
-                    bModCantServ = True
                     Me.fgTA.Rows(e.Row).UserData = True
 
             End Select

@@ -105,10 +105,8 @@ Partial Public Class frmCierreEdit
                     ' Editing the amount in column 14 sets the flag so the typed amount is kept.
                     ' The flag is kept in the row's UserData, so the last of these edits on a row
                     ' decides the mode for that row's later recalculations.
-                    bModCantServ = False
                     fgOtr.Rows(e.Row).UserData = Nothing
                 Case 14
-                    bModCantServ = True
                     fgOtr.Rows(e.Row).UserData = True
             End Select
         End If

@@ -235,10 +235,8 @@ Partial Public Class frmCierreEdit
                 Case 13
                     ' Records which of columns 13 and 14 was edited last: False for 13, True for
                     ' 14.
-                    bModCantServ = False
                     fgExt.Rows(e.Row).UserData = Nothing
                 Case 14
-                    bModCantServ = True
                     fgExt.Rows(e.Row).UserData = True
             End Select
         End If

@@ -16,7 +16,6 @@ Partial Public Class frmCierreEdit
     Dim strCodigoMonEvento As String = ""
     Dim intConsecutivo As Integer = 0
     Dim strReferencia As String = ""
-    Dim bModCantServ As Boolean = False
     Dim strFileSoporte As String = ""
     Dim strPathFileSoporte As String = ""
     Dim bDescargarSoporte As Boolean = False

@@ -137,8 +137,6 @@ Partial Class frmCierreEdit
         strCodigoMonEvento = ""
         strReferencia = ""
 
-        bModCantServ = False
-
         For Each objCtrl In ipDatosGenerales.Items
             Select Case objCtrl.GetType().Name
                 Case "InputTextBox"

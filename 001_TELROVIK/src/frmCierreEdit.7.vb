@@ -394,10 +394,8 @@ Partial Public Class frmCierreEdit
                     Case 13       'Colocó porcentaje de servicio
                         ' The flag records whether the service charge was last set by percentage
                         ' (False) or by amount (True).
-                        bModCantServ = False
                         .Rows(e.Row).UserData = Nothing
                     Case 14       'Edita el servicio
-                        bModCantServ = True
                         .Rows(e.Row).UserData = True
                 End Select
             End If

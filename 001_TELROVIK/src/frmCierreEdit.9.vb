@@ -157,10 +157,8 @@ Partial Public Class frmCierreEdit
                     End Try
 
                 Case 13
-                    bModCantServ = False
                     fgAlim.Rows(e.Row).UserData = Nothing
                 Case 14
-                    bModCantServ = True
                     fgAlim.Rows(e.Row).UserData = True
             End Select
         End If

@@ -85,13 +85,11 @@ Partial Public Class frmCotizacionEdit
 
                 Case 13 '% servicio
                     ' Marks the service amount as derived from the percentage from now on.
-                    bModCantServ = False
                     fgSsn.Rows(e.Row).UserData = False
 
                 Case 14 'Servicio
                     ' Marks the service amount as typed by hand, so the percentage no longer
                     ' overwrites it.
-                    bModCantServ = True
                     fgSsn.Rows(e.Row).UserData = True
 
 

@@ -234,10 +234,8 @@ Partial Public Class frmCotizacionEdit
                 ' Editing the service percentage makes the amount follow the percentage again.
                 ' Editing the amount itself makes the typed amount win.
                 Case 13
-                    bModCantServ = False
                     fgAV.Rows(e.Row).UserData = False
                 Case 14
-                    bModCantServ = True
                     fgAV.Rows(e.Row).UserData = True
 
             End Select

@@ -86,11 +86,9 @@ Partial Public Class frmCotizacionEdit
                     End Try
 
                 Case 13 'Flag modificación cantidades de servicio
-                    bModCantServ = False
                     fgTT.Rows(e.Row).UserData = False
 
                 Case 14 'Flag modificación cantidades de Servicio
-                    bModCantServ = True
                     fgTT.Rows(e.Row).UserData = True
 
                 Case Else

@@ -289,13 +289,11 @@ Partial Public Class frmCotizacionEdit
                 Case 13
 
                     ' Editing the service percent switches the calculation back to percent mode.
-                    bModCantServ = False
                     fgTA.Rows(e.Row).UserData = False
 
                 Case 14
 
                     ' Typing a service charge amount makes it override the percent.
-                    bModCantServ = True
                     fgTA.Rows(e.Row).UserData = True
 
             End Select

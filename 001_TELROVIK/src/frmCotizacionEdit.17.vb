@@ -174,10 +174,8 @@ Partial Public Class frmCotizacionEdit
                 ' Editing the percentage makes the service charge percentage based, while editing
                 ' the amount in column 14 keeps the typed value.
                 Case 13
-                    bModCantServ = False
                     fgOtr.Rows(e.Row).UserData = False
                 Case 14
-                    bModCantServ = True
                     fgOtr.Rows(e.Row).UserData = True
             End Select
         End If

@@ -14,7 +14,6 @@ Partial Public Class frmCotizacionEdit
     Private bDesaprobar As Boolean = False
     Private bExisteDk As Boolean = False
     Private strDkEvento As String = ""
-    Private bModCantServ As Boolean = False
 #End Region
 
     Public Sub New()

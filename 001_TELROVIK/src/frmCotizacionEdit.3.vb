@@ -187,7 +187,6 @@ Partial Public Class frmCotizacionEdit
         bNueva = True
         bExisteDk = False
         strDkEvento = ""
-        bModCantServ = False
 
         'Limpiar los datos del evento
         Dim component As Object

@@ -64,10 +64,8 @@ Partial Public Class frmCotizacionEdit
                     ' The row's UserData keeps the mode for that row only. Editing the service
                     ' percentage or the service amount sets it for every later recalculation of
                     ' the row, until column 13 or 14 is edited again.
-                    bModCantServ = False
                     fgHosp.Rows(e.Row).UserData = False
                 Case 14
-                    bModCantServ = True
                     fgHosp.Rows(e.Row).UserData = True
             End Select
         End If

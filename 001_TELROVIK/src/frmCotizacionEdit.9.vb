@@ -229,10 +229,8 @@ Partial Public Class frmCotizacionEdit
                     End If
 
                 Case 13
-                     bModCantServ = False   'Se modificó el Porcentaje del servicio Linea 2266
                      fgAlim.Rows(e.Row).UserData = False
                 Case 14
-                     bModCantServ = True   'Se modificó la cantidad del servicio Linea 2266
                      fgAlim.Rows(e.Row).UserData = True
 
             End Select

@@ -215,7 +215,9 @@ Public Class OperacionTests
     Public Sub ImagenesGuardarYBorrarLasRechazaLaLicenciaDelFtp()
         Evento(1406)
         Ejecuta("INSERT INTO telrovik_agencia_evento_imagen (agencia_id, evento_id, cot_id, imagen_id, imagen_ruta) VALUES (1, 1406, 1, 1, @p0)", "salon.jpg")
-        Dim archivo As String = IO.Path.Combine(IO.Path.GetTempPath(), "foto1406.jpg")
+        ' Mono's file dialogs make thumbnails of the images in the folder they list, and can hang
+        ' when one closes meanwhile: the image stays out of the folder the dialogs list, and goes.
+        Dim archivo As String = IO.Path.Combine(IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "imagenes")).FullName, "foto1406.jpg")
         IO.File.WriteAllBytes(archivo, New Byte() {1, 2, 3})
         Dim f As New frmImagenes With {.CatId = 23}
         MuestraConEvento(f, 1406)
@@ -236,5 +238,6 @@ Public Class OperacionTests
         Assert.Equal(1, CInt(Ejecuta("SELECT COUNT(*) FROM telrovik_agencia_evento_imagen WHERE evento_id = 1406")))
         Assert.Equal(3, f.fgImg.Rows.Count)
         f.Close()
+        IO.File.Delete(archivo)
     End Sub
 End Class

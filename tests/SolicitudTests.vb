@@ -1,6 +1,14 @@
 ' Payment and collection requests (Solicitar Pagos, Solicitar Cobros) and their listings, on an
 ' approved quotation of the test's own, with the agency linked to the back office.
 Public Class SolicitudTests
+    Implements IDisposable
+
+    ''' <summary>Clears the event each test selected, so the tests that follow open no form on it.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        dblSelEveId = 0
+        dblSelCotId = 0
+        bSelCotAprobada = False
+    End Sub
 
     ''' <summary>An event with its approved quotation, client and venue, selected as the ribbon does.</summary>
     Private Shared Sub Evento(ByVal eve As Integer)

@@ -176,11 +176,7 @@ Partial Public Class frmCotizacionEdit
                                     cmdBO.Parameters.AddWithValue("@sub_evento", txtSubEvento.Text)
                                     cmdBO.Parameters.AddWithValue("@nombre_evento", txtNombreEvento.Text)
                                     cmdBO.Parameters.AddWithValue("@cte_id", strCteBOId)
-                                    Try
-                                        cmdBO.ExecuteScalar()
-                                    Catch ex As Exception
-                                        Throw
-                                    End Try
+                                    cmdBO.ExecuteScalar()
                                 End If
                                 Finally
                                     cnBO.Close()
@@ -259,11 +255,7 @@ Partial Public Class frmCotizacionEdit
                                 cmdBO.Parameters.AddWithValue("@sub_evento", txtSubEvento.Text)
                                 cmdBO.Parameters.AddWithValue("@nombre_evento", txtNombreEvento.Text)
                                 cmdBO.Parameters.AddWithValue("@cte_id", strCteBOId)
-                                Try
-                                    cmdBO.ExecuteScalar()
-                                Catch ex As Exception
-                                    Throw
-                                End Try
+                                cmdBO.ExecuteScalar()
                             End If
                             Finally
                                 cnBO.Close()

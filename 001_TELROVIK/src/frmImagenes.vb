@@ -109,17 +109,19 @@ Public Class frmImagenes
             sqlAgrega = New SqlDataAdapter
             dtDatos = New DataTable
             sqlAgrega.SelectCommand = sqlComm
-            sqlAgrega.Fill(dtDatos)
+            Try
+                sqlAgrega.Fill(dtDatos)
 
-            ' Binding rebuilds the columns. Column indexes 0 to 2 follow the SELECT order: id,
-            ' path, mark.
-            fgImg.DataSource = dtDatos
+                ' Binding rebuilds the columns. Column indexes 0 to 2 follow the SELECT order: id,
+                ' path, mark.
+                fgImg.DataSource = dtDatos
 
-            'Ajusta la apariencia de la lista
-            ConfiguraListado(False)
-
-            'Cierra la conexion con la BD
-            sqlConn.Close()
+                'Ajusta la apariencia de la lista
+                ConfiguraListado(False)
+            Finally
+                'Cierra la conexion con la BD
+                sqlConn.Close()
+            End Try
         End If
     End Sub
 
@@ -203,7 +205,11 @@ Public Class frmImagenes
                 sqlReg.Close()
 
             Catch ex As Exception
-
+                bCargado = False
+                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", _
+                                "ERROR", _
+                                MessageBoxButtons.OK, _
+                                MessageBoxIcon.Error)
             End Try
             sqlConn.Close()
 
@@ -212,6 +218,8 @@ Public Class frmImagenes
                 biGuardar.Visible = True
 
                 ObtieneInformacion(dblEveId, dblCotId)
+            Else
+                biGuardar.Visible = False
             End If
         End If
     End Sub
@@ -270,6 +278,8 @@ Public Class frmImagenes
     ''' from the grid.
     ''' </summary>
     Private Sub biDelImg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles biDelImg.Click
+        If fgImg.Row < 1 OrElse fgImg.Row >= fgImg.Rows.Count Then Exit Sub
+
         'Si la fila seleccionada ya ha estado en la BD, entonces eliminarla en la BD.
         If fgImg.GetData(fgImg.Row, 2) = 0 Then
             ' Each failed step below exits before the grid row is removed, so the row stays
@@ -658,6 +668,8 @@ Public Class frmImagenes
 
             'Cierra la conexion con la BD
             sqlConn.Close()
+
+            ObtieneInformacion(dblEveId, dblCotId)
 
             MessageBox.Show("La información se guardó correctamente!", _
                             "INFORMACION GUARDADA", _

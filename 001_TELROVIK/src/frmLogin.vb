@@ -306,7 +306,7 @@ Public Class frmLogin
                                 Try
                                     strUsrCentroCostoId = CStr(cmdBO.ExecuteScalar) & ""
                                 Catch ex As Exception
-                                    strUsrCentroCosto = ""
+                                    strUsrCentroCostoId = ""
                                 End Try
 
                                 sQuery = "SELECT TOP 1 a.cencos_iniciales "
@@ -343,12 +343,14 @@ Public Class frmLogin
                                 Try
                                     Dim rs2 As SqlDataReader = cmdBO.ExecuteReader()
                                     Do While rs2.Read()
-                                        mapCtasBanco.Add(rs2.Item("cc_numero"), rs2.Item("cb_nombre_banco"))
+                                        mapCtasBanco(rs2.Item("cc_numero")) = rs2.Item("cb_nombre_banco")
                                     Loop
                                     rs2.Close()
                                 Catch ex As Exception
 
                                 End Try
+
+                                cnxBO.Close()
 
                             End If
                         End If

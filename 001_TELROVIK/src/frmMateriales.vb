@@ -86,7 +86,11 @@ Public Class frmMateriales
             dbDAdapt.SelectCommand = dbComm
             'generamos el dataset
             dbDSet = New DataSet
-            dbDAdapt.Fill(dbDSet, "Clasificacion")
+            Try
+                dbDAdapt.Fill(dbDSet, "Clasificacion")
+            Finally
+                dbConexion.Close()
+            End Try
 
             'Llenamos el combobox
             cmbClasificacion.ValueMember = "mat_clasificacion"
@@ -147,7 +151,11 @@ Public Class frmMateriales
             Dim dtaMat As New SqlClient.SqlDataAdapter
             Dim dtMat As New DataTable
             dtaMat.SelectCommand = dbComm
-            dtaMat.Fill(dtMat)
+            Try
+                dtaMat.Fill(dtMat)
+            Finally
+                dbConexion.Close()
+            End Try
 
             fgMat.DataSource = dtMat
             ' Binding rebuilds the columns, so the mat_id column is hidden again and the widths
@@ -206,17 +214,19 @@ Public Class frmMateriales
                 ' return none, bExisteDatos stays False.
                 While dblReader.Read()
                     bExisteDatos = True
-                    txtDK.Text = dblReader.Item("cot_dk")
-                    txtDKGM.Text = dblReader.Item("cot_dkgm")
-                    txtNombreEvento.Text = dblReader.Item("evento_nombre")
-                    txtSubEvento.Text = dblReader.Item("cot_nombre_evento")
+                    txtDK.Text = dblReader.Item("cot_dk") & ""
+                    txtDKGM.Text = dblReader.Item("cot_dkgm") & ""
+                    txtNombreEvento.Text = dblReader.Item("evento_nombre") & ""
+                    txtSubEvento.Text = dblReader.Item("cot_nombre_evento") & ""
                     ' Dates are always shown as dd/MM/yyyy, whatever the system culture is.
                     txtFechaIni.Text = Format(CDate(dblReader.Item("cot_fecha_inicia")), "dd/MM/yyyy")
                     txtFechaFin.Text = Format(CDate(dblReader.Item("cot_fecha_termina")), "dd/MM/yyyy")
-                    txtCliente.Text = dblReader.Item("cliente_razon_social")
+                    txtCliente.Text = dblReader.Item("cliente_razon_social") & ""
                 End While
                 dblReader.Close()
             Catch ex As Exception
+                bExisteDatos = False
+                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             dbConexion.Close()

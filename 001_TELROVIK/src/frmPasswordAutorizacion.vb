@@ -31,12 +31,16 @@ Public Class frmPasswordAutorizacion
             cmdTemp.CommandText = strSQL
             cmdTemp.Parameters.AddWithValue("@password", txtPassword.Text)
 
-            If CInt(cmdTemp.ExecuteScalar) = 0 Then
-                bPasswordOk = False
-            Else
-                bPasswordOk = True
-            End If
-            cnTELROVIK.Close()
+            Try
+                If CInt(cmdTemp.ExecuteScalar) = 0 Then
+                    bPasswordOk = False
+                Else
+                    bPasswordOk = True
+                End If
+            Finally
+                cmdTemp.Dispose()
+                cnTELROVIK.Close()
+            End Try
 
             If bPasswordOk = False Then
                 MessageBox.Show("El password ingresado es incorrecto.", "PASSWORD INCORRECTO", MessageBoxButtons.OK, MessageBoxIcon.Stop)

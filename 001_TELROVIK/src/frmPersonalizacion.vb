@@ -289,13 +289,21 @@ Public Class frmPersonalizacion
 
         If Len(ofdImagen.FileName) > 0 Then
             strArchivo = ofdImagen.FileName
-            imgLogo.Tag = strArchivo
-
             Dim fs As New FileStream(strArchivo, FileMode.Open, FileAccess.Read, FileShare.Read)
-            imgLogo.Image = System.Drawing.Image.FromStream(fs)
-            imgLogo.ImageScaling = C1.Win.C1InputPanel.InputImageScaling.AutoSize
+            Try
+                ' The image is copied into a bitmap so that it no longer depends on the stream.
+                Using imgArchivo As System.Drawing.Image = System.Drawing.Image.FromStream(fs)
+                    imgLogo.Image = New System.Drawing.Bitmap(imgArchivo)
+                End Using
+            Catch ex As Exception
+                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            Finally
+                fs.Close()
+            End Try
 
-            fs.Close()
+            imgLogo.Tag = strArchivo
+            imgLogo.ImageScaling = C1.Win.C1InputPanel.InputImageScaling.AutoSize
         End If
     End Sub
 
@@ -346,12 +354,23 @@ Public Class frmPersonalizacion
 
             ' An empty Tag means no new logo was picked, so the stored logo is left unchanged.
             If Len(imgLogo.Tag) > 0 Then
-                fcImagen = New FileInfo(imgLogo.Tag)
-                Dim bytes(Convert.ToInt32(fcImagen.Length)) As Byte
+                Dim bytes() As Byte = Nothing
+                Try
+                    fcImagen = New FileInfo(imgLogo.Tag)
+                    ReDim bytes(Convert.ToInt32(fcImagen.Length) - 1)
 
-                fsImagen = New FileStream(imgLogo.Tag, FileMode.Open, FileAccess.Read, FileShare.Read)
-                iTexto = fsImagen.Read(bytes, 0, Convert.ToInt32(fcImagen.Length))
-                fsImagen.Close()
+                    fsImagen = New FileStream(imgLogo.Tag, FileMode.Open, FileAccess.Read, FileShare.Read)
+                    Try
+                        iTexto = fsImagen.Read(bytes, 0, Convert.ToInt32(fcImagen.Length))
+                    Finally
+                        fsImagen.Close()
+                    End Try
+                Catch ex As Exception
+                    Tran.Rollback()
+                    cnn.Close()
+                    MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    Exit Sub
+                End Try
 
                 cmd.Parameters.Clear()
                 cmd.CommandText = "UPDATE agencia SET [agencia_logo] = @logo WHERE agencia_id = " & dblAgSel

@@ -216,6 +216,8 @@ Public Class CatalogoTests
         Dim clave = CDec(f.txtIdProveedor.Text)
         Assert.Equal(True, Ejecuta("SELECT prov_cliente FROM proveedor WHERE agencia_id = 1 AND prov_id = @p0", clave))
         Assert.Equal(1, Ejecuta("SELECT COUNT(*) FROM proveedor WHERE agencia_id = 2 AND prov_razon_social = @p0", "HOTELERA DEL CARIBE SA"))
+        Usuario(Sub() Pulsa(f, "Guardar"), "Yes")
+        Guardado()
         Assert.Equal(2, Ejecuta("SELECT COUNT(*) FROM cliente WHERE cliente_razon_social = @p0", "HOTELERA DEL CARIBE SA"))
         f.Close()
 
@@ -223,9 +225,11 @@ Public Class CatalogoTests
         g.Show()
         Assert.Equal("HOTEL CARIBE", g.txtNombreComercial.Text)
         g.txtNombreComercial.Text = "HOTEL CARIBE PLAYA"
-        Usuario(Sub() Pulsa(g, "Guardar"), "Yes", "No")
+        Usuario(Sub() Pulsa(g, "Guardar"), "Yes")
         Guardado()
         Assert.Equal("HOTEL CARIBE PLAYA", Ejecuta("SELECT prov_nombre_comercial FROM proveedor WHERE agencia_id = 1 AND prov_id = @p0", clave))
+        Assert.Equal(True, Ejecuta("SELECT prov_cliente FROM proveedor WHERE agencia_id = 1 AND prov_id = @p0", clave))
+        Assert.Equal(2, Ejecuta("SELECT COUNT(*) FROM cliente WHERE cliente_razon_social = @p0", "HOTELERA DEL CARIBE SA"))
         Assert.Equal(1, Ejecuta("SELECT prov_estatus FROM proveedor WHERE agencia_id = 1 AND prov_id = @p0", clave))
         g.Close()
         End Using

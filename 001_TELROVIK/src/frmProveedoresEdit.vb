@@ -251,6 +251,7 @@ Public Class frmProveedoresEdit
                     Else
                         chbEstatus.Checked = False
                     End If
+                    chbProvCliente.Checked = CBool(sqlDatos("prov_cliente"))
                     txtBanco.Text = sqlDatos("prov_banco")
                     txtCuenta.Text = sqlDatos("prov_cuenta")
                     txtClabe.Text = sqlDatos("prov_clabe")
@@ -444,6 +445,7 @@ Public Class frmProveedoresEdit
                         dblIdCliente = cmdPIM.ExecuteScalar
 
                     Catch objError
+                        Clave = 0
                         trsBegin.Rollback()
                         dbPIM.Close()
                         MessageBox.Show("Ocurrió el siguiente error: '" & objError.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -528,6 +530,7 @@ Public Class frmProveedoresEdit
                             dblRegId = cmdPIM.ExecuteScalar
 
                         Catch objError
+                            Clave = 0
                             trsBegin.Rollback()
                             dbPIM.Close()
                             MessageBox.Show("Ocurrió el siguiente error: '" & objError.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -605,6 +608,7 @@ Public Class frmProveedoresEdit
                                     dblIdProvCliente = cmdPIM.ExecuteScalar
 
                                 Catch objError
+                                    Clave = 0
                                     trsBegin.Rollback()
                                     dbPIM.Close()
                                     MessageBox.Show("Ocurrió el siguiente error: '" & objError.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -696,7 +700,7 @@ Public Class frmProveedoresEdit
                 Else
                     strSQL = strSQL & ",prov_estatus = 0"
                 End If
-                If blnAltaCliente Then
+                If blnAltaCliente Or chbProvCliente.Checked Then
                     strSQL = strSQL & ",prov_cliente = 1"
                 Else
                     strSQL = strSQL & ",prov_cliente = 0"
@@ -800,6 +804,7 @@ Public Class frmProveedoresEdit
 
             'FINALIZAMOS Y CERRAMOS LA CONEXION
             trsBegin.Commit()
+            If blnAltaCliente Then chbProvCliente.Checked = True
             ' The commit is reached only when every statement above succeeded. Any earlier failure
             ' has already rolled back and returned.
             dbPIM.Close()

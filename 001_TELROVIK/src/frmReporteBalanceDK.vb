@@ -34,7 +34,12 @@ Public Class frmReporteBalanceDK
         myConnectionInfo.Password = "YOUR_DB_PASSWORD"
         myConnectionInfo.ServerName = strServidor
 
-        ' Each click builds a new report document, replacing the one the viewer showed before.
+        ' Each click builds a new report document, closing and replacing the one the viewer showed before.
+        If Me.rdReport IsNot Nothing Then
+            Me.crvBalance.ReportSource = Nothing
+            Me.rdReport.Close()
+            Me.rdReport.Dispose()
+        End If
         Me.rdReport = New rptBalance
         Me.rdReport.Refresh()
         Dim reportFields As ParameterFieldDefinitions = Me.rdReport.DataDefinition.ParameterFields
@@ -71,6 +76,15 @@ Public Class frmReporteBalanceDK
             myTableLogonInfo.ConnectionInfo = myConnectionInfo
             myTable.ApplyLogOnInfo(myTableLogonInfo)
         Next
+    End Sub
+
+    Private Sub frmReporteBalanceDK_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        If Me.rdReport IsNot Nothing Then
+            Me.crvBalance.ReportSource = Nothing
+            Me.rdReport.Close()
+            Me.rdReport.Dispose()
+            Me.rdReport = Nothing
+        End If
     End Sub
 
     Private Sub biCerrar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles biCerrar.Click

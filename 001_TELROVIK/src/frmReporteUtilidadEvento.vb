@@ -74,7 +74,7 @@ Public Class frmReporteUtilidadEvento
                 End While
 
             Catch exError As Exception
-
+                MessageBox.Show(exError.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             sqlConn.Close()
@@ -325,17 +325,23 @@ Public Class frmReporteUtilidadEvento
 
             cmdComm.CommandText = strSQL
 
-            dtAdapter.SelectCommand = cmdComm
-            dtAdapter.Fill(dtTable)
+            Try
 
-            fgRep.DataSource = dtTable
-            ' Binding replaces the grid columns, so the captions and hidden columns are set again.
-            ' This assumes the view returns its columns in this index order.
-            ConfiguraReporte(False)
+                dtAdapter.SelectCommand = cmdComm
+                dtAdapter.Fill(dtTable)
 
-            fgRep.AutoSizeCols()
+                fgRep.DataSource = dtTable
+                ' Binding replaces the grid columns, so the captions and hidden columns are set again.
+                ' This assumes the view returns its columns in this index order.
+                ConfiguraReporte(False)
 
-            sqlConn.Close()
+                fgRep.AutoSizeCols()
+
+            Catch exError As Exception
+                MessageBox.Show(exError.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Finally
+                sqlConn.Close()
+            End Try
 
         End If
 
@@ -347,7 +353,7 @@ Public Class frmReporteUtilidadEvento
         sfdExportar.FilterIndex = 1
         sfdExportar.Filter = "Archivos de excel (*.xls)|*.xls"
         sfdExportar.AddExtension = True
-        sfdExportar.ShowDialog()
+        If sfdExportar.ShowDialog() <> DialogResult.OK Then Exit Sub
 
         If Len(sfdExportar.FileName) > 0 Then
             ' IncludeFixedCells writes the header captions into the sheet as well.

@@ -74,9 +74,11 @@ Partial Public Class frmRooming
 
                 Do While dr.Read
                     ' The service office text is both key and shown value, so the cell stores the
-                    ' text itself. Two equal texts would throw on Add, since ORDER BY does not
+                    ' text itself. A repeated text is added only once, since ORDER BY does not
                     ' remove duplicates.
-                    ldOfiServ.Add(dr("cteda3_informacion"), dr("cteda3_informacion"))
+                    If Not ldOfiServ.Contains(dr("cteda3_informacion")) Then
+                        ldOfiServ.Add(dr("cteda3_informacion"), dr("cteda3_informacion"))
+                    End If
                 Loop
                 dr.Close()
 
@@ -99,7 +101,7 @@ Partial Public Class frmRooming
                 Loop
 
             Catch ex As Exception
-
+                System.Windows.Forms.MessageBox.Show(ex.Message)
             End Try
             Conn.Close()
         End If
@@ -150,6 +152,9 @@ Partial Public Class frmRooming
         ' from dtFechaIn, so case n keeps columns 14 to 13+n and hides the rest up to 23. For
         ' example, 3 nights shows columns 14, 15 and 16 and hides 17 to 23. Zero, negative or more
         ' than ten nights falls to Case Else and hides all ten.
+        For iCol As Integer = 14 To 23
+            fgRoom.Cols.Item(iCol).Visible = True
+        Next
         Select Case intNoches
             Case 1
                 fgRoom.Cols.Item(15).Visible = False
@@ -278,8 +283,8 @@ Partial Public Class frmRooming
                 fgRoom.Cols.Item(22).Caption = DateAdd(DateInterval.Day, 8, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 8, dtFechaIn).Day
                 fgRoom.Cols.Item(23).Caption = DateAdd(DateInterval.Day, 9, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 9, dtFechaIn).Day
             Case Else
-                ' The night columns are only set to hidden in this Select, never shown again. A
-                ' column hidden by an earlier call stays hidden.
+                ' The night columns are shown again before this Select, so a column hidden by an
+                ' earlier call does not stay hidden.
                 fgRoom.Cols.Item(14).Visible = False
                 fgRoom.Cols.Item(15).Visible = False
                 fgRoom.Cols.Item(16).Visible = False

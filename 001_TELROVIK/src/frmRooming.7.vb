@@ -62,6 +62,7 @@ Partial Public Class frmRooming
                 ' with no rows.
                 For intRenglon = 1 To fgRoom.Rows.Count - 1
 
+                    Try
                     strSQL = "INSERT INTO telrovik_agencia_evento_rooming "
                     ' Parameter names repeat on every row, so the collection is cleared first.
                     ' Otherwise the second row would add duplicate names.
@@ -142,7 +143,6 @@ Partial Public Class frmRooming
                     cmd.Parameters.AddWithValue("@hotel", txtHotel.Text & "")
 
                     cmd.CommandText = strSQL
-                    Try
                         cmd.ExecuteScalar()
                     Catch ex As Exception
                         trans.Rollback()
@@ -184,6 +184,7 @@ Partial Public Class frmRooming
 
                 For intRenglon = 1 To fgRoom.Rows.Count - 1
 
+                    Try
                     strSQL = "INSERT INTO telrovik_agencia_evento_rooming "
                     cmd.Parameters.Clear()
                     strSQL += "VALUES("
@@ -253,7 +254,6 @@ Partial Public Class frmRooming
                     cmd.Parameters.AddWithValue("@hotel", txtHotel.Text & "")
 
                     cmd.CommandText = strSQL
-                    Try
                         cmd.ExecuteScalar()
                     Catch ex As Exception
                         trans.Rollback()

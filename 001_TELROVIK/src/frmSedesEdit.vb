@@ -126,7 +126,7 @@ Public Class frmSedesEdit
             strSQL += "productocat_id = " & CatId
             dbComm.CommandText = strSQL
 
-            ' An error anywhere in this block leaves the panel partly built and shows no message.
+            ' An error anywhere in this block leaves the panel partly built and shows the error.
             ' The connection is still closed afterwards.
             Try
                 'Ejecución del Query
@@ -348,6 +348,7 @@ Public Class frmSedesEdit
                 End If
 
             Catch ex As Exception
+                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             'Cierre de la conexión
@@ -563,7 +564,7 @@ Public Class frmSedesEdit
                                 Case "InputTextBox"
                                     Dim txtCampo As C1.Win.C1InputPanel.InputTextBox = itemPanel
                                     If txtCampo.Name = drReg.GetName(i) Then
-                                        txtCampo.Text = drReg(i)
+                                        txtCampo.Text = If(drReg.IsDBNull(i), "", CStr(drReg(i)))
                                     End If
                                 Case "InputComboBox"
                                     Dim cmbCombo As C1.Win.C1InputPanel.InputComboBox = itemPanel
@@ -650,7 +651,7 @@ Public Class frmSedesEdit
                                 Case "InputTextBox"
                                     Dim txtCampo As C1.Win.C1InputPanel.InputTextBox = itemPanel
                                     If txtCampo.Name = drReg.GetName(i) Then
-                                        txtCampo.Text = drReg(i)
+                                        txtCampo.Text = If(drReg.IsDBNull(i), "", CStr(drReg(i)))
                                     End If
                                 Case "InputComboBox"
                                     Dim cmbCombo As C1.Win.C1InputPanel.InputComboBox = itemPanel
@@ -1132,6 +1133,7 @@ Public Class frmSedesEdit
                     Next
 
                     'Query para modificación
+                    strSQL = strSQL.Replace("SET ,", "SET ")
                     strSQL = strSQL & " WHERE "
                     ' The agencia_id condition limits the update to a row of the agency in
                     ' dblAgSel, matching the filter used when the record was loaded.
@@ -1182,6 +1184,7 @@ Public Class frmSedesEdit
                     strSQL += "information_schema.columns a,"
                     strSQL += "dbo.columna_descripcion b "
                     strSQL += "WHERE "
+                    strSQL += "a.TABLE_NAME = b.coldesc_tabla AND "
                     strSQL += "a.COLUMN_NAME = b.coldesc_nombre AND "
                     strSQL += "a.TABLE_NAME = '" & strTabla & "' "
                     strSQL += "ORDER BY "
@@ -1363,7 +1366,7 @@ Public Class frmSedesEdit
                             Case "InputTextBox"
                                 Dim txtCampo As C1.Win.C1InputPanel.InputTextBox = itemPanel
                                 If txtCampo.Name = strCampoId Then
-                                    txtCampo.Text = Clave
+                                    ClaveStr = txtCampo.Text
                                     Exit For
                                 End If
                         End Select
@@ -1522,6 +1525,7 @@ Public Class frmSedesEdit
                     Next
 
                     'Query para modificación
+                    strSQL = strSQL.Replace("SET ,", "SET ")
                     strSQL = strSQL & " WHERE "
                     strSQL = strSQL & "agencia_id = " & dblAgSel & " AND "
                     ' In text-key mode the key in the WHERE clause is passed as a parameter on the

@@ -499,16 +499,16 @@ Partial Public Class frmSolicitudCobro
                     '-- Prefactura
                     If CInt(dr.Item("solcob_estatus")) = 2 Then
 
-                        ' Status 2 marks the request as invoiced and loads the invoice date and
+                        ' Status 2 marks the request as invoiced and loads the invoice
                         ' reference. Any other status clears the reference.
                         Me.chbFacturada.Checked = True
-                        Me.dtFechaCaptura.Value = dr.Item("solcob_fecha_factura")
+                        Me.dtFechaCaptura.Value = dr.Item("solcob_fecha_captura")
                         Me.txtReferenciaFactura.Text = dr.Item("solcob_referencia_factura")
 
                     Else
 
                         Me.chbFacturada.Checked = False
-                        Me.dtFechaCaptura.Value = Now
+                        Me.dtFechaCaptura.Value = dr.Item("solcob_fecha_captura")
                         Me.txtReferenciaFactura.Text = ""
 
                     End If
@@ -602,6 +602,8 @@ Partial Public Class frmSolicitudCobro
 
             Catch ex As Exception
 
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+
             End Try
 
             cnn.Close()
@@ -646,8 +648,9 @@ Partial Public Class frmSolicitudCobro
             cmd.CommandText = strSQL
             cmd.Parameters.Clear()
             cmd.Parameters.AddWithValue("@agencia_id", modTELROVIK.dblAgSel)
-            cmd.Parameters.AddWithValue("@evento_id", modTELROVIK.dblSelEveId)
-            cmd.Parameters.AddWithValue("@cot_id", modTELROVIK.dblSelCotId)
+            cmd.Parameters.AddWithValue("@evento_id", dblEvId)
+            cmd.Parameters.AddWithValue("@cot_id", dblId)
+            bCierreEntregado = CBool(cmd.ExecuteScalar())
 
             If (IsDBNull(bCierreEntregado) = False) Then
 
@@ -718,6 +721,9 @@ Partial Public Class frmSolicitudCobro
                 dr.Close()
 
             Catch ex As Exception
+
+                bEncontrado = False
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             End Try
 

@@ -34,6 +34,7 @@ Partial Public Class frmSolicitudCobro
                 "ORDER BY mon_nombre ASC"
 
             ' Ejecuta la busqueda
+            Try
             cmd.Connection = cnn
             cmd.CommandText = strSQL
             dta = New SqlDataAdapter
@@ -55,8 +56,10 @@ Partial Public Class frmSolicitudCobro
                 cmbMoneda.SelectedValue = dblAgMoneda
             End If
 
+            Finally
             ' Cierra la conexion
             cnn.Close()
+            End Try
         End If
     End Sub
 
@@ -512,6 +515,7 @@ Partial Public Class frmSolicitudCobro
             strSQL = strSQL & "a.solcobbit_fecha DESC"
 
             ' Ejecuta la busqueda
+            Try
             cmd.Connection = cnn
             cmd.CommandText = strSQL
             dta = New SqlDataAdapter
@@ -530,8 +534,10 @@ Partial Public Class frmSolicitudCobro
             ' Auto ajusta las columnas
             fgBit.AutoSizeCols()
 
+            Finally
             ' Cierra la conexion
             cnn.Close()
+            End Try
         End If
     End Sub
 End Class

@@ -47,7 +47,9 @@ Partial Public Class frmSolicitudCobro
         Dim strCteCiudad As String = ""
         Dim strCteEstado As String = ""
         Dim strCtePais As String = ""
+        Dim cnnBOt As SqlConnection = Nothing
 
+        Try
         If bAgLigarBO = True Then
             sSQL = "SELECT mon_codigo FROM moneda WHERE mon_id = " & CStr(cmbMoneda.SelectedValue)
             cmd.CommandText = sSQL
@@ -247,8 +249,7 @@ Partial Public Class frmSolicitudCobro
                 Exit Sub
             End Try
 
-            If bAgLigarBO = True And strClaveBO.Length > 0 Then
-                Dim cnnBOt As SqlConnection
+            If bAgLigarBO = True And Len(strClaveBO) > 0 Then
                 Dim cmdBOt As SqlCommand
 
                 cnnBOt = DbBO()
@@ -504,6 +505,10 @@ Partial Public Class frmSolicitudCobro
 
                     ' Ahora sí, los servicios y los impuestos
                     Dim intFilas As Integer
+                    Dim dblTipoCambio As Double = 1
+                    If IsNumeric(txtTipoCambio.Text) = True AndAlso CDbl(txtTipoCambio.Text) <> 0 Then
+                        dblTipoCambio = CDbl(txtTipoCambio.Text)
+                    End If
                     intFilas = 0
                     intConta = 0
                     For i = 1 To fgServ.Rows.Count - 1
@@ -539,9 +544,9 @@ Partial Public Class frmSolicitudCobro
                             sSQL &= ",'" & Format(Now(), "yyyyMMdd") & "'"
                             sSQL &= ",'" & Format(Now(), "yyyyMMdd") & "'"
                             sSQL &= ",@tarifa"
-                            sSQL &= "," & CDbl(fgServ.GetData(i, 1)) / CDbl(txtTipoCambio.Text)
+                            sSQL &= "," & CDbl(fgServ.GetData(i, 1)) / dblTipoCambio
                             sSQL &= "," & (CDbl(fgServ.GetData(i, 3)) + CDbl(fgServ.GetData(i, 8)))
-                            sSQL &= "," & (CDbl(fgServ.GetData(i, 3)) + CDbl(fgServ.GetData(i, 8))) / CDbl(txtTipoCambio.Text)
+                            sSQL &= "," & (CDbl(fgServ.GetData(i, 3)) + CDbl(fgServ.GetData(i, 8))) / dblTipoCambio
                             sSQL &= ",0"
                             sSQL &= ",@mon_id"
                             sSQL &= ",'N')"
@@ -603,7 +608,7 @@ Partial Public Class frmSolicitudCobro
                             sSQL &= ",1"
                             sSQL &= ",@imp_id"
                             sSQL &= ",@monto"
-                            sSQL &= "," & CDbl(fgServ.GetData(i, 3)) / CDbl(txtTipoCambio.Text)
+                            sSQL &= "," & CDbl(fgServ.GetData(i, 3)) / dblTipoCambio
                             sSQL &= ")"
                             cmdBOt.CommandText = sSQL
                             cmdBOt.Parameters.Clear()
@@ -633,7 +638,7 @@ Partial Public Class frmSolicitudCobro
                             sSQL &= ",2"
                             sSQL &= ",@imp_id"
                             sSQL &= ",@monto"
-                            sSQL &= "," & CDbl(fgServ.GetData(i, 8)) / CDbl(txtTipoCambio.Text)
+                            sSQL &= "," & CDbl(fgServ.GetData(i, 8)) / dblTipoCambio
                             sSQL &= ")"
                             cmdBOt.CommandText = sSQL
                             cmdBOt.Parameters.Clear()
@@ -840,6 +845,14 @@ Partial Public Class frmSolicitudCobro
         Catch ex As Exception
             trn.Rollback()
             cnn.Close()
+            MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End Try
+        Catch ex As Exception
+            If bEsNuevo = True Then Clave = 0
+            If Not trn.Connection Is Nothing Then trn.Rollback()
+            cnn.Close()
+            If Not cnnBOt Is Nothing Then cnnBOt.Close()
             MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End Try

@@ -249,10 +249,10 @@ Partial Public Class frmSolicitudPago
                 Me.fgBit.AutoSizeCols()
 
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
-            ' Query failures are dropped silently. The form keeps whatever was filled before the
+            ' Query failures are reported with a message. The form keeps whatever was filled before the
             ' failure, and the connection is still closed here.
             cnn.Close()
 
@@ -299,6 +299,7 @@ Partial Public Class frmSolicitudPago
             StrSql += "evento_id = " & modTELROVIK.dblSelEveId & " AND "
             StrSql += "cot_id = " & modTELROVIK.dblSelCotId
             cmd.CommandText = StrSql
+            bCierre = CBool(cmd.ExecuteScalar)
 
             If Not IsDBNull(bCierre) Then
                 If bCierre = True Then
@@ -360,7 +361,7 @@ Partial Public Class frmSolicitudPago
                 dr.Close()
 
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             cnn.Close()
@@ -523,7 +524,7 @@ Partial Public Class frmSolicitudPago
                 dr.Close()
 
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             cnn.Close()

@@ -42,6 +42,7 @@ Partial Public Class frmSolicitudPago
         Dim dblOrdenId As Double
         Dim dblOrdComplementaria As Double
         Dim strCvePrefBo As String
+        Dim TransBO As SqlClient.SqlTransaction = Nothing
 
         '### SE VALIDA QUE SE TENGA POR LO MENOS UN RUBRO CAPTURADO
         If chbHospedaje.Checked = False And chbAlimentos.Checked = False And chbSesion.Checked = False And chbAudioVideo.Checked = False And chbTTerrestre.Checked = False And chbTAereo.Checked = False And chbOtro.Checked = False Then
@@ -229,6 +230,10 @@ Partial Public Class frmSolicitudPago
                         ' This back-office connection is used only to read the id. A second one is
                         ' opened for the copy further down.
                         cnExiste.Close()
+                    Else
+                        Trans.Rollback()
+                        myConn.Close()
+                        Exit Sub
                     End If
                 Else
                     '#########################################################
@@ -469,7 +474,7 @@ Partial Public Class frmSolicitudPago
                 '######################################################
                 '##### APUNTAMOS EL PAGO EN BO
                 '######################################################
-                If bAgLigarBO = True And strCveProvBo.Length > 0 Then
+                If bAgLigarBO = True And Len(strCveProvBo) > 0 Then
 
                     ' The copy is written on a separate back-office connection that is not
                     ' enlisted in Trans. It runs only after the main insert has succeeded.
@@ -747,6 +752,8 @@ Partial Public Class frmSolicitudPago
                         strQuery = strQuery & ",@factura)"
                         scm.Parameters.AddWithValue("@factura", txtFacturaPagar.Text)
 
+                        TransBO = cnExiste.BeginTransaction
+                        scm.Transaction = TransBO
                         scm.CommandText = strQuery
                         Try
                             scm.ExecuteScalar()
@@ -758,9 +765,8 @@ Partial Public Class frmSolicitudPago
                             Exit Sub
                         End Try
 
-                        ' The back-office connection is closed only after the copy succeeds. The
-                        ' failure path above closes it as well.
-                        cnExiste.Close()
+                        ' The back-office copy stays uncommitted, with its connection open, until the
+                        ' main transaction commits. The failure path above closes it as well.
                     End If
                 End If
             Else
@@ -943,6 +949,11 @@ Partial Public Class frmSolicitudPago
             Try
                 cmd.ExecuteScalar()
             Catch ex As Exception
+                If bNuevoRegistro = True Then Clave = 0
+                If TransBO IsNot Nothing Then
+                    TransBO.Rollback()
+                    cnExiste.Close()
+                End If
                 Trans.Rollback()
                 myConn.Close()
                 MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -985,6 +996,11 @@ Partial Public Class frmSolicitudPago
 
                         cmd.ExecuteScalar()
                     Catch ex As Exception
+                        If bNuevoRegistro = True Then Clave = 0
+                        If TransBO IsNot Nothing Then
+                            TransBO.Rollback()
+                            cnExiste.Close()
+                        End If
                         Trans.Rollback()
                         myConn.Close()
                         MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -1022,6 +1038,11 @@ Partial Public Class frmSolicitudPago
             Try
                 cmd.ExecuteScalar()
             Catch ex As Exception
+                If bNuevoRegistro = True Then Clave = 0
+                If TransBO IsNot Nothing Then
+                    TransBO.Rollback()
+                    cnExiste.Close()
+                End If
                 Trans.Rollback()
                 myConn.Close()
                 MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -1032,6 +1053,10 @@ Partial Public Class frmSolicitudPago
             ' been written. Until then, a failure leaves none of them in the main database.
             Trans.Commit()
             myConn.Close()
+            If TransBO IsNot Nothing Then
+                TransBO.Commit()
+                cnExiste.Close()
+            End If
 
             ' Clave keeps the id after the commit, so the next save on this form takes the update
             ' branch.

@@ -8,6 +8,8 @@ Partial Public Class frmSolicitudPago
         Dim dbCmd As SqlClient.SqlCommand
         Dim dbTran As SqlClient.SqlTransaction
         Dim strSQL As String
+        Dim dbConnBO As SqlClient.SqlConnection = Nothing
+        Dim dbTranBO As SqlClient.SqlTransaction = Nothing
 
         dbConexion = DbConn()
         If dbConexion Is Nothing Then Exit Sub
@@ -44,12 +46,14 @@ Partial Public Class frmSolicitudPago
         If bAgLigarBO = True Then
             ' The back-office update uses its own connection outside dbTran. A failure there rolls
             ' back the main update.
-            Dim dbConnBO As SqlClient.SqlConnection = DbBO()
+            dbConnBO = DbBO()
             ' If DbBO returns Nothing, the back-office step is skipped and the cancellation goes
             ' on.
             If Not dbConnBO Is Nothing Then
                 Dim dbCmdBO As New SqlClient.SqlCommand
+                dbTranBO = dbConnBO.BeginTransaction
                 dbCmdBO.Connection = dbConnBO
+                dbCmdBO.Transaction = dbTranBO
 
                 strSQL = "UPDATE solicitud_pago SET solpag_estatus = 0 WHERE solpag_id = @solpag_id"
                 dbCmdBO.CommandText = strSQL
@@ -101,12 +105,16 @@ Partial Public Class frmSolicitudPago
         Catch ex As Exception
             dbTran.Rollback()
             dbConexion.Close()
+            If Not dbTranBO Is Nothing Then dbTranBO.Rollback()
+            If Not dbConnBO Is Nothing Then dbConnBO.Close()
             MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End Try
 
         dbTran.Commit()
         dbConexion.Close()
+        If Not dbTranBO Is Nothing Then dbTranBO.Commit()
+        If Not dbConnBO Is Nothing Then dbConnBO.Close()
 
         ' This runs only after the commit succeeds.
         ActualizaBitacora()

@@ -194,6 +194,8 @@ Public Class frmTraslados
                 Loop
                 SqlDR1.Close()
             Catch ex As Exception
+                blnExisteEvento = False
+                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
             ' This connection is closed before ObtieneInformacion opens its own.
             SqlCnn.Close()
@@ -248,6 +250,7 @@ Public Class frmTraslados
                 Loop
                 SqlDR1.Close()
             Catch ex As Exception
+                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
             SqlCnn.Close()
         End If
@@ -277,7 +280,7 @@ Public Class frmTraslados
                     ' Difference = agency count minus client count. For example, 40 agency and 35
                     ' client gives 5. Column 15 is filled only here, since BeforeEdit blocks
                     ' typing in it.
-                    fgTras.SetData(e.Row, 15, CInt(fgTras.GetData(e.Row, 14)) - CInt(fgTras.GetData(e.Row, 13)))
+                    If Not IsDBNull(fgTras.GetData(e.Row, 13)) AndAlso Not IsDBNull(fgTras.GetData(e.Row, 14)) Then fgTras.SetData(e.Row, 15, CInt(fgTras.GetData(e.Row, 14)) - CInt(fgTras.GetData(e.Row, 13)))
             End Select
         End If
     End Sub
@@ -300,6 +303,7 @@ Public Class frmTraslados
                 ' Clearing restarts the names at @p0 for each row. Each statement then carries
                 ' exactly its own 41 parameters: 37 in SET (columns 1-14 and 16-38) and 4 in
                 ' WHERE.
+                Try
                 cmd.Parameters.Clear()
                 strSQL = "UPDATE ecool_traslado_evento "
                 strSQL += "SET "
@@ -355,7 +359,6 @@ Public Class frmTraslados
                 ' limits each update to the row loaded for the current quote.
                 strSQL += "traslado_id = " & AgregaParametro(cmd, fgTras.GetData(iReg, 0))
                 cmd.CommandText = strSQL
-                Try
                     ' All rows share one transaction. A failure on any row rolls back the rows
                     ' already updated in this save, so the save is all or nothing.
                     cmd.ExecuteScalar()

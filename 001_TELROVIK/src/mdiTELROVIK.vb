@@ -245,6 +245,7 @@ Public Class mdiTELROVIK
                     Dim cmdTELROVIK As New SqlCommand
                     Dim sSQL As String = ""
                     cmdTELROVIK.Connection = cnTELROVIK
+                    Try
 
                     'ESTATUS COTIACION
                     sSQL = "SELECT cot_estatus FROM telrovik_agencia_evento_cotizacion WHERE "
@@ -290,7 +291,9 @@ Public Class mdiTELROVIK
                         rbtnSolCobros.Enabled = True
                         rbtnSolPagos.Enabled = True
                     End If
-                    cnTELROVIK.Close()
+                    Finally
+                        cnTELROVIK.Close()
+                    End Try
                 End If
         End Select
     End Sub
@@ -416,8 +419,8 @@ Public Class mdiTELROVIK
 
     Private Sub rbtnSoporteRemoto_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbtnSoporteRemoto.Click
         Dim strPC As String = My.Computer.Name
-        ' The user name, machine name, agency and email are placed directly in the query string
+        ' The user name, machine name, agency and email are escaped and placed in the query string
         ' opened in Internet Explorer.
-        System.Diagnostics.Process.Start("iexplore", "https://secure.logmeinrescue.com/Customer/Download.aspx?EntryID=ENTRY_ID_PLACEHOLDER&name=" & strUsrNombre & "(" & strPC & ")&comment1=" & strAgRazonSocial & "&comment2=" & strUsrEmail)
+        System.Diagnostics.Process.Start("iexplore", "https://secure.logmeinrescue.com/Customer/Download.aspx?EntryID=ENTRY_ID_PLACEHOLDER&name=" & Uri.EscapeDataString(If(strUsrNombre, "")) & "(" & Uri.EscapeDataString(If(strPC, "")) & ")&comment1=" & Uri.EscapeDataString(If(strAgRazonSocial, "")) & "&comment2=" & Uri.EscapeDataString(If(strUsrEmail, "")))
     End Sub
 End Class

@@ -153,14 +153,17 @@ Module modTELROVIK
             Dim strSql As String = ""
             strSql = "SELECT pais_id, pais_nombre FROM pais"
             cms.CommandText = strSql
-            rdr = cms.ExecuteReader
-            While rdr.Read
-                ' Keys are boxed Doubles, so lookups must pass a Double; a boxed Integer never
-                ' equals one. Add throws on a repeated id.
-                mapPais.Add(CDbl(rdr("pais_id")), rdr("pais_nombre"))
-            End While
-            rdr.Close()
-            conn.Close()
+            Try
+                rdr = cms.ExecuteReader
+                While rdr.Read
+                    ' Keys are boxed Doubles, so lookups must pass a Double; a boxed Integer never
+                    ' equals one. Add throws on a repeated id.
+                    mapPais.Add(CDbl(rdr("pais_id")), rdr("pais_nombre"))
+                End While
+            Finally
+                If rdr IsNot Nothing Then rdr.Close()
+                conn.Close()
+            End Try
             Return mapPais
         Else
             Return Nothing
@@ -180,12 +183,15 @@ Module modTELROVIK
             Dim strSql As String = ""
             strSql = "SELECT edo_id, edo_nombre FROM estado WHERE pais_id = " & dblPaisId
             cms.CommandText = strSql
-            rdr = cms.ExecuteReader
-            While rdr.Read
-                mapEst.Add(CDbl(rdr("edo_id")), rdr("edo_nombre"))
-            End While
-            rdr.Close()
-            conn.Close()
+            Try
+                rdr = cms.ExecuteReader
+                While rdr.Read
+                    mapEst.Add(CDbl(rdr("edo_id")), rdr("edo_nombre"))
+                End While
+            Finally
+                If rdr IsNot Nothing Then rdr.Close()
+                conn.Close()
+            End Try
             Return mapEst
         Else
             Return Nothing
@@ -202,12 +208,15 @@ Module modTELROVIK
             Dim strSql As String = ""
             strSql = "SELECT cd_id, cd_nombre FROM ciudad WHERE pais_id = " & dblPaisId & " AND edo_id = " & dblEdoId
             cms.CommandText = strSql
-            rdr = cms.ExecuteReader
-            While rdr.Read
-                mapCd.Add(CDbl(rdr("cd_id")), rdr("cd_nombre"))
-            End While
-            rdr.Close()
-            conn.Close()
+            Try
+                rdr = cms.ExecuteReader
+                While rdr.Read
+                    mapCd.Add(CDbl(rdr("cd_id")), rdr("cd_nombre"))
+                End While
+            Finally
+                If rdr IsNot Nothing Then rdr.Close()
+                conn.Close()
+            End Try
             Return mapCd
         Else
             Return Nothing

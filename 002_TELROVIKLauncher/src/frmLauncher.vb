@@ -24,6 +24,13 @@ Public Class frmLauncher
 
     End Sub
 
+    Private Sub MostrarArchivoDescarga(ByVal strNombre As String)
+
+        pbaDescarga.Value = 0
+        lblArchivoDescarga.Text = strNombre
+
+    End Sub
+
     Public Function DbConn() As SqlConnection
 
         Dim Conex As SqlConnection
@@ -134,7 +141,7 @@ Public Class frmLauncher
                 End If
 
             Catch ex As Exception
-
+                MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             Conx.Close()
@@ -149,14 +156,18 @@ Public Class frmLauncher
 
     Private Sub bgwDescarga_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgwDescarga.DoWork
 
+        Dim Conx As SqlConnection = Nothing
+        Dim Rs As SqlDataReader = Nothing
+        Dim Response As System.Net.HttpWebResponse = Nothing
+        Dim LocalStream As FileStream = Nothing
+
         Try
 
-            Dim Conx As SqlConnection = DbConn()
+            Conx = DbConn()
 
             If Conx IsNot Nothing Then
 
                 Dim Cmd As New SqlCommand
-                Dim Rs As SqlDataReader
                 Dim strQuery As String
 
                 Cmd.Connection = Conx
@@ -191,14 +202,12 @@ Public Class frmLauncher
 
                 While Rs.Read
 
-                    pbaDescarga.Value = 0
-                    lblArchivoDescarga.Text = Rs("prodverarch_nombre_descarga")
+                    Me.Invoke(New Action(Of String)(AddressOf MostrarArchivoDescarga), Rs("prodverarch_nombre_descarga").ToString())
 
                     Dim strDirDescarga As String = RutaInstalacion(Rs("prodverarch_directorio_descarga").ToString())
                     Dim strArchivoDescarga As String = RutaInstalacion(Rs("prodverarch_directorio_descarga").ToString() & Rs("prodverarch_nombre_descarga").ToString())
 
                     Dim Request As System.Net.HttpWebRequest
-                    Dim Response As System.Net.HttpWebResponse
 
                     'Obtengo las propiedades del archivo remoto ( La URL del archivo a descargar, tamaño,
                     'tipo de dato, fecha de creación del archivo, etc. )
@@ -228,7 +237,7 @@ Public Class frmLauncher
                     End If
 
                     'Accedemos al archivo local donde se guarda el archivo remoto
-                    Dim LocalStream As FileStream = New FileStream(strArchivoDescarga, FileMode.Create)
+                    LocalStream = New FileStream(strArchivoDescarga, FileMode.Create)
 
                     Dim bytesSoFar As Integer = 0
 
@@ -262,7 +271,8 @@ Public Class frmLauncher
                         bytesSoFar += dataRead
                         'percent sirve para mover la ProgressBar pbaDescarga.
 
-                        Dim percent As Short = CDbl(bytesSoFar) * 100 / remoteFileLength
+                        Dim percent As Short = 0
+                        If remoteFileLength > 0 Then percent = CDbl(bytesSoFar) * 100 / remoteFileLength
 
                         Me.Invoke(delChangeTexts, remoteFileLength, bytesSoFar, percent, speed)
 
@@ -309,10 +319,17 @@ Public Class frmLauncher
 
                 Conx.Close()
 
+                e.Result = True
+
             End If
 
         Catch ex As Exception
             MessageBox.Show(ex.Message)
+        Finally
+            If LocalStream IsNot Nothing Then LocalStream.Close()
+            If Response IsNot Nothing Then Response.Close()
+            If Rs IsNot Nothing Then Rs.Close()
+            If Conx IsNot Nothing Then Conx.Close()
         End Try
 
     End Sub
@@ -321,6 +338,12 @@ Public Class frmLauncher
                                                          ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgwDescarga.RunWorkerCompleted
 
         Try
+
+            If e.Error IsNot Nothing OrElse e.Cancelled OrElse Not True.Equals(e.Result) Then
+                lblLeyenda.Text = "No se pudo completar la actualización"
+                lblLeyenda.Visible = True
+                Return
+            End If
 
             SaveSetting("TELROVIK", "TELROVIK", "Version", strVersion)
             SaveSetting("TELROVIK", "TELROVIK", "FechaUA", Format(Now, "dd/MM/yyyy HH:mm"))

@@ -296,8 +296,8 @@ Partial Public Class frmSolicitudPago
 
             StrSql = "SELECT ISNULL(cierre_entregado ,0) FROM telrovik_agencia_evento_cierre WHERE "
             StrSql += "agencia_id = " & modTELROVIK.dblAgSel & " AND "
-            StrSql += "evento_id = " & modTELROVIK.dblSelEveId & " AND "
-            StrSql += "cot_id = " & modTELROVIK.dblSelCotId
+            StrSql += "evento_id = " & dblEveId & " AND "
+            StrSql += "cot_id = " & dblCotId
             cmd.CommandText = StrSql
             bCierre = CBool(cmd.ExecuteScalar)
 

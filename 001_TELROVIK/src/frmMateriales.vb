@@ -235,6 +235,8 @@ Public Class frmMateriales
             If bExisteDatos Then
                 biGuardar.Visible = True
                 ClasificacionMaterial()
+            Else
+                biGuardar.Visible = False
             End If
         End If
     End Sub

@@ -739,6 +739,10 @@ Partial Public Class frmSolicitudCobro
                 Me.tabSolicitudCobro.Enabled = True
                 Me.tabSolicitudCobro.SelectedTab = tpDatosGenerales
 
+            Else
+
+                Me.biGuardar.Visible = False
+
             End If
 
         End If

@@ -383,6 +383,8 @@ Partial Public Class frmSolicitudPago
                 'Saca el Tab de Solicitud de Cobro/Pago al frente
                 Me.tabSolicitudPago.SelectedTab = tpDatosGenerales
 
+            Else
+                biGuardar.Visible = False
             End If
 
         End If

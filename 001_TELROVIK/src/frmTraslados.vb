@@ -203,6 +203,8 @@ Public Class frmTraslados
                 ' Saving becomes available only once a quote has been found and loaded.
                 biGuardar.Visible = True
                 ObtieneInformacion(dblEveId, dblCotId)
+            Else
+                biGuardar.Visible = False
             End If
         End If
 

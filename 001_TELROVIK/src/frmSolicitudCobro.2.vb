@@ -657,6 +657,7 @@ Partial Public Class frmSolicitudCobro
                 If bCierreEntregado = True Then
 
                     MessageBox.Show("El cierre de este evento ya fue entregado. No podrá ingresar nuevas solicitudes de pago o de cobro.", "CIERRE ENTREGADO", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Me.biGuardar.Visible = False
                     cnn.Close()
                     Exit Sub
 

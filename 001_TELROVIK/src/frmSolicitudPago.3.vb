@@ -304,6 +304,7 @@ Partial Public Class frmSolicitudPago
             If Not IsDBNull(bCierre) Then
                 If bCierre = True Then
                     MessageBox.Show("El cierre de este evento ya fue entregado. No podrá ingresar nuevas solicitudes de pago o de cobro.", "CIERRE ENTREGADO", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    biGuardar.Visible = False
                     cnn.Close()
                     Exit Sub
                 End If

@@ -48,6 +48,7 @@ Partial Public Class frmSolicitudCobro
         Dim strCteEstado As String = ""
         Dim strCtePais As String = ""
         Dim cnnBOt As SqlConnection = Nothing
+        Dim trnBO As SqlTransaction = Nothing
 
         Try
         If bAgLigarBO = True Then
@@ -104,6 +105,10 @@ Partial Public Class frmSolicitudCobro
                         Exit Sub
                     End Try
                     cnnBO.Close()
+                Else
+                    trn.Rollback()
+                    cnn.Close()
+                    Exit Sub
                 End If
             Else
                 ' Conseguir el dato para la solicitud en e-CO
@@ -256,6 +261,9 @@ Partial Public Class frmSolicitudCobro
                 If Not cnnBOt Is Nothing Then
                     cmdBOt = New SqlCommand
                     cmdBOt.Connection = cnnBOt
+                    ' The back-office copy stays uncommitted until the main transaction commits.
+                    trnBO = cnnBOt.BeginTransaction
+                    cmdBOt.Transaction = trnBO
 
                     Dim strMonedaBO As String = ""
                     Dim strProvId As String = ""
@@ -655,7 +663,6 @@ Partial Public Class frmSolicitudCobro
                             End Try
                         End If
                     Next
-                    cnnBOt.Close()
                 End If
             End If      ' termina la vinculación
         Else
@@ -754,6 +761,8 @@ Partial Public Class frmSolicitudCobro
         Try
             cmd.ExecuteScalar()
         Catch ex As Exception
+            If bEsNuevo = True Then Clave = 0
+            If Not cnnBOt Is Nothing Then cnnBOt.Close()
             trn.Rollback()
             cnn.Close()
             MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -813,6 +822,8 @@ Partial Public Class frmSolicitudCobro
                 Try
                     cmd.ExecuteScalar()
                 Catch ex As Exception
+                    If bEsNuevo = True Then Clave = 0
+                    If Not cnnBOt Is Nothing Then cnnBOt.Close()
                     trn.Rollback()
                     cnn.Close()
                     MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -843,6 +854,8 @@ Partial Public Class frmSolicitudCobro
         Try
             cmd.ExecuteScalar()
         Catch ex As Exception
+            If bEsNuevo = True Then Clave = 0
+            If Not cnnBOt Is Nothing Then cnnBOt.Close()
             trn.Rollback()
             cnn.Close()
             MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -860,6 +873,10 @@ Partial Public Class frmSolicitudCobro
         ' Commitear y salir
         trn.Commit()
         cnn.Close()
+        If Not trnBO Is Nothing Then
+            trnBO.Commit()
+            cnnBOt.Close()
+        End If
 
         If bEsNuevo = True Then
             txtIdSolicitud.Text = Clave

@@ -389,6 +389,11 @@ Partial Public Class frmCotizacionEdit
         crConexion.Password = "YOUR_PASSWORD"
         crConexion.ServerName = strServidor
 
+        If Not rdReport Is Nothing Then
+            crvCotizacion.ReportSource = Nothing
+            rdReport.Close()
+            rdReport.Dispose()
+        End If
         rdReport = New rptCotizacion
         rdReport.Refresh()
 

@@ -408,6 +408,11 @@ Partial Public Class frmSolicitudCobro
         cnx.Password = "<PASSWORD>"
         cnx.ServerName = strServidor
 
+        If Not rdReport Is Nothing Then
+            crvSolicitud.ReportSource = Nothing
+            rdReport.Close()
+            rdReport.Dispose()
+        End If
         ' Crea el objeto
         rdReport = New rptSolicitudCobro
         ' The parameter values are applied after this Refresh.

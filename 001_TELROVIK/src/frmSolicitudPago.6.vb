@@ -33,6 +33,11 @@ Partial Public Class frmSolicitudPago
         cnx.DatabaseName = "corponline"
         cnx.ServerName = strServidor
 
+        If Not rdReport Is Nothing Then
+            crvSolicitud.ReportSource = Nothing
+            rdReport.Close()
+            rdReport.Dispose()
+        End If
         rdReport = New rptSolicitudPago
         rdReport.Refresh()
 

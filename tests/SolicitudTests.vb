@@ -235,15 +235,33 @@ Public Class SolicitudTests
         Assert.Equal(160D, CDec(EjecutaBO("SELECT solcobimp_monto FROM solicitud_cobro_impuesto WHERE solcob_id = @p0 AND solcobimp_id = 1", folio)))
         f.Close()
 
+        Ejecuta("UPDATE telrovik_agencia_solicitud_cobro SET solcob_fecha_captura = '20260302' WHERE evento_id = 15104 AND solcob_id = @p0", folio)
         f = New frmSolicitudCobro With {.CatId = 15}
         f.Show()
         Usuario(Sub() Pulsa(f, "Consultar"), New Action(Of Form)(Sub(d) EligeFolio(d, folio)))
         Assert.Equal("SALON", f.fgServ.GetData(1, 0))
+        Assert.Equal(New Date(2026, 3, 2), f.dtFechaCaptura.Value.Date)
         Assert.Equal("CREACION DE LA SOLICITUD", f.fgBit.GetData(1, 2))
         Segundo()
         Usuario(Sub() Pulsa(f, "Cancelar"), "Yes")
         Assert.Equal(0D, CDec(Ejecuta("SELECT solcob_estatus FROM telrovik_agencia_solicitud_cobro WHERE evento_id = 15104 AND solcob_id = @p0", folio)))
         f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub CierreEntregadoNoAdmiteSolicitudes()
+        Evento(15107)
+        Ejecuta("INSERT INTO telrovik_agencia_evento_cierre (agencia_id, evento_id, cot_id, cierre_id, cierre_entregado) VALUES (1, 15107, 1, 15107, 1)")
+        Dim f As New frmSolicitudPago With {.CatId = 14}
+        Usuario(Sub() f.Show())
+        Assert.StartsWith("CIERRE ENTREGADO|", Assert.Single(Mensajes))
+        Assert.False(f.biGuardar.Visible)
+        f.Close()
+        Dim g As New frmSolicitudCobro With {.CatId = 15}
+        Usuario(Sub() g.Show())
+        Assert.StartsWith("CIERRE ENTREGADO|", Assert.Single(Mensajes))
+        Assert.False(g.biGuardar.Visible)
+        g.Close()
     End Sub
 
     <Fact>

@@ -284,4 +284,27 @@ Public Class SesionTests
             SaveSetting("TELROVIK", "TELROVIK", "Version", strAntes)
         End Try
     End Sub
+
+    ' A newer version whose file the host lacks: the installed version stays.
+    <Fact>
+    Public Sub LauncherConDescargaFallidaConservaLaVersion()
+        Dim strAntes = GetSetting("TELROVIK", "TELROVIK", "Version")
+        SaveSetting("TELROVIK", "TELROVIK", "Version", "1.0.1")
+        Ejecuta("INSERT INTO producto_version (producto_id, prodver_version, prodver_fecha, prodver_informacion) VALUES (3, '1.0.2', '20260101', 'Nueva')")
+        Ejecuta("INSERT INTO producto_version_archivo (producto_id, prodver_version, prodverarch_id, prodverarch_nombre_descarga, prodverarch_directorio_descarga, prodverarch_ruta_ftp) VALUES (3, '1.0.2', 1, 'FALTA.txt', '', 'http://www.files.example/telrovik/3/1.0.2/FALTA.txt')")
+        Try
+            Dim f As New TELROVIKLauncher.frmLauncher
+            Usuario(Sub()
+                        f.Show()
+                        Espera(Function() Not f.bgwDescarga.IsBusy)
+                    End Sub)
+            Assert.Equal("No se pudo completar la actualización", f.lblLeyenda.Text)
+            Assert.Equal("1.0.1", GetSetting("TELROVIK", "TELROVIK", "Version"))
+            f.Dispose()
+        Finally
+            Ejecuta("DELETE FROM producto_version_archivo WHERE prodver_version = '1.0.2'")
+            Ejecuta("DELETE FROM producto_version WHERE prodver_version = '1.0.2'")
+            SaveSetting("TELROVIK", "TELROVIK", "Version", strAntes)
+        End Try
+    End Sub
 End Class

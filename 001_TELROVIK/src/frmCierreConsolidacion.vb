@@ -408,11 +408,7 @@ Public Class frmCierreConsolidacion
         ciInforme.Password = "<DB_PASSWORD>"
         ciInforme.ServerName = "sqlserver.example,14330"
 
-        If Not rdReport Is Nothing Then
-            crvCotizacion.ReportSource = Nothing
-            rdReport.Close()
-            rdReport.Dispose()
-        End If
+        CierraReporte(crvCotizacion, rdReport)
         rdReport = New rptCierreConsolidado
         rdReport.Refresh()
 

@@ -389,11 +389,7 @@ Partial Public Class frmCotizacionEdit
         crConexion.Password = "YOUR_PASSWORD"
         crConexion.ServerName = strServidor
 
-        If Not rdReport Is Nothing Then
-            crvCotizacion.ReportSource = Nothing
-            rdReport.Close()
-            rdReport.Dispose()
-        End If
+        CierraReporte(crvCotizacion, rdReport)
         rdReport = New rptCotizacion
         rdReport.Refresh()
 

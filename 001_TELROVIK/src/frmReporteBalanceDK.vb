@@ -35,11 +35,7 @@ Public Class frmReporteBalanceDK
         myConnectionInfo.ServerName = strServidor
 
         ' Each click builds a new report document, closing and replacing the one the viewer showed before.
-        If Me.rdReport IsNot Nothing Then
-            Me.crvBalance.ReportSource = Nothing
-            Me.rdReport.Close()
-            Me.rdReport.Dispose()
-        End If
+        CierraReporte(Me.crvBalance, Me.rdReport)
         Me.rdReport = New rptBalance
         Me.rdReport.Refresh()
         Dim reportFields As ParameterFieldDefinitions = Me.rdReport.DataDefinition.ParameterFields
@@ -79,12 +75,8 @@ Public Class frmReporteBalanceDK
     End Sub
 
     Private Sub frmReporteBalanceDK_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
-        If Me.rdReport IsNot Nothing Then
-            Me.crvBalance.ReportSource = Nothing
-            Me.rdReport.Close()
-            Me.rdReport.Dispose()
-            Me.rdReport = Nothing
-        End If
+        CierraReporte(Me.crvBalance, Me.rdReport)
+        Me.rdReport = Nothing
     End Sub
 
     Private Sub biCerrar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles biCerrar.Click

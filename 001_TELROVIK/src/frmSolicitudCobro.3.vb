@@ -408,11 +408,7 @@ Partial Public Class frmSolicitudCobro
         cnx.Password = "<PASSWORD>"
         cnx.ServerName = strServidor
 
-        If Not rdReport Is Nothing Then
-            crvSolicitud.ReportSource = Nothing
-            rdReport.Close()
-            rdReport.Dispose()
-        End If
+        CierraReporte(crvSolicitud, rdReport)
         ' Crea el objeto
         rdReport = New rptSolicitudCobro
         ' The parameter values are applied after this Refresh.

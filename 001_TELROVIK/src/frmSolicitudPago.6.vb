@@ -33,11 +33,7 @@ Partial Public Class frmSolicitudPago
         cnx.DatabaseName = "corponline"
         cnx.ServerName = strServidor
 
-        If Not rdReport Is Nothing Then
-            crvSolicitud.ReportSource = Nothing
-            rdReport.Close()
-            rdReport.Dispose()
-        End If
+        CierraReporte(crvSolicitud, rdReport)
         rdReport = New rptSolicitudPago
         rdReport.Refresh()
 

@@ -258,4 +258,13 @@ Module modTELROVIK
             Return ""
         End Try
     End Function
+    ''' <summary>
+    ''' Takes a report document off its viewer, then closes and disposes it. Nothing is skipped.
+    ''' </summary>
+    Public Sub CierraReporte(ByVal crvVisor As CrystalDecisions.Windows.Forms.CrystalReportViewer, ByVal rdReporte As CrystalDecisions.CrystalReports.Engine.ReportDocument)
+        If rdReporte Is Nothing Then Exit Sub
+        crvVisor.ReportSource = Nothing
+        rdReporte.Close()
+        rdReporte.Dispose()
+    End Sub
 End Module

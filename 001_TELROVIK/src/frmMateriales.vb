@@ -99,9 +99,6 @@ Public Class frmMateriales
             ' SelectedIndexChanged could fire while SelectedValue is still a row object, and CInt
             ' would fail on it.
             cmbClasificacion.DataSource = dbDSet.Tables("Clasificacion")
-
-            'Cerrar conexion
-            dbConexion.Close()
         End If
     End Sub
 
@@ -161,8 +158,6 @@ Public Class frmMateriales
             ' Binding rebuilds the columns, so the mat_id column is hidden again and the widths
             ' are refit.
             ConfiguraListado(False)
-
-            dbConexion.Close()
         End If
     End Sub
 

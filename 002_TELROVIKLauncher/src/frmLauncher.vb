@@ -315,10 +315,6 @@ Public Class frmLauncher
 
                 End While
 
-                Rs.Close()
-
-                Conx.Close()
-
                 e.Result = True
 
             End If

@@ -71,7 +71,7 @@ case "${1:-}" in
         datos=${TELROVIK_DATOS:-$HOME/.telrovik}
         mkdir -p "$datos"
         servidores "$datos"
-        pantalla mono "$ROOT/001_TELROVIK/src/bin/Debug/net48/TELROVIK.exe"
+        pantalla mono "$ROOT/TELROVIK/src/bin/Debug/net48/TELROVIK.exe"
         ;;
     launcher)
         compila
@@ -82,14 +82,14 @@ case "${1:-}" in
         # file host as the newest version's download.
         instalado="/VELVERO Technology Company/TELROVIK"
         mkdir -p "$instalado" "$ROOT/stubs/Web/files/telrovik/3/1.0.1"
-        cp -r "$ROOT/001_TELROVIK/src/bin/Debug/net48/." "$instalado/"
-        cp "$ROOT/001_TELROVIK/src/bin/Debug/net48/TELROVIK.exe" "$ROOT/stubs/Web/files/telrovik/3/1.0.1/"
+        cp -r "$ROOT/TELROVIK/src/bin/Debug/net48/." "$instalado/"
+        cp "$ROOT/TELROVIK/src/bin/Debug/net48/TELROVIK.exe" "$ROOT/stubs/Web/files/telrovik/3/1.0.1/"
         servidores "$datos"
         # TELROVIK starts from the code's backslash path, from which Mono finds no assemblies
         # beside it: MONO_PATH names the folder. Iniciar ends the launcher: the servers stay up
         # while the TELROVIK it started runs.
         export MONO_PATH="$instalado"
-        pantalla bash -c 'mono "$1"; while pgrep -f "$2" > /dev/null; do sleep 1; done' _ "$ROOT/002_TELROVIKLauncher/src/bin/Debug/net48/TELROVIKLauncher.exe" "Company.TELROVIK.TELROVIK\.exe"
+        pantalla bash -c 'mono "$1"; while pgrep -f "$2" > /dev/null; do sleep 1; done' _ "$ROOT/TELROVIKLauncher/src/bin/Debug/net48/TELROVIKLauncher.exe" "Company.TELROVIK.TELROVIK\.exe"
         ;;
     *)
         echo "uso: $0 test | start | launcher" >&2

@@ -137,10 +137,10 @@ Partial Public Class frmRooming
         fgRoom.Cols.Item(11).Caption = "TIPO HABITACION"
         fgRoom.Cols.Item(11).DataMap = ldTipoHab
 
-        fgRoom.Cols.Item(12).Caption = "FECHA IN"
-        fgRoom.Cols.Item(12).DataType = GetType(System.DateTime)
-        fgRoom.Cols.Item(13).Caption = "FECHA OUT"
-        fgRoom.Cols.Item(13).DataType = GetType(System.DateTime)
+        fgRoom.Cols.Item(eColRoom.FechaIn).Caption = "FECHA IN"
+        fgRoom.Cols.Item(eColRoom.FechaIn).DataType = GetType(System.DateTime)
+        fgRoom.Cols.Item(eColRoom.FechaOut).Caption = "FECHA OUT"
+        fgRoom.Cols.Item(eColRoom.FechaOut).DataType = GetType(System.DateTime)
         ' Column 24 follows the last possible night column, 23. The night columns must stay within
         ' 14 to 23 for this index to hold.
         fgRoom.Cols.Item(24).Caption = "TOTAL NOCHES"
@@ -152,149 +152,149 @@ Partial Public Class frmRooming
         ' from dtFechaIn, so case n keeps columns 14 to 13+n and hides the rest up to 23. For
         ' example, 3 nights shows columns 14, 15 and 16 and hides 17 to 23. Zero, negative or more
         ' than ten nights falls to Case Else and hides all ten.
-        For iCol As Integer = 14 To 23
+        For iCol As Integer = eColRoom.D1 To eColRoom.D10
             fgRoom.Cols.Item(iCol).Visible = True
         Next
         Select Case intNoches
             Case 1
-                fgRoom.Cols.Item(15).Visible = False
-                fgRoom.Cols.Item(16).Visible = False
-                fgRoom.Cols.Item(17).Visible = False
-                fgRoom.Cols.Item(18).Visible = False
-                fgRoom.Cols.Item(19).Visible = False
-                fgRoom.Cols.Item(20).Visible = False
-                fgRoom.Cols.Item(21).Visible = False
-                fgRoom.Cols.Item(22).Visible = False
-                fgRoom.Cols.Item(23).Visible = False
+                fgRoom.Cols.Item(eColRoom.D2).Visible = False
+                fgRoom.Cols.Item(eColRoom.D3).Visible = False
+                fgRoom.Cols.Item(eColRoom.D4).Visible = False
+                fgRoom.Cols.Item(eColRoom.D5).Visible = False
+                fgRoom.Cols.Item(eColRoom.D6).Visible = False
+                fgRoom.Cols.Item(eColRoom.D7).Visible = False
+                fgRoom.Cols.Item(eColRoom.D8).Visible = False
+                fgRoom.Cols.Item(eColRoom.D9).Visible = False
+                fgRoom.Cols.Item(eColRoom.D10).Visible = False
 
                 ' Captions are the English DayOfWeek enum name plus the day of the month only, so
                 ' a stay from 30 to 31 March shows "Monday 30" and then "Tuesday 31". A stay
                 ' crossing month end restarts the number at 1.
-                fgRoom.Cols.Item(14).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
+                fgRoom.Cols.Item(eColRoom.D1).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
 
             Case 2
-                fgRoom.Cols.Item(16).Visible = False
-                fgRoom.Cols.Item(17).Visible = False
-                fgRoom.Cols.Item(18).Visible = False
-                fgRoom.Cols.Item(19).Visible = False
-                fgRoom.Cols.Item(20).Visible = False
-                fgRoom.Cols.Item(21).Visible = False
-                fgRoom.Cols.Item(22).Visible = False
-                fgRoom.Cols.Item(23).Visible = False
+                fgRoom.Cols.Item(eColRoom.D3).Visible = False
+                fgRoom.Cols.Item(eColRoom.D4).Visible = False
+                fgRoom.Cols.Item(eColRoom.D5).Visible = False
+                fgRoom.Cols.Item(eColRoom.D6).Visible = False
+                fgRoom.Cols.Item(eColRoom.D7).Visible = False
+                fgRoom.Cols.Item(eColRoom.D8).Visible = False
+                fgRoom.Cols.Item(eColRoom.D9).Visible = False
+                fgRoom.Cols.Item(eColRoom.D10).Visible = False
 
-                fgRoom.Cols.Item(14).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
+                fgRoom.Cols.Item(eColRoom.D1).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
                 ' DateAdd counts calendar days from dtFechaIn, so column 14+k is captioned with
                 ' the date k days after check-in.
-                fgRoom.Cols.Item(15).Caption = DateAdd(DateInterval.Day, 1, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 1, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D2).Caption = DateAdd(DateInterval.Day, 1, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 1, dtFechaIn).Day
             Case 3
-                fgRoom.Cols.Item(17).Visible = False
-                fgRoom.Cols.Item(18).Visible = False
-                fgRoom.Cols.Item(19).Visible = False
-                fgRoom.Cols.Item(20).Visible = False
-                fgRoom.Cols.Item(21).Visible = False
-                fgRoom.Cols.Item(22).Visible = False
-                fgRoom.Cols.Item(23).Visible = False
+                fgRoom.Cols.Item(eColRoom.D4).Visible = False
+                fgRoom.Cols.Item(eColRoom.D5).Visible = False
+                fgRoom.Cols.Item(eColRoom.D6).Visible = False
+                fgRoom.Cols.Item(eColRoom.D7).Visible = False
+                fgRoom.Cols.Item(eColRoom.D8).Visible = False
+                fgRoom.Cols.Item(eColRoom.D9).Visible = False
+                fgRoom.Cols.Item(eColRoom.D10).Visible = False
 
-                fgRoom.Cols.Item(14).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
-                fgRoom.Cols.Item(15).Caption = DateAdd(DateInterval.Day, 1, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 1, dtFechaIn).Day
-                fgRoom.Cols.Item(16).Caption = DateAdd(DateInterval.Day, 2, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 2, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D1).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
+                fgRoom.Cols.Item(eColRoom.D2).Caption = DateAdd(DateInterval.Day, 1, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 1, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D3).Caption = DateAdd(DateInterval.Day, 2, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 2, dtFechaIn).Day
             Case 4
-                fgRoom.Cols.Item(18).Visible = False
-                fgRoom.Cols.Item(19).Visible = False
-                fgRoom.Cols.Item(20).Visible = False
-                fgRoom.Cols.Item(21).Visible = False
-                fgRoom.Cols.Item(22).Visible = False
-                fgRoom.Cols.Item(23).Visible = False
+                fgRoom.Cols.Item(eColRoom.D5).Visible = False
+                fgRoom.Cols.Item(eColRoom.D6).Visible = False
+                fgRoom.Cols.Item(eColRoom.D7).Visible = False
+                fgRoom.Cols.Item(eColRoom.D8).Visible = False
+                fgRoom.Cols.Item(eColRoom.D9).Visible = False
+                fgRoom.Cols.Item(eColRoom.D10).Visible = False
 
-                fgRoom.Cols.Item(14).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
-                fgRoom.Cols.Item(15).Caption = DateAdd(DateInterval.Day, 1, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 1, dtFechaIn).Day
-                fgRoom.Cols.Item(16).Caption = DateAdd(DateInterval.Day, 2, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 2, dtFechaIn).Day
-                fgRoom.Cols.Item(17).Caption = DateAdd(DateInterval.Day, 3, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 3, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D1).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
+                fgRoom.Cols.Item(eColRoom.D2).Caption = DateAdd(DateInterval.Day, 1, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 1, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D3).Caption = DateAdd(DateInterval.Day, 2, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 2, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D4).Caption = DateAdd(DateInterval.Day, 3, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 3, dtFechaIn).Day
             Case 5
-                fgRoom.Cols.Item(19).Visible = False
-                fgRoom.Cols.Item(20).Visible = False
-                fgRoom.Cols.Item(21).Visible = False
-                fgRoom.Cols.Item(22).Visible = False
-                fgRoom.Cols.Item(23).Visible = False
+                fgRoom.Cols.Item(eColRoom.D6).Visible = False
+                fgRoom.Cols.Item(eColRoom.D7).Visible = False
+                fgRoom.Cols.Item(eColRoom.D8).Visible = False
+                fgRoom.Cols.Item(eColRoom.D9).Visible = False
+                fgRoom.Cols.Item(eColRoom.D10).Visible = False
 
-                fgRoom.Cols.Item(14).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
-                fgRoom.Cols.Item(15).Caption = DateAdd(DateInterval.Day, 1, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 1, dtFechaIn).Day
-                fgRoom.Cols.Item(16).Caption = DateAdd(DateInterval.Day, 2, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 2, dtFechaIn).Day
-                fgRoom.Cols.Item(17).Caption = DateAdd(DateInterval.Day, 3, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 3, dtFechaIn).Day
-                fgRoom.Cols.Item(18).Caption = DateAdd(DateInterval.Day, 4, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 4, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D1).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
+                fgRoom.Cols.Item(eColRoom.D2).Caption = DateAdd(DateInterval.Day, 1, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 1, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D3).Caption = DateAdd(DateInterval.Day, 2, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 2, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D4).Caption = DateAdd(DateInterval.Day, 3, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 3, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D5).Caption = DateAdd(DateInterval.Day, 4, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 4, dtFechaIn).Day
             Case 6
-                fgRoom.Cols.Item(20).Visible = False
-                fgRoom.Cols.Item(21).Visible = False
-                fgRoom.Cols.Item(22).Visible = False
-                fgRoom.Cols.Item(23).Visible = False
+                fgRoom.Cols.Item(eColRoom.D7).Visible = False
+                fgRoom.Cols.Item(eColRoom.D8).Visible = False
+                fgRoom.Cols.Item(eColRoom.D9).Visible = False
+                fgRoom.Cols.Item(eColRoom.D10).Visible = False
 
-                fgRoom.Cols.Item(14).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
-                fgRoom.Cols.Item(15).Caption = DateAdd(DateInterval.Day, 1, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 1, dtFechaIn).Day
-                fgRoom.Cols.Item(16).Caption = DateAdd(DateInterval.Day, 2, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 2, dtFechaIn).Day
-                fgRoom.Cols.Item(17).Caption = DateAdd(DateInterval.Day, 3, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 3, dtFechaIn).Day
-                fgRoom.Cols.Item(18).Caption = DateAdd(DateInterval.Day, 4, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 4, dtFechaIn).Day
-                fgRoom.Cols.Item(19).Caption = DateAdd(DateInterval.Day, 5, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 5, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D1).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
+                fgRoom.Cols.Item(eColRoom.D2).Caption = DateAdd(DateInterval.Day, 1, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 1, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D3).Caption = DateAdd(DateInterval.Day, 2, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 2, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D4).Caption = DateAdd(DateInterval.Day, 3, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 3, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D5).Caption = DateAdd(DateInterval.Day, 4, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 4, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D6).Caption = DateAdd(DateInterval.Day, 5, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 5, dtFechaIn).Day
             Case 7
-                fgRoom.Cols.Item(21).Visible = False
-                fgRoom.Cols.Item(22).Visible = False
-                fgRoom.Cols.Item(23).Visible = False
+                fgRoom.Cols.Item(eColRoom.D8).Visible = False
+                fgRoom.Cols.Item(eColRoom.D9).Visible = False
+                fgRoom.Cols.Item(eColRoom.D10).Visible = False
 
-                fgRoom.Cols.Item(14).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
-                fgRoom.Cols.Item(15).Caption = DateAdd(DateInterval.Day, 1, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 1, dtFechaIn).Day
-                fgRoom.Cols.Item(16).Caption = DateAdd(DateInterval.Day, 2, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 2, dtFechaIn).Day
-                fgRoom.Cols.Item(17).Caption = DateAdd(DateInterval.Day, 3, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 3, dtFechaIn).Day
-                fgRoom.Cols.Item(18).Caption = DateAdd(DateInterval.Day, 4, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 4, dtFechaIn).Day
-                fgRoom.Cols.Item(19).Caption = DateAdd(DateInterval.Day, 5, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 5, dtFechaIn).Day
-                fgRoom.Cols.Item(20).Caption = DateAdd(DateInterval.Day, 6, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 6, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D1).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
+                fgRoom.Cols.Item(eColRoom.D2).Caption = DateAdd(DateInterval.Day, 1, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 1, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D3).Caption = DateAdd(DateInterval.Day, 2, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 2, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D4).Caption = DateAdd(DateInterval.Day, 3, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 3, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D5).Caption = DateAdd(DateInterval.Day, 4, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 4, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D6).Caption = DateAdd(DateInterval.Day, 5, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 5, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D7).Caption = DateAdd(DateInterval.Day, 6, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 6, dtFechaIn).Day
             Case 8
-                fgRoom.Cols.Item(22).Visible = False
-                fgRoom.Cols.Item(23).Visible = False
+                fgRoom.Cols.Item(eColRoom.D9).Visible = False
+                fgRoom.Cols.Item(eColRoom.D10).Visible = False
 
-                fgRoom.Cols.Item(14).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
-                fgRoom.Cols.Item(15).Caption = DateAdd(DateInterval.Day, 1, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 1, dtFechaIn).Day
-                fgRoom.Cols.Item(16).Caption = DateAdd(DateInterval.Day, 2, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 2, dtFechaIn).Day
-                fgRoom.Cols.Item(17).Caption = DateAdd(DateInterval.Day, 3, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 3, dtFechaIn).Day
-                fgRoom.Cols.Item(18).Caption = DateAdd(DateInterval.Day, 4, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 4, dtFechaIn).Day
-                fgRoom.Cols.Item(19).Caption = DateAdd(DateInterval.Day, 5, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 5, dtFechaIn).Day
-                fgRoom.Cols.Item(20).Caption = DateAdd(DateInterval.Day, 6, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 6, dtFechaIn).Day
-                fgRoom.Cols.Item(21).Caption = DateAdd(DateInterval.Day, 7, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 7, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D1).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
+                fgRoom.Cols.Item(eColRoom.D2).Caption = DateAdd(DateInterval.Day, 1, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 1, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D3).Caption = DateAdd(DateInterval.Day, 2, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 2, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D4).Caption = DateAdd(DateInterval.Day, 3, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 3, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D5).Caption = DateAdd(DateInterval.Day, 4, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 4, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D6).Caption = DateAdd(DateInterval.Day, 5, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 5, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D7).Caption = DateAdd(DateInterval.Day, 6, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 6, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D8).Caption = DateAdd(DateInterval.Day, 7, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 7, dtFechaIn).Day
             Case 9
-                fgRoom.Cols.Item(23).Visible = False
+                fgRoom.Cols.Item(eColRoom.D10).Visible = False
 
-                fgRoom.Cols.Item(14).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
-                fgRoom.Cols.Item(15).Caption = DateAdd(DateInterval.Day, 1, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 1, dtFechaIn).Day
-                fgRoom.Cols.Item(16).Caption = DateAdd(DateInterval.Day, 2, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 2, dtFechaIn).Day
-                fgRoom.Cols.Item(17).Caption = DateAdd(DateInterval.Day, 3, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 3, dtFechaIn).Day
-                fgRoom.Cols.Item(18).Caption = DateAdd(DateInterval.Day, 4, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 4, dtFechaIn).Day
-                fgRoom.Cols.Item(19).Caption = DateAdd(DateInterval.Day, 5, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 5, dtFechaIn).Day
-                fgRoom.Cols.Item(20).Caption = DateAdd(DateInterval.Day, 6, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 6, dtFechaIn).Day
-                fgRoom.Cols.Item(21).Caption = DateAdd(DateInterval.Day, 7, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 7, dtFechaIn).Day
-                fgRoom.Cols.Item(22).Caption = DateAdd(DateInterval.Day, 8, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 8, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D1).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
+                fgRoom.Cols.Item(eColRoom.D2).Caption = DateAdd(DateInterval.Day, 1, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 1, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D3).Caption = DateAdd(DateInterval.Day, 2, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 2, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D4).Caption = DateAdd(DateInterval.Day, 3, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 3, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D5).Caption = DateAdd(DateInterval.Day, 4, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 4, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D6).Caption = DateAdd(DateInterval.Day, 5, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 5, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D7).Caption = DateAdd(DateInterval.Day, 6, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 6, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D8).Caption = DateAdd(DateInterval.Day, 7, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 7, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D9).Caption = DateAdd(DateInterval.Day, 8, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 8, dtFechaIn).Day
             Case 10
                 ' Ten nights is the most the layout holds, so nothing is hidden in this case.
-                fgRoom.Cols.Item(14).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
-                fgRoom.Cols.Item(15).Caption = DateAdd(DateInterval.Day, 1, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 1, dtFechaIn).Day
-                fgRoom.Cols.Item(16).Caption = DateAdd(DateInterval.Day, 2, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 2, dtFechaIn).Day
-                fgRoom.Cols.Item(17).Caption = DateAdd(DateInterval.Day, 3, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 3, dtFechaIn).Day
-                fgRoom.Cols.Item(18).Caption = DateAdd(DateInterval.Day, 4, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 4, dtFechaIn).Day
-                fgRoom.Cols.Item(19).Caption = DateAdd(DateInterval.Day, 5, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 5, dtFechaIn).Day
-                fgRoom.Cols.Item(20).Caption = DateAdd(DateInterval.Day, 6, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 6, dtFechaIn).Day
-                fgRoom.Cols.Item(21).Caption = DateAdd(DateInterval.Day, 7, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 7, dtFechaIn).Day
-                fgRoom.Cols.Item(22).Caption = DateAdd(DateInterval.Day, 8, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 8, dtFechaIn).Day
-                fgRoom.Cols.Item(23).Caption = DateAdd(DateInterval.Day, 9, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 9, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D1).Caption = dtFechaIn.DayOfWeek.ToString & " " & dtFechaIn.Day
+                fgRoom.Cols.Item(eColRoom.D2).Caption = DateAdd(DateInterval.Day, 1, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 1, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D3).Caption = DateAdd(DateInterval.Day, 2, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 2, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D4).Caption = DateAdd(DateInterval.Day, 3, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 3, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D5).Caption = DateAdd(DateInterval.Day, 4, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 4, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D6).Caption = DateAdd(DateInterval.Day, 5, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 5, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D7).Caption = DateAdd(DateInterval.Day, 6, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 6, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D8).Caption = DateAdd(DateInterval.Day, 7, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 7, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D9).Caption = DateAdd(DateInterval.Day, 8, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 8, dtFechaIn).Day
+                fgRoom.Cols.Item(eColRoom.D10).Caption = DateAdd(DateInterval.Day, 9, dtFechaIn).DayOfWeek.ToString & " " & DateAdd(DateInterval.Day, 9, dtFechaIn).Day
             Case Else
                 ' The night columns are shown again before this Select, so a column hidden by an
                 ' earlier call does not stay hidden.
-                fgRoom.Cols.Item(14).Visible = False
-                fgRoom.Cols.Item(15).Visible = False
-                fgRoom.Cols.Item(16).Visible = False
-                fgRoom.Cols.Item(17).Visible = False
-                fgRoom.Cols.Item(18).Visible = False
-                fgRoom.Cols.Item(19).Visible = False
-                fgRoom.Cols.Item(20).Visible = False
-                fgRoom.Cols.Item(21).Visible = False
-                fgRoom.Cols.Item(22).Visible = False
-                fgRoom.Cols.Item(23).Visible = False
+                fgRoom.Cols.Item(eColRoom.D1).Visible = False
+                fgRoom.Cols.Item(eColRoom.D2).Visible = False
+                fgRoom.Cols.Item(eColRoom.D3).Visible = False
+                fgRoom.Cols.Item(eColRoom.D4).Visible = False
+                fgRoom.Cols.Item(eColRoom.D5).Visible = False
+                fgRoom.Cols.Item(eColRoom.D6).Visible = False
+                fgRoom.Cols.Item(eColRoom.D7).Visible = False
+                fgRoom.Cols.Item(eColRoom.D8).Visible = False
+                fgRoom.Cols.Item(eColRoom.D9).Visible = False
+                fgRoom.Cols.Item(eColRoom.D10).Visible = False
         End Select
 
         ' Widths are fitted after all captions are set, so the day captions of the night columns

@@ -40,16 +40,16 @@ Partial Public Class frmRooming
         ' give the check columns a definite value.
         fgRoom.SetData(fgRoom.Rows.Count - 1, 6, False)
         fgRoom.SetData(fgRoom.Rows.Count - 1, 9, False)
-        fgRoom.SetData(fgRoom.Rows.Count - 1, 14, 0)
-        fgRoom.SetData(fgRoom.Rows.Count - 1, 15, 0)
-        fgRoom.SetData(fgRoom.Rows.Count - 1, 16, 0)
-        fgRoom.SetData(fgRoom.Rows.Count - 1, 17, 0)
-        fgRoom.SetData(fgRoom.Rows.Count - 1, 18, 0)
-        fgRoom.SetData(fgRoom.Rows.Count - 1, 19, 0)
-        fgRoom.SetData(fgRoom.Rows.Count - 1, 20, 0)
-        fgRoom.SetData(fgRoom.Rows.Count - 1, 21, 0)
-        fgRoom.SetData(fgRoom.Rows.Count - 1, 22, 0)
-        fgRoom.SetData(fgRoom.Rows.Count - 1, 23, 0)
+        fgRoom.SetData(fgRoom.Rows.Count - 1, eColRoom.D1, 0)
+        fgRoom.SetData(fgRoom.Rows.Count - 1, eColRoom.D2, 0)
+        fgRoom.SetData(fgRoom.Rows.Count - 1, eColRoom.D3, 0)
+        fgRoom.SetData(fgRoom.Rows.Count - 1, eColRoom.D4, 0)
+        fgRoom.SetData(fgRoom.Rows.Count - 1, eColRoom.D5, 0)
+        fgRoom.SetData(fgRoom.Rows.Count - 1, eColRoom.D6, 0)
+        fgRoom.SetData(fgRoom.Rows.Count - 1, eColRoom.D7, 0)
+        fgRoom.SetData(fgRoom.Rows.Count - 1, eColRoom.D8, 0)
+        fgRoom.SetData(fgRoom.Rows.Count - 1, eColRoom.D9, 0)
+        fgRoom.SetData(fgRoom.Rows.Count - 1, eColRoom.D10, 0)
         fgRoom.SetData(fgRoom.Rows.Count - 1, 24, 0)
         fgRoom.SetData(fgRoom.Rows.Count - 1, 25, txtHotel.Text)
         fgRoom.TopRow = fgRoom.Rows.Count - 1
@@ -78,7 +78,7 @@ Partial Public Class frmRooming
     Private Sub SumaNoches(ByVal intRenglon As Integer)
         ' Column 24 holds the sum of the ten per-night columns 14 through 23. For example, three
         ' 1s and seven 0s give 3.
-        fgRoom.SetData(intRenglon, 24, CInt(fgRoom.GetData(intRenglon, 14)) + CInt(fgRoom.GetData(intRenglon, 15)) + CInt(fgRoom.GetData(intRenglon, 16)) + CInt(fgRoom.GetData(intRenglon, 17)) + CInt(fgRoom.GetData(intRenglon, 18)) + CInt(fgRoom.GetData(intRenglon, 19)) + CInt(fgRoom.GetData(intRenglon, 20)) + CInt(fgRoom.GetData(intRenglon, 21)) + CInt(fgRoom.GetData(intRenglon, 22)) + CInt(fgRoom.GetData(intRenglon, 23)))
+        fgRoom.SetData(intRenglon, 24, CInt(fgRoom.GetData(intRenglon, eColRoom.D1)) + CInt(fgRoom.GetData(intRenglon, eColRoom.D2)) + CInt(fgRoom.GetData(intRenglon, eColRoom.D3)) + CInt(fgRoom.GetData(intRenglon, eColRoom.D4)) + CInt(fgRoom.GetData(intRenglon, eColRoom.D5)) + CInt(fgRoom.GetData(intRenglon, eColRoom.D6)) + CInt(fgRoom.GetData(intRenglon, eColRoom.D7)) + CInt(fgRoom.GetData(intRenglon, eColRoom.D8)) + CInt(fgRoom.GetData(intRenglon, eColRoom.D9)) + CInt(fgRoom.GetData(intRenglon, eColRoom.D10)))
     End Sub
     Private Sub biImpExl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles biImpExl.Click
         ofdRooming.RestoreDirectory = True
@@ -196,15 +196,15 @@ Partial Public Class frmRooming
                                 ' date field, from its third character on, is appended to it
                                 ' before conversion. Column 13 below does the same with the end
                                 ' date field.
-                                fgRoom.SetData(fgRoom.Rows.Count - 1, 12, CDate(CStr(dataReader(8)) & sIn))
-                                fgRoom.SetData(fgRoom.Rows.Count - 1, 13, CDate(CStr(dataReader(9)) & sOut))
+                                fgRoom.SetData(fgRoom.Rows.Count - 1, eColRoom.FechaIn, CDate(CStr(dataReader(8)) & sIn))
+                                fgRoom.SetData(fgRoom.Rows.Count - 1, eColRoom.FechaOut, CDate(CStr(dataReader(9)) & sOut))
                                 DiasVisibles(fgRoom.Rows.Count - 1)
 
 
                                 ' Night flags start at column 14, so the day count plus 13 gives
                                 ' the last night column. For example, a three-day gap sets columns
                                 ' 14 through 16 to 1, which means three nights.
-                                intNoches = CInt(DateDiff(DateInterval.Day, CDate(fgRoom.GetData(fgRoom.Rows.Count - 1, 12)), CDate(fgRoom(fgRoom.Rows.Count - 1, 13))) + 13)
+                                intNoches = CInt(DateDiff(DateInterval.Day, CDate(fgRoom.GetData(fgRoom.Rows.Count - 1, eColRoom.FechaIn)), CDate(fgRoom(fgRoom.Rows.Count - 1, eColRoom.FechaOut))) + 13)
                                 For j As Integer = 14 To intNoches
                                     fgRoom.SetData(fgRoom.Rows.Count - 1, j, 1)
                                 Next

@@ -15,8 +15,8 @@ Public Class frmCotizacionListado
         Get
             Return dblCatId
         End Get
-        Set(bValue As Double)
-            dblCatId = bValue
+        Set(Value As Double)
+            dblCatId = Value
         End Set
     End Property
 

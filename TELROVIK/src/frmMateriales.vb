@@ -204,21 +204,21 @@ Public Class frmMateriales
             dbComm.CommandText = sSQL
 
             Try
-                Dim dblReader As SqlClient.SqlDataReader = dbComm.ExecuteReader()
+                Dim dbReader As SqlClient.SqlDataReader = dbComm.ExecuteReader()
                 ' If the joins return several rows, the last one read fills the fields. If they
                 ' return none, bExisteDatos stays False.
-                While dblReader.Read()
+                While dbReader.Read()
                     bExisteDatos = True
-                    txtDK.Text = dblReader.Item("cot_dk") & ""
-                    txtDKGM.Text = dblReader.Item("cot_dkgm") & ""
-                    txtNombreEvento.Text = dblReader.Item("evento_nombre") & ""
-                    txtSubEvento.Text = dblReader.Item("cot_nombre_evento") & ""
+                    txtDK.Text = dbReader.Item("cot_dk") & ""
+                    txtDKGM.Text = dbReader.Item("cot_dkgm") & ""
+                    txtNombreEvento.Text = dbReader.Item("evento_nombre") & ""
+                    txtSubEvento.Text = dbReader.Item("cot_nombre_evento") & ""
                     ' Dates are always shown as dd/MM/yyyy, whatever the system culture is.
-                    txtFechaIni.Text = Format(CDate(dblReader.Item("cot_fecha_inicia")), "dd/MM/yyyy")
-                    txtFechaFin.Text = Format(CDate(dblReader.Item("cot_fecha_termina")), "dd/MM/yyyy")
-                    txtCliente.Text = dblReader.Item("cliente_razon_social") & ""
+                    txtFechaIni.Text = Format(CDate(dbReader.Item("cot_fecha_inicia")), "dd/MM/yyyy")
+                    txtFechaFin.Text = Format(CDate(dbReader.Item("cot_fecha_termina")), "dd/MM/yyyy")
+                    txtCliente.Text = dbReader.Item("cliente_razon_social") & ""
                 End While
-                dblReader.Close()
+                dbReader.Close()
             Catch ex As Exception
                 bExisteDatos = False
                 MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)

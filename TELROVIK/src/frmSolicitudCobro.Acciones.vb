@@ -15,8 +15,8 @@ Partial Public Class frmSolicitudCobro
             ' CatId is passed on to the request listing when consulting.
             Return dblCatId
         End Get
-        Set(ByVal ByVal_NewValue As Double)
-            dblCatId = ByVal_NewValue
+        Set(ByVal Value As Double)
+            dblCatId = Value
         End Set
     End Property
     '/----------------------------------------------------------------------------------------
@@ -28,8 +28,8 @@ Partial Public Class frmSolicitudCobro
             ' request and enables canceling it.
             Return dblClave
         End Get
-        Set(ByVal ByVal_NewValue As Double)
-            dblClave = ByVal_NewValue
+        Set(ByVal Value As Double)
+            dblClave = Value
         End Set
     End Property
     '/----------------------------------------------------------------------------------------

@@ -239,7 +239,7 @@ Public Class mdiTELROVIK
                 rtxtEvento.Text = strConCotNombre
 
                 Dim cnTELROVIK As SqlConnection = DbConn()
-                Dim dblCotizacionEstatus As Integer
+                Dim intCotizacionEstatus As Integer
                 Dim bCierreEntregado As Boolean
                 If Not cnTELROVIK Is Nothing Then
                     Dim cmdTELROVIK As New SqlCommand
@@ -259,9 +259,9 @@ Public Class mdiTELROVIK
 
                     ' If no quotation row exists, the result converts to 0, and only status 2
                     ' marks the selection as approved.
-                    dblCotizacionEstatus = cmdTELROVIK.ExecuteScalar
+                    intCotizacionEstatus = cmdTELROVIK.ExecuteScalar
 
-                    If dblCotizacionEstatus = 2 Then
+                    If intCotizacionEstatus = 2 Then
                         bSelCotAprobada = True
                     Else
                         bSelCotAprobada = False

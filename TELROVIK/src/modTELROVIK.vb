@@ -225,21 +225,21 @@ Module modTELROVIK
     Public Function TipoCambioXe(ByVal strMonFrom As String, ByVal strMonTo As String) As Double
         Dim wrGet = New System.Net.WebClient()
         Dim strResp As String = ""
-        Dim dblTc As String = ""
+        Dim strTc As String = ""
         ' Download errors are not caught and reach the caller. Only an empty body gives the
         ' fallback rate of 1.
         strResp = New UTF8Encoding().GetString(wrGet.DownloadData("http://www.xe.com/ucc/convert/?Amount=1&From=" + strMonFrom + "&To=" + strMonTo))
         If strResp.Length > 0 Then
             ' The +29 is the length of the searched tag, so reading starts right after it. If the
             ' tag is missing, InStr gives 0 and reading starts at character 29 of the page.
-            dblTc = Mid(strResp, InStr(strResp, "<td width=""47%"" align=""left"">") + 29)
+            strTc = Mid(strResp, InStr(strResp, "<td width=""47%"" align=""left"">") + 29)
             ' Keeps the text before the first "&". With no "&" the length becomes -1 and Mid
             ' throws, which is not caught here.
-            dblTc = Mid(dblTc, 1, InStr(dblTc, "&") - 1)
+            strTc = Mid(strTc, 1, InStr(strTc, "&") - 1)
             ' Any non-numeric text falls back to a rate of 1. A numeric string is converted to
             ' Double under the current culture on return.
-            If IsNumeric(dblTc) Then
-                Return dblTc
+            If IsNumeric(strTc) Then
+                Return strTc
             Else
                 Return 1
             End If

@@ -184,7 +184,6 @@ Partial Public Class frmCierreEdit
     Private Sub CalculaTotalAlim(ByVal intRow As Integer)
         Dim dblTarifaSubTotal As Double = 0
         Dim dblTarifaIva As Double
-        Dim dblMgmtFee As Double = 0
         Dim dblTarifaServicio As Double
         Dim dblTarifaIsh As Double
         Dim dblTarifaTotal As Double = 0
@@ -195,7 +194,6 @@ Partial Public Class frmCierreEdit
         dblTarifaIsh = 0
 
         Dim intCantidad As Integer = 0
-        Dim intNoches As Integer = 0
         Dim intPax As Integer = 0
 
         Dim bExento As Boolean

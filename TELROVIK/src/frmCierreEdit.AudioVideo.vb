@@ -269,9 +269,6 @@ salirAV:
         Dim tipoCambio As Decimal
         Dim intCantidad As Integer = 0
         Dim intDias As Integer = 0
-        Dim intCantServ As Integer = 0
-        Dim intPctServ As Double = 0
-        Dim blnAddCero As Boolean = False
 
         'moneda evento
         If fgAV.GetData(intRow, 5) Is Nothing Then

@@ -30,7 +30,6 @@ Partial Public Class frmCierreEdit
         If Not Conn Is Nothing Then
             Dim Comm As New SqlCommand
             Comm.Connection = Conn
-            Dim dblSede As Double = 0
 
             Dim Rs As SqlDataReader
             Dim strSQL As String = "SELECT *"

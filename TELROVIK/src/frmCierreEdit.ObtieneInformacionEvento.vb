@@ -36,7 +36,6 @@ Partial Public Class frmCierreEdit
         cmd1.Connection = cnx1
         cmd1.CommandTimeout = 0
 
-        Dim dblTipoCambio As Double = 0
         Dim blnErrorCarga As Boolean = False
 
         Dim dr As SqlClient.SqlDataReader

@@ -120,10 +120,9 @@ Partial Public Class frmCierreEdit
         Dim dblUnitario As Double = 0, dblTotal As Double = 0
         Dim dblMFee As Double, dblComis As Double, dblIsh As Double, dblIva As Double, dblTotalServ As Double
         Dim decTc As Decimal = 0
-        Dim intCantServ As Integer = 0, intCantDiasNoches As Integer = 0, intCantPers As Integer = 0
+        Dim intCantDiasNoches As Integer = 0, intCantPers As Integer = 0
 
         dblIva = 0 : dblComis = 0 : dblIsh = 0 : dblMFee = 0
-        Dim bProvMxDll As Boolean = False
 
         If fgSsn.GetData(intRow, 5) IsNot Nothing Then
             If IsNumeric(fgSsn.GetData(intRow, 5)) Then

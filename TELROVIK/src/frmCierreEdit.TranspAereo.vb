@@ -279,15 +279,12 @@ Partial Public Class frmCierreEdit
         Dim dblComAge As Double = 0.0
         Dim dblComVta As Double = 0.0
         Dim dblCINh As Double = 0.0
-        Dim dblIsh As Double = 0.0
         Dim dblSuma As Double = 0.0
         Dim dblCant As Double = 0.0
         Dim intNoche As Integer = 0
         Dim intNumServ As Integer = 0
-        Dim intNumNtes As Integer = 0
         Dim dblTotal As Double = 0.0
         Dim dblTipoCambio As Decimal = 0.0
-        Dim bCantServ As Boolean = False
 
 
         ' A blank or non-numeric exchange rate counts as 1, so column 19 equals the total.

@@ -316,7 +316,6 @@ Public Class frmClientesEdit
 
         Try
             dr = cmd.ExecuteReader()
-            Dim i As Integer = 0
 
             ' If no row matches, Clave still holds dblId, so a later save runs an UPDATE against
             ' that key.

@@ -260,7 +260,6 @@ Partial Public Class frmCotizacionEdit
     ''' </summary>
     Private Sub CalculaTotalAlim(ByVal intRow As Integer)
         Dim dblTotalCosto As Double = 0
-        Dim dblTotalSinIva As Double = 0
         Dim dblMontoTotal As Double = 0
         Dim dblIva As Double = 0
         Dim dblServicio As Double = 0
@@ -268,10 +267,8 @@ Partial Public Class frmCotizacionEdit
         Dim dblCosto As Double = 0
 
         Dim TipoCambio As Decimal = 0
-        Dim intNumPer As Integer = 0
         Dim intDias As Integer = 0
         Dim intCantBoletos As Integer = 0
-        Dim bndTipoCantidad As Boolean = False         'True = por persona. False por grupo
 
         If fgAlim.GetData(intRow, 5) IsNot Nothing Then
             If IsNumeric(fgAlim.GetData(intRow, 5)) Then

@@ -275,9 +275,6 @@ Salida:
         Dim dblPrecioUnit As Double = 0
         Dim intCantServ As Integer = 0
         Dim intCantNoches As Integer = 0
-        Dim intCantDia As Integer = 0
-        Dim dblPorcDescMonto As Double = 0
-        Dim blDescEsPorcenta As Boolean = False
 
         '0 InFecha
         '1 InFechaFin

@@ -55,14 +55,11 @@ Partial Public Class frmCotizacionEdit
         dblEveId = dblId
 
         Dim oCon As SqlClient.SqlConnection
-        Dim tr As SqlClient.SqlTransaction
         oCon = modTELROVIK.DbConn()
         If IsNothing(oCon) = False Then
             Dim cmd As New SqlClient.SqlCommand
             cmd.Connection = oCon
 
-            Dim dblMonIdEvento As Double = 0
-            Dim strCodMonEvento As String
 
             Dim dr As SqlClient.SqlDataReader
             Dim str As String
@@ -134,7 +131,6 @@ Partial Public Class frmCotizacionEdit
                         ' The count and the lookup run on a second connection because dr is still
                         ' reading from oCon until the loop ends.
                         Dim oConC1 As SqlClient.SqlConnection
-                        Dim trC1 As SqlClient.SqlTransaction
                         oConC1 = modTELROVIK.DbConn()
                         If IsNothing(oConC1) = False Then
                             Dim cmdC1 As New SqlClient.SqlCommand
@@ -313,13 +309,7 @@ Partial Public Class frmCotizacionEdit
                 Dim dr As SqlClient.SqlDataReader
                 Dim str As String = ""
                 Dim bTieneInfoAdicional As Boolean
-                Dim strCteNoRegion As String
-                Dim dblLdocId As Double
-                Dim dblRegId As Double
-                Dim dblPaisId As Double
-                Dim strPaisCod As String
                 Dim strPax As String
-                Dim strPaxInt As String
 
                 ' cmd2 gets a connection of its own because the lists are filled inside the loop
                 ' while dr is still open on oCon. Its two parameters are set once here and serve

@@ -38,7 +38,6 @@ Partial Public Class frmCotizacionEdit
             cmmBit = New SqlClient.SqlCommand
             cmmBit.Connection = cnnBit
             cmm.CommandTimeout = 0
-            Dim dblNumPax As Double = 0
             Dim rs As SqlClient.SqlDataReader
             Dim strSQL As String
             strSQL = "SELECT * FROM telrovik_agencia_evento_cotizacion a, agencia_usuario b " & _

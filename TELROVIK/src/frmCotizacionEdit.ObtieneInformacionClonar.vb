@@ -34,8 +34,6 @@ Partial Public Class frmCotizacionEdit
             Dim cmdComm2 As New SqlClient.SqlCommand
             cmdComm2.Connection = cnConn2
             cmdComm.CommandTimeout = 0
-            'Propiedad clave 
-            Dim dblPropId As Double = 0
 
             Dim sSQL As String
             Dim rData As SqlDataReader

@@ -213,9 +213,7 @@ Partial Public Class frmCotizacionEdit
         Dim decTipoCambio As Decimal = 0
         Dim intCant As Integer = 0
         Dim intVeces As Integer = 0
-        Dim dblManFee As Double = 0
         Dim dblTotalIsh As Double = 0
-        Dim blnVeces As Boolean = False
 
         If fgOtr.GetData(intRow, 5) Is Nothing Then
             decTipoCambio = 1

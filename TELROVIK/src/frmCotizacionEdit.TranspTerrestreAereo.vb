@@ -114,8 +114,6 @@ Partial Public Class frmCotizacionEdit
         Dim decTC As Decimal = 0
         Dim intNumero As Integer = 0
         Dim intNoches As Integer = 0
-        Dim dblMonto As Double = 0
-        Dim bConIVA As Boolean = False
 
 
         dManagmentFee = 0

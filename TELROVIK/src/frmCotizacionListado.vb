@@ -242,7 +242,6 @@ Public Class frmCotizacionListado
 
                     tvListado.Nodes.Clear()
 
-                    Dim intId As Integer = 0
                     Dim strCapturo As String = ""
                     Dim ndCapturo As TreeNode
                     Dim strAnio As String = ""

@@ -208,7 +208,6 @@ Public Class frmEventoListado
                 strSQL = strQryListado
                 cmObj.CommandText = strSQL
                 'Verificamos si tiene cláusula WHERE
-                Dim iRow As Integer
                 If InStr(strSQL, "WHERE") > 0 Then
                     If InStr(strSQL, "ORDER BY") > 0 Then
                         strSQL = Mid(strSQL, 1, InStr(strSQL, "ORDER BY") - 1) & " AND [ID Agencia] = " & dblAgSel & " AND CHARINDEX(@UsrEmail, [Responsables]) > 0 " & strCondicion & " " & Mid(strSQL, InStr(strSQL, "ORDER BY"))

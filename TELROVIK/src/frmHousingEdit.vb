@@ -140,7 +140,6 @@ Public Class frmHousingEdit
 
             Dim cmd As SqlCommand = New SqlCommand
             cmd.Connection = oConn
-            Dim dblEstId As Double = 0.0
 
             Dim dr As SqlDataReader
             Dim strSQL As String = "SELECT "
@@ -224,7 +223,6 @@ Public Class frmHousingEdit
             Me.fgHot.Cols.Count = 9
         End If
 
-        Dim dtTable As DataTable
 
         Dim cmbData As New ListDictionary
         Dim cmbData2 As New ListDictionary
@@ -332,7 +330,6 @@ Public Class frmHousingEdit
             Me.fgBloq.Cols.Count = 3
         End If
 
-        Dim dtTable As DataTable
 
         Dim cmbData As New ListDictionary
         Dim cmbData2 As New ListDictionary
@@ -433,18 +430,13 @@ Public Class frmHousingEdit
             Select Case e.Col
                 Case 0
                     Dim i As Integer
-                    Dim j As Integer
                     Dim bIgu As Boolean
 
-                    Dim xDate As DateTime
                     Dim yDate As Date
-                    Dim preDate As Date
                     Dim postDate As Date
 
-                    Dim bExiste As Boolean
 
                     Dim iDiasHot As Integer
-                    Dim iDiasBloq As Integer
 
                     Dim c, d As Integer
 

@@ -249,7 +249,6 @@ Partial Public Class frmRooming
             cmdTmp = New SqlCommand
             cmdTmp.Connection = cnn
 
-            Dim CteId As Double = 0
             Dim Existe As Boolean
             Existe = False
 

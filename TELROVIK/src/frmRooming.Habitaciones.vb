@@ -99,8 +99,6 @@ Partial Public Class frmRooming
             myConnextion.Open()
             'obteniendo información de las hojas de excel
             Dim dtSheet As Data.DataTable = myConnextion.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Tables, Nothing)
-            'Creando una lista para guardar las hojas de excel
-            Dim listSheet As New List(Of String)
 
             'obteniendo cada una de las hojas
             Dim sTab As String = ""

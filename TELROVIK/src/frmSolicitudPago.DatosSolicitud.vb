@@ -288,7 +288,6 @@ Partial Public Class frmSolicitudPago
             Dim StrSql As String
 
             'Verificamos que el evento ya tuviera cierre
-            Dim numReg As Double = 0
             bExiste = False
             bCierre = False
 

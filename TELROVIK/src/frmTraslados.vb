@@ -147,7 +147,6 @@ Public Class frmTraslados
         If Not SqlCnn Is Nothing Then
             Dim SqlCmd As New SqlCommand
             SqlCmd.Connection = SqlCnn
-            Dim lRegreso As Double = 0
             Dim blnExisteEvento As Boolean = False
             Dim SqlDR1 As SqlDataReader
             Dim SqlStmt As String = "SELECT "

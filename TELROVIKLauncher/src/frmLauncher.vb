@@ -219,8 +219,7 @@ Public Class frmLauncher
                         MessageBox.Show("An error occurred while downloading file. Possible causes:" & ControlChars.NewLine & _
                                         "1) File doesn't exist" & ControlChars.NewLine & "2) Remote server error", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
-                        Dim delDownloadComplete As New DownloadCompleteSafe(AddressOf DownloadComplete)
-                        Me.Invoke(delDownloadComplete, True)
+                        Me.Invoke(New DownloadCompleteSafe(AddressOf DownloadComplete), True)
 
                         Return
                     End Try
@@ -304,14 +303,12 @@ Public Class frmLauncher
 
                         File.Delete(strArchivoDescarga)
 
-                        Dim delDownloadComplete3 As New DownloadCompleteSafe(AddressOf DownloadComplete)
-                        Me.Invoke(delDownloadComplete3, True)
+                        Me.Invoke(New DownloadCompleteSafe(AddressOf DownloadComplete), True)
 
                         Return
                     End If
 
-                    Dim delDownloadComplete2 As New DownloadCompleteSafe(AddressOf DownloadComplete)
-                    Me.Invoke(delDownloadComplete2, False)
+                    Me.Invoke(New DownloadCompleteSafe(AddressOf DownloadComplete), False)
 
                 End While
 

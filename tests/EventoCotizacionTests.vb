@@ -125,6 +125,20 @@ Public Class EventoCotizacionTests
         Assert.Equal(0D, Ejecuta("SELECT evento_estatus FROM telrovik_agencia_evento WHERE evento_id = @p0", id))
         Assert.Equal("CANCELADO", Ejecuta("SELECT [Estatus] FROM ecoviewListadoEvento WHERE [ID Evento] = @p0", id))
         Assert.Equal(C1.Win.C1InputPanel.Visibility.Visible, f.lblCancelado.Visibility)
+        ' The cancelled event loads again with a venue that lost its end date: the load says so, and
+        ' a new capture after it can be saved.
+        Ejecuta("UPDATE telrovik_agencia_evento_sede SET evesede_fecha_termina = NULL WHERE evento_id = @p0", id)
+        Usuario(Sub() Pulsa(f, "Consultar"), New Action(Of Form)(Sub(d As Form)
+                                                                      Dim l As frmEventoListado = d
+                                                                      Espera(l.fgListado)
+                                                                      l.fgListado.Select(Fila(l.fgListado, 0, id), 1)
+                                                                      DobleClic(l.fgListado)
+                                                                      If d.Visible Then d.Close()
+                                                                  End Sub))
+        Assert.StartsWith("ERROR|", Mensajes.Last())
+        Assert.False(f.biGuardar.Visible)
+        Pulsa(f, "Nuevo")
+        Assert.True(f.biGuardar.Visible)
         f.Close()
     End Sub
 

@@ -122,6 +122,13 @@ Public Class frmEventoEdit
 
         lblCancelado.Visibility = C1.Win.C1InputPanel.Visibility.Hidden
 
+        ' A new capture shows every action again, as the form does when it opens, whatever the
+        ' status of the event loaded before.
+        biCancelar.Visible = True
+        biGuardar.Visible = True
+        biUpResp.Visible = True
+        biUpSede.Visible = True
+
     End Sub
 
     Private Sub ObtieneInformacion(ByVal dblId As Double)
@@ -150,8 +157,8 @@ Public Class frmEventoEdit
             strSQL = "SELECT * FROM telrovik_agencia_evento a, agencia_usuario b WHERE a.agencia_id = b.agencia_id AND a.ageusr_email = b.ageusr_email AND a.agencia_id = " & dblAgSel & " AND a.evento_id = " & Clave
             SQLCmd.CommandText = strSQL
 
-            ' Any error while reading is caught and ignored. Fields and grids keep whatever was
-            ' loaded before the failure, and the connection is still closed below.
+            ' Any error while reading is shown. Fields and grids keep whatever was loaded before
+            ' the failure, and the connection is still closed below.
             Try
 
                 Dim drd As SqlDataReader = SQLCmd.ExecuteReader
@@ -311,6 +318,7 @@ Public Class frmEventoEdit
                 fgSede.AutoSizeCols()
 
             Catch ex As Exception
+                MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
             SQLConn.Close()

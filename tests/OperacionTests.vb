@@ -104,6 +104,9 @@ Public Class OperacionTests
         Usuario(Sub() Boton(f.tbRooming, 3), New Action(Of Form)(Sub(d) Elige(d, archivo)))
         Assert.Equal("ARCHIVO EXPORTADO|El archivo se exportó correctamente!", Mensajes.Last())
         Assert.Contains("ANA LOPEZ", IO.File.ReadAllText(archivo))
+        ' A second export whose dialog is cancelled writes nothing.
+        Usuario(Sub() Boton(f.tbRooming, 3), New Action(Of Form)(Sub(d) d.Close()))
+        Assert.Empty(Mensajes)
 
         Evento(1407)
         Usuario(Sub() Pulsa(f, "Consultar"), New Action(Of Form)(Sub(d As Form)

@@ -85,9 +85,7 @@ Partial Public Class frmRooming
         ofdRooming.FilterIndex = 1
         ofdRooming.Filter = "Archivos de excel (*.xls)|*.xls"
         ofdRooming.AddExtension = True
-        ofdRooming.ShowDialog()
-
-        If Len(ofdRooming.FileName) > 0 Then
+        If ofdRooming.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso Len(ofdRooming.FileName) > 0 Then
 
 
             'Definiendo el procedimiento de conexión con la hoja de excel
@@ -129,7 +127,7 @@ Partial Public Class frmRooming
                 sql = "SELECT * FROM [" & sTab & "]"
 
                 dataAdapter.CommandText = sql
-                ' Any read or conversion failure ends the import without a message. Rows already
+                ' Any read or conversion failure ends the import with its message. Rows already
                 ' added stay in the grid.
                 Try
 
@@ -219,7 +217,7 @@ Partial Public Class frmRooming
 
                     dataReader.Close()
                 Catch ex As Exception
-
+                    MessageBox.Show("Ocurrió el siguiente error: '" & ex.Message & "'.", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
 
             End If
@@ -232,9 +230,7 @@ Partial Public Class frmRooming
         sfdRooming.FilterIndex = 1
         sfdRooming.Filter = "Archivos de excel (*.xls)|*.xls"
         sfdRooming.AddExtension = True
-        sfdRooming.ShowDialog()
-
-        If Len(sfdRooming.FileName) > 0 Then
+        If sfdRooming.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso Len(sfdRooming.FileName) > 0 Then
             ' IncludeFixedCells writes the header row and fixed columns as well. The sheet is
             ' named after the hotel.
             fgRoom.SaveExcel(sfdRooming.FileName, "Rooming " & txtHotel.Text, C1.Win.C1FlexGrid.FileFlags.IncludeFixedCells)

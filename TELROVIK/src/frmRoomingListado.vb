@@ -358,19 +358,6 @@ Public Class frmRoomingListado
                     ' Ejecutar comando
                     apProds.SelectCommand = cmd
                     apProds.Fill(dtObj)
-                    ' Asignar datos
-                    fgListado.DataSource = dtObj
-
-                    ' Recorrer las filas en busca de rooming cancelados
-                    Dim i As Integer
-                    For i = 1 To fgListado.Rows.Count - 1
-                        If fgListado.GetData(i, 11) & "" = "CANCELADA" Then
-                            ' Cambiar el estilo de la celda
-                            Dim rg As C1.Win.C1FlexGrid.CellRange = New C1.Win.C1FlexGrid.CellRange
-                            rg = fgListado.GetCellRange(i, 0, i, fgListado.Cols.Count - 1)
-                            rg.Style = fgListado.Styles("CustomStyle1")
-                        End If
-                    Next
                 Catch ex As Exception
                     ' Hay problemas al cargar los Roomings
                     strErrorListado = ex.Message
@@ -393,6 +380,19 @@ Public Class frmRoomingListado
             bgwListado.RunWorkerAsync()
             Exit Sub
         End If
+        ' Asignar datos
+        fgListado.DataSource = dtObj
+
+        ' Recorrer las filas en busca de rooming cancelados
+        Dim i As Integer
+        For i = 1 To fgListado.Rows.Count - 1
+            If fgListado.GetData(i, 11) & "" = "CANCELADA" Then
+                ' Cambiar el estilo de la celda
+                Dim rg As C1.Win.C1FlexGrid.CellRange = New C1.Win.C1FlexGrid.CellRange
+                rg = fgListado.GetCellRange(i, 0, i, fgListado.Cols.Count - 1)
+                rg.Style = fgListado.Styles("CustomStyle1")
+            End If
+        Next
         Call ConfiguraListado(False)
         fgListado.AutoSizeCols()
         fgListado.Redraw = True

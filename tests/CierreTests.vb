@@ -162,6 +162,7 @@ Public Class CierreTests
         Assert.Contains("INFORMACION GUARDADA|La información se guardó correctamente!", Mensajes)
         Assert.Equal(1, Cuenta("telrovik_agencia_evento_cierre", id))
         Assert.Equal("OC-2", Ejecuta("SELECT cierre_orden_compra FROM telrovik_agencia_evento_cierre WHERE agencia_id = 1 AND evento_id = @p0", id))
+        Assert.Equal("ACTUALIZACION DEL CIERRE|CREACION DEL CIERRE", Ejecuta("SELECT MIN(cierrebit_descripcion) + '|' + MAX(cierrebit_descripcion) FROM telrovik_agencia_evento_cierre_bitacora WHERE agencia_id = 1 AND evento_id = @p0", id))
         Assert.Equal(2, Cuenta("telrovik_agencia_evento_cierre_servicio", id))
         f.Close()
     End Sub

@@ -105,6 +105,7 @@ Partial Public Class frmCierreEdit
         Dim strAccion As String = ""
 
         If Clave = 0 Then
+            strAccion = "CREACION DEL CIERRE"
             ' The new key is the highest cierre_id among all closings of the selected agency, plus
             ' one. Numbering is therefore per agency, not per event or quote. For example, if the
             ' agency's closings reach 7, the new one gets 8. With no closings, ISNULL turns the
@@ -186,6 +187,7 @@ Partial Public Class frmCierreEdit
                 Exit Sub
             End Try
         Else
+            strAccion = "ACTUALIZACION DEL CIERRE"
 
             ' The update touches only attendees, purchase order, notes, the online flag and the
             ' annex title. cierre_fecha, ageusr_email, cierre_estatus and cierre_entregado keep

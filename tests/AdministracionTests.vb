@@ -17,20 +17,17 @@ Public Class AdministracionTests
         Ejecuta("INSERT INTO telrovik_agencia_solicitud_cobro_desglose (agencia_id, evento_id, cot_id, solcob_id, solcobdes_id, solcobdes_concepto, solcobdes_tarifa, solcobdes_iva, solcobdes_servicio, solcobdes_ish, solcobdes_otros_impuestos, solcobdes_total) VALUES (1, @p0, 1, @p1, 1, N'Cena', @p2, 0, 0, 0, 0, @p2)", eventoId, folio, total)
     End Sub
 
-    ''' <summary>A condition row as dropping a filter field onto the conditions grid leaves it.</summary>
+    ''' <summary>A filter field dropped onto the conditions grid, then its operator (unless Nothing) and value.</summary>
     Private Shared Sub Condicion(ByVal fgCond As C1.Win.C1FlexGrid.C1FlexGrid, ByVal campo As String, ByVal operador As String, ByVal valor As Object)
-        Dim nodo As TreeNode = Nothing
-        For Each n As TreeNode In CType(fgCond.FindForm().Controls.Find("tvFiltros", True)(0), TreeView).Nodes
-            If n.Text = campo Then nodo = n
-        Next
-        Dim tag As String = nodo.Tag
-        fgCond.AddItem("")
+        Dim f As Form = fgCond.FindForm()
+        Dim tv As TreeView = f.Controls.Find("tvFiltros", True)(0)
+        tv.SelectedNode = tv.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = campo)
+        ' Mono's drag loop waits for a real mouse button: the drag's start is what MouseMove notes.
+        f.GetType().GetField("strFilDrag", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, tv.SelectedNode.Tag)
+        GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fgCond, New Object() {New DragEventArgs(New DataObject(tv.SelectedNode.Tag), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
         Dim r As Integer = fgCond.Rows.Count - 1
-        fgCond.SetData(r, 0, nodo.Text)
-        fgCond.SetData(r, 1, operador)
+        If operador IsNot Nothing Then fgCond.SetData(r, 1, operador)
         fgCond.SetData(r, 2, valor)
-        fgCond.SetData(r, 3, tag.Substring(0, tag.IndexOf("/")))
-        fgCond.SetData(r, 4, tag.Substring(tag.IndexOf("/") + 1, 3))
     End Sub
 
     <Fact>
@@ -40,7 +37,7 @@ Public Class AdministracionTests
         SolicitudPago(1501, 91501, "DK-P1", 1500D)
         Dim f As New frmAdministracionPagos With {.CatId = 14}
         f.Show()
-        Condicion(f.fgCond, "DK", "=", "DK-P1")
+        Condicion(f.fgCond, "DK", Nothing, "DK-P1")
         Usuario(Sub() Pulsa(f, "Ver Pagos"))
         Assert.Empty(Mensajes)
         Assert.Equal(2, f.fgPagos.Rows.Count)

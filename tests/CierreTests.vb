@@ -269,7 +269,6 @@ Public Class CierreTests
         Assert.Equal(1, f.fgCond.Rows.Count)
         GetType(frmCierreConsolidacion).GetField("strFilDrag", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, nodo.Tag)
         GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.fgCond, New Object() {New DragEventArgs(datos, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
-        f.fgCond.SetData(1, 1, "=")
         f.fgCond.SetData(1, 2, "DK" & id)
         Pulsa(f, "Filtrar")
         Assert.Equal(1, f.tvEventos.Nodes.Count)

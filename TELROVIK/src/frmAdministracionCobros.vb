@@ -144,6 +144,8 @@ Public Class frmAdministracionCobros
                 Me.fgCond.SetData(Me.fgCond.Rows.Count - 1, 0, tvFiltros.SelectedNode.Text)
                 Me.fgCond.SetData(Me.fgCond.Rows.Count - 1, 3, strCampo)
                 Me.fgCond.SetData(Me.fgCond.Rows.Count - 1, 4, strDato)
+                ' A new condition starts as "Igual a", so its SQL always has an operator.
+                Me.fgCond.SetData(Me.fgCond.Rows.Count - 1, 1, "=")
                 Dim cr2 As CellRange = Me.fgCond.GetCellRange(Me.fgCond.Rows.Count - 1, 2)
                 Dim cs As CellStyle = Me.fgCond.Styles.Add("TD" & tvFiltros.SelectedNode.Text)
                 ' Typing the value cell makes it edit and hold values of the field's type, and

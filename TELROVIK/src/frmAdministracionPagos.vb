@@ -132,6 +132,8 @@ Public Class frmAdministracionPagos
             fgCond.SetData(fgCond.Rows.Count - 1, 0, tvFiltros.SelectedNode.Text)
             fgCond.SetData(fgCond.Rows.Count - 1, 3, strCampo)
             fgCond.SetData(fgCond.Rows.Count - 1, 4, strTipoDato)
+            ' A new condition starts as "Igual a", so its SQL always has an operator.
+            fgCond.SetData(fgCond.Rows.Count - 1, 1, "=")
             Dim crRange As C1.Win.C1FlexGrid.CellRange = fgCond.GetCellRange(fgCond.Rows.Count - 1, 2)
             Dim AmountStyle As C1.Win.C1FlexGrid.CellStyle = fgCond.Styles.Add("TD" & tvFiltros.SelectedNode.Text)
             Select Case strTipoDato

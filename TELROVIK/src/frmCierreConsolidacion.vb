@@ -146,6 +146,8 @@ Public Class frmCierreConsolidacion
                 fgCond.SetData(fgCond.Rows.Count - 1, 0, tvFiltros.SelectedNode.Text)
                 fgCond.SetData(fgCond.Rows.Count - 1, 3, strFil)
                 fgCond.SetData(fgCond.Rows.Count - 1, 4, strTipo)
+                ' A new condition starts as "Igual a", so its SQL always has an operator.
+                fgCond.SetData(fgCond.Rows.Count - 1, 1, "=")
                 Dim rgVal As CellRange = fgCond.GetCellRange(fgCond.Rows.Count - 1, 2)
                 ' The style sets the value cell's DataType so its editor matches the field type.
                 ' An unknown type code leaves the cell without a DataType.

@@ -167,6 +167,8 @@ Public Class frmReporteUtilidadEvento
                 fgCond.SetData(fgCond.Rows.Count - 1, 0, tvFiltros.SelectedNode.Text)
                 fgCond.SetData(fgCond.Rows.Count - 1, 3, sNomCampo)
                 fgCond.SetData(fgCond.Rows.Count - 1, 4, sTipDato)
+                ' A new condition starts as "Igual a", so its SQL always has an operator.
+                fgCond.SetData(fgCond.Rows.Count - 1, 1, "=")
 
                 Dim crg As C1.Win.C1FlexGrid.CellRange = fgCond.GetCellRange(fgCond.Rows.Count - 1, 2)
                 ' A style per field caption types the value cell, so the editor accepts only that

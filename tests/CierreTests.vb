@@ -115,6 +115,8 @@ Public Class CierreTests
     <Fact>
     Public Sub NuevaAgregaInsertaBorraYCalculaRenglones()
         Dim id As Double = EventoAprobado("RENGLONES")
+        ' The lodging was quoted in dollars: the totals count it at its rate.
+        Ejecuta("UPDATE telrovik_agencia_evento_cotizacion_servicio SET mon_id = 102, cotserv_tipo_cambio = 17.25 WHERE evento_id = @p0 AND cotserv_id = 1", id)
         Dim f As New frmCierreEdit With {.CatId = 16}
         f.Show()
         Importa(f, id)
@@ -128,7 +130,7 @@ Public Class CierreTests
         Assert.Equal(3, f.fgHosp.Rows.Count)
         Assert.Equal(2, CInt(f.fgHosp.GetData(2, 8)))
         Assert.Equal(101.0, CDbl(f.fgHosp.GetData(2, 4)))
-        Assert.Equal(Format(1000.0, "c"), f.txtSubtotalHosp.Text)
+        Assert.Equal(Format(17250.0, "c"), f.txtSubtotalHosp.Text)
         ' A service amount typed on one row leaves the other row's service to its percent.
         Edita(f.fgHosp, 1, 14, "50")
         Edita(f.fgHosp, 2, 9, "500")

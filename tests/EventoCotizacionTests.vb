@@ -216,7 +216,7 @@ Public Class EventoCotizacionTests
         Edita(f.fgHosp, 1, 4, "DOLAR AMERICANO, USD")
         Assert.Equal(17.25, CDbl(f.fgHosp.GetData(1, 5)))
         Assert.Equal(1000.0 * f.fgHosp.GetData(1, 8), CDbl(f.fgHosp.GetData(1, 10)))
-        Assert.Equal(Format(1000.0 * f.fgHosp.GetData(1, 8), "c"), f.txtSubtotalHosp.Text)
+        Assert.Equal(Format(1000.0 * f.fgHosp.GetData(1, 8) * 17.25, "c"), f.txtSubtotalHosp.Text)
         Servicio(f.tbAlimentos, f.fgAlim, "DESAYUNO", "200")
         Edita(f.fgAlim, 1, 1, DateAdd(DateInterval.Day, 3, CDate(f.fgAlim.GetData(1, 0))).ToShortDateString())
         Assert.Equal(3, CInt(f.fgAlim.GetData(1, 8)))

@@ -321,16 +321,18 @@ Partial Public Class frmCierreEdit
         ' Starts at 1 to skip the header row. Every data row is summed, whether or not it has been
         ' edited.
         For intRenglon = 1 To fgAlim.Rows.Count - 1
-            dblSubTotal = dblSubTotal + CDbl(fgAlim.GetData(intRenglon, 10))
-            dblIva = dblIva + CDbl(fgAlim.GetData(intRenglon, 12))
-            dblServ = dblServ + CDbl(fgAlim.GetData(intRenglon, 14))
-            dblIsh = dblIsh + CDbl(fgAlim.GetData(intRenglon, 16))
+            ' Each row's amounts count in the quotation's currency, at the row's rate in column 5.
+            Dim dblTC As Double = If(IsNumeric(fgAlim.GetData(intRenglon, 5)), CDbl(fgAlim.GetData(intRenglon, 5)), 1)
+            dblSubTotal = dblSubTotal + CDbl(fgAlim.GetData(intRenglon, 10)) * dblTC
+            dblIva = dblIva + CDbl(fgAlim.GetData(intRenglon, 12)) * dblTC
+            dblServ = dblServ + CDbl(fgAlim.GetData(intRenglon, 14)) * dblTC
+            dblIsh = dblIsh + CDbl(fgAlim.GetData(intRenglon, 16)) * dblTC
             If fgAlim.GetData(intRenglon, 17) = True Then
                 If IsNumeric(txtPctMFee.Text) Then
                     ' The fee applies only to rows with column 17 ticked and is based on the
                     ' column 10 subtotal alone. Example: subtotal 1000 at 10% gives 100 + 100 ×
                     ' 0.16 = 116. A blank or non-numeric fee box adds nothing.
-                    dblMgmtFeeAlim = dblMgmtFeeAlim + CDbl(fgAlim.GetData(intRenglon, 10)) * (CDbl(txtPctMFee.Text) / 100) + CDbl(fgAlim.GetData(intRenglon, 10)) * (CDbl(txtPctMFee.Text) / 100) * 0.16
+                    dblMgmtFeeAlim = dblMgmtFeeAlim + CDbl(fgAlim.GetData(intRenglon, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100) + CDbl(fgAlim.GetData(intRenglon, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100) * 0.16
                 End If
             End If
         Next

@@ -155,10 +155,10 @@ Partial Public Class frmCierreEdit
         fgExt.SetData(intRow, 14, dblSubtotal)
         fgExt.SetData(intRow, 16, dblISHTotal)
         fgExt.SetData(intRow, 18, dblServiciosTotal)
-        ' Only column 19 is multiplied by the quantity in column 5. Columns 10 to 18, and the form
-        ' totals built from them, stay per single unit. Example: price 100, 10 pax and 2 days give
-        ' a subtotal of 2,000. With 16% IVA, 10% service and 3% ISH, the row total is 2,000 + 320
-        ' + 200 + 60 = 2,580, and quantity 2 gives 5,160.
+        ' Only column 19 is multiplied by the rate in column 5. Columns 10 to 18 stay in the
+        ' provider's currency. Example: price 100, 10 pax and 2 days give a subtotal of 2,000.
+        ' With 16% IVA, 10% service and 3% ISH, the row total is 2,000 + 320 + 200 + 60 = 2,580,
+        ' and rate 2 gives 5,160.
         fgExt.SetData(intRow, 19, dblServiciosTotal * decCantidadServ)
 
         CalculaTotalesExtras()
@@ -178,17 +178,19 @@ Partial Public Class frmCierreEdit
 
         ' Row 0 is the header row, so summing starts at 1.
         For intii = 1 To fgExt.Rows.Count - 1
-            dblSubTotalExt += CDbl(fgExt.GetData(intii, 10))
-            dblIVAExt += CDbl(fgExt.GetData(intii, 12))
-            dblServicioExt += CDbl(fgExt.GetData(intii, 14))
-            dblISHExt += CDbl(fgExt.GetData(intii, 16))
+            ' Each row's amounts count in the quotation's currency, at the row's rate in column 5.
+            Dim dblTC As Double = If(IsNumeric(fgExt.GetData(intii, 5)), CDbl(fgExt.GetData(intii, 5)), 1)
+            dblSubTotalExt += CDbl(fgExt.GetData(intii, 10)) * dblTC
+            dblIVAExt += CDbl(fgExt.GetData(intii, 12)) * dblTC
+            dblServicioExt += CDbl(fgExt.GetData(intii, 14)) * dblTC
+            dblISHExt += CDbl(fgExt.GetData(intii, 16)) * dblTC
             If fgExt.GetData(intii, 17) = True Then
                 If IsNumeric(txtPctMFee.Text) Then
                     ' Adds the management fee only for rows marked in column 17. The fee is the
                     ' row subtotal in column 10 times the percentage in txtPctMFee, plus a fixed
                     ' 16% on that fee. Example: subtotal 2,000 at 5% gives 100 + 16 = 116. Rows
                     ' whose amount went to column 14 through column 23 add no fee.
-                    dblMgmtFee = dblMgmtFee + (CDbl(fgExt.GetData(intii, 10)) * (CDbl(txtPctMFee.Text) / 100)) + (CDbl(fgExt.GetData(intii, 10)) * (CDbl(txtPctMFee.Text) / 100) * 0.16)
+                    dblMgmtFee = dblMgmtFee + (CDbl(fgExt.GetData(intii, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100)) + (CDbl(fgExt.GetData(intii, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100) * 0.16)
                 End If
             End If
         Next intii

@@ -167,12 +167,14 @@ Partial Public Class frmCierreEdit
         ' Starts at 1 because row 0 is the header. CDbl of an empty cell gives 0, but columns 10,
         ' 12, 14 and 16 must hold numbers, which CalculaTotalHosp writes.
         For intI = 1 To fgHosp.Rows.Count - 1
-            dblTotSubTotal = dblTotSubTotal + CDbl(fgHosp.GetData(intI, 10))
-            dblTotIva = dblTotIva + CDbl(fgHosp.GetData(intI, 12))
-            dblTotServicio = dblTotServicio + CDbl(fgHosp.GetData(intI, 14))
+            ' Each row's amounts count in the quotation's currency, at the row's rate in column 5.
+            Dim dblTC As Double = If(IsNumeric(fgHosp.GetData(intI, 5)), CDbl(fgHosp.GetData(intI, 5)), 1)
+            dblTotSubTotal = dblTotSubTotal + CDbl(fgHosp.GetData(intI, 10)) * dblTC
+            dblTotIva = dblTotIva + CDbl(fgHosp.GetData(intI, 12)) * dblTC
+            dblTotServicio = dblTotServicio + CDbl(fgHosp.GetData(intI, 14)) * dblTC
             ' Column 16 holds the per-row fee from CalculaTotalHosp, and its sum is shown in
             ' txtIshHosp.
-            dblTotIsh = dblTotIsh + CDbl(fgHosp.GetData(intI, 16))
+            dblTotIsh = dblTotIsh + CDbl(fgHosp.GetData(intI, 16)) * dblTC
 
             ' The management fee applies only to rows with column 17 checked. It is skipped
             ' entirely when txtPctMFee is not numeric.
@@ -181,7 +183,7 @@ Partial Public Class frmCierreEdit
 
                     ' Fee on column 10 plus 16% of that fee. Example: 600 at 5% gives 30 + 4.8 =
                     ' 34.8.
-                    dblTotFee = dblTotFee + (CDbl(fgHosp.GetData(intI, 10)) * (CDbl(txtPctMFee.Text) / 100)) + (CDbl(fgHosp.GetData(intI, 10)) * (CDbl(txtPctMFee.Text) / 100) * 0.16)
+                    dblTotFee = dblTotFee + (CDbl(fgHosp.GetData(intI, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100)) + (CDbl(fgHosp.GetData(intI, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100) * 0.16)
                 End If
             End If
         Next

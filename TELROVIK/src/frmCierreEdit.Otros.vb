@@ -15,17 +15,19 @@ Partial Public Class frmCierreEdit
         ' Row 0 is the header row, so data starts at 1. An empty cell (Nothing) converts to 0, but
         ' text that is not numeric makes CDbl throw.
         For intCntr = 1 To fgTA.Rows.Count - 1
-            dblSubT += CDbl(fgTA.GetData(intCntr, 10))
-            dblIva += CDbl(fgTA.GetData(intCntr, 12))
-            dblServ += CDbl(fgTA.GetData(intCntr, 14))
-            dblIsh += CDbl(fgTA.GetData(intCntr, 16))
+            ' Each row's amounts count in the quotation's currency, at the row's rate in column 5.
+            Dim dblTC As Double = If(IsNumeric(fgTA.GetData(intCntr, 5)), CDbl(fgTA.GetData(intCntr, 5)), 1)
+            dblSubT += CDbl(fgTA.GetData(intCntr, 10)) * dblTC
+            dblIva += CDbl(fgTA.GetData(intCntr, 12)) * dblTC
+            dblServ += CDbl(fgTA.GetData(intCntr, 14)) * dblTC
+            dblIsh += CDbl(fgTA.GetData(intCntr, 16)) * dblTC
             ' An empty cell compares as False here, so that row adds no fee.
             If fgTA.GetData(intCntr, 17) = True Then
                 If IsNumeric(txtPctMFee.Text) Then
                     ' The fee is the subtotal times txtPctMFee percent, plus 16% of that fee. For
                     ' example, a subtotal of 1000 at 10% gives 100 + 16 = 116. It counts only rows
                     ' with column 17 checked, and it stays 0 while txtPctMFee is not numeric.
-                    dblMGMT += CDbl(fgTA.GetData(intCntr, 10)) * (CDbl(txtPctMFee.Text) / 100) + CDbl(fgTA.GetData(intCntr, 10)) * (CDbl(txtPctMFee.Text) / 100) * 0.16
+                    dblMGMT += CDbl(fgTA.GetData(intCntr, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100) + CDbl(fgTA.GetData(intCntr, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100) * 0.16
                 End If
             End If
         Next

@@ -278,17 +278,19 @@ Partial Public Class frmCierreEdit
         intInicio = 1
         intFin = fgOtr.Rows.Count - 1
         For intFilaOtros = intInicio To intFin Step 1
+            ' Each row's amounts count in the quotation's currency, at the row's rate in column 5.
+            Dim dblTC As Double = If(IsNumeric(fgOtr.GetData(intFilaOtros, 5)), CDbl(fgOtr.GetData(intFilaOtros, 5)), 1)
             'Subtotal
-            dblSubtotal = dblSubtotal + CDbl(fgOtr.GetData(intFilaOtros, 10))
+            dblSubtotal = dblSubtotal + CDbl(fgOtr.GetData(intFilaOtros, 10)) * dblTC
 
             'IVA
-            dblIVA = dblIVA + CDbl(fgOtr.GetData(intFilaOtros, 12))
+            dblIVA = dblIVA + CDbl(fgOtr.GetData(intFilaOtros, 12)) * dblTC
 
             'Servicio
-            dblServicio = dblServicio + CDbl(fgOtr.GetData(intFilaOtros, 14))
+            dblServicio = dblServicio + CDbl(fgOtr.GetData(intFilaOtros, 14)) * dblTC
 
             'ISH            
-            dblISH = dblISH + CDbl(fgOtr.GetData(intFilaOtros, 16))
+            dblISH = dblISH + CDbl(fgOtr.GetData(intFilaOtros, 16)) * dblTC
 
             'Fee
             If fgOtr.GetData(intFilaOtros, 17) = True Then
@@ -298,7 +300,7 @@ Partial Public Class frmCierreEdit
                     ' The fee is the subtotal times the percentage, plus 0.16 of that result. It
                     ' is based on column 10 only, before IVA, service and ISH. A subtotal of 1000
                     ' at 10% gives 100 + 16 = 116.
-                    dblMgmtFee = dblMgmtFee + CDbl(fgOtr.GetData(intFilaOtros, 10)) * (CDbl(txtPctMFee.Text) / 100) + (CDbl(fgOtr.GetData(intFilaOtros, 10)) * (CDbl(txtPctMFee.Text) / 100)) * 0.16
+                    dblMgmtFee = dblMgmtFee + CDbl(fgOtr.GetData(intFilaOtros, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100) + (CDbl(fgOtr.GetData(intFilaOtros, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100)) * 0.16
                 End If
             End If
         Next

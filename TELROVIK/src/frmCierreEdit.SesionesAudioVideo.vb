@@ -228,16 +228,18 @@ Partial Public Class frmCierreEdit
         'OBTENER LOS TOTALES
         '----------------------------------------------------------------------
         For intNumRow = 1 To fgSsn.Rows.Count - 1
-            dblSubT += CDbl(fgSsn.GetData(intNumRow, 10))
-            dblTIva += CDbl(fgSsn.GetData(intNumRow, 12))
-            dblTSvc += CDbl(fgSsn.GetData(intNumRow, 14))
-            dblTIsh += CDbl(fgSsn.GetData(intNumRow, 16))
+            ' Each row's amounts count in the quotation's currency, at the row's rate in column 5.
+            Dim dblTC As Double = If(IsNumeric(fgSsn.GetData(intNumRow, 5)), CDbl(fgSsn.GetData(intNumRow, 5)), 1)
+            dblSubT += CDbl(fgSsn.GetData(intNumRow, 10)) * dblTC
+            dblTIva += CDbl(fgSsn.GetData(intNumRow, 12)) * dblTC
+            dblTSvc += CDbl(fgSsn.GetData(intNumRow, 14)) * dblTC
+            dblTIsh += CDbl(fgSsn.GetData(intNumRow, 16)) * dblTC
             If fgSsn.GetData(intNumRow, 17) = True Then
                 If IsNumeric(txtPctMFee.Text) Then 'Si es fee sobre servicio se calcula sólo el fee (el % de agencia no)
                     ' The fee is the row subtotal times the fee percent, plus 16% of that fee: a
                     ' 1000 subtotal at 10% gives 100 + 16 = 116. It only applies to rows with col
                     ' 17 checked, and is skipped entirely while txtPctMFee is not numeric.
-                    dblMFee += CDbl(fgSsn.GetData(intNumRow, 10)) * (CDbl(txtPctMFee.Text) / 100) + (CDbl(fgSsn.GetData(intNumRow, 10)) * (CDbl(txtPctMFee.Text) / 100) * 0.16)
+                    dblMFee += CDbl(fgSsn.GetData(intNumRow, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100) + (CDbl(fgSsn.GetData(intNumRow, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100) * 0.16)
                 End If
             End If
         Next

@@ -17,10 +17,12 @@ Partial Public Class frmCierreEdit
         ' Row 0 is the header, so the sum starts at 1. CDbl throws on an empty or non-numeric
         ' cell, so every data row must hold numbers in columns 10, 12, 14 and 16.
         For iRow = 1 To fgAV.Rows.Count - 1
-            dblSubtot = dblSubtot + CDbl(fgAV.GetData(iRow, 10))
-            dblIva = dblIva + CDbl(fgAV.GetData(iRow, 12))
-            dblServ = dblServ + CDbl(fgAV.GetData(iRow, 14))
-            dblIsh = dblIsh + CDbl(fgAV.GetData(iRow, 16))
+            ' Each row's amounts count in the quotation's currency, at the row's rate in column 5.
+            Dim dblTC As Double = If(IsNumeric(fgAV.GetData(iRow, 5)), CDbl(fgAV.GetData(iRow, 5)), 1)
+            dblSubtot = dblSubtot + CDbl(fgAV.GetData(iRow, 10)) * dblTC
+            dblIva = dblIva + CDbl(fgAV.GetData(iRow, 12)) * dblTC
+            dblServ = dblServ + CDbl(fgAV.GetData(iRow, 14)) * dblTC
+            dblIsh = dblIsh + CDbl(fgAV.GetData(iRow, 16)) * dblTC
 
             ' Only rows with "Aplica Fee" checked add a fee. If the fee percentage is not numeric,
             ' the fee total stays 0.
@@ -29,7 +31,7 @@ Partial Public Class frmCierreEdit
                     ' The fee is the row subtotal times the fee percentage, plus 16% VAT on that
                     ' fee. The 0.16 is fixed and does not follow txtPctIva. Example: subtotal 1000
                     ' at 10% gives 100 + 16 = 116.
-                    dblMgmtFee = dblMgmtFee + (CDbl(fgAV.GetData(iRow, 10)) * (txtPctMFee.Text / 100)) + (CDbl(fgAV.GetData(iRow, 10)) * (txtPctMFee.Text / 100) * 0.16)
+                    dblMgmtFee = dblMgmtFee + (CDbl(fgAV.GetData(iRow, 10)) * dblTC * (txtPctMFee.Text / 100)) + (CDbl(fgAV.GetData(iRow, 10)) * dblTC * (txtPctMFee.Text / 100) * 0.16)
                 End If
             End If
         Next

@@ -225,17 +225,19 @@ Partial Public Class frmCierreEdit
         Dim dblMgmtFeeTotal As Double = 0
         ' Row 0 is the header. Blank cells convert to 0, so empty rows add nothing.
         For intR = 1 To fgTT.Rows.Count - 1
-            dblSubtotalTotal = dblSubtotalTotal + CDbl(fgTT.GetData(intR, 10))
-            dblIvaTotal = dblIvaTotal + CDbl(fgTT.GetData(intR, 12))
-            dblServTotal = dblServTotal + CDbl(fgTT.GetData(intR, 14))
-            dblIshTotal = dblIshTotal + CDbl(fgTT.GetData(intR, 16))
+            ' Each row's amounts count in the quotation's currency, at the row's rate in column 5.
+            Dim dblTC As Double = If(IsNumeric(fgTT.GetData(intR, 5)), CDbl(fgTT.GetData(intR, 5)), 1)
+            dblSubtotalTotal = dblSubtotalTotal + CDbl(fgTT.GetData(intR, 10)) * dblTC
+            dblIvaTotal = dblIvaTotal + CDbl(fgTT.GetData(intR, 12)) * dblTC
+            dblServTotal = dblServTotal + CDbl(fgTT.GetData(intR, 14)) * dblTC
+            dblIshTotal = dblIshTotal + CDbl(fgTT.GetData(intR, 16)) * dblTC
             If fgTT.GetData(intR, 17) = True Then
                 If IsNumeric(txtPctMFee.Text) Then
                     ' Management fee applies only to rows with Aplica Fee checked: subtotal ×
                     ' percent, plus 16% on that fee. For a subtotal of 1000 at 5%, that is 50 + 8
                     ' = 58. Taxes are not part of the base. A non-numeric percent leaves the fee
                     ' at 0.
-                    dblMgmtFeeTotal = dblMgmtFeeTotal + (CDbl(fgTT.GetData(intR, 10)) * (CDbl(txtPctMFee.Text) / 100)) + (CDbl(fgTT.GetData(intR, 10)) * (CDbl(txtPctMFee.Text) / 100) * 0.16)
+                    dblMgmtFeeTotal = dblMgmtFeeTotal + (CDbl(fgTT.GetData(intR, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100)) + (CDbl(fgTT.GetData(intR, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100) * 0.16)
                 End If
             End If
         Next

@@ -247,14 +247,16 @@ Partial Public Class frmCotizacionEdit
         dblMgmtFee = 0
 
         For iNo = 1 To fgHosp.Rows.Count - 1
-            dblSubtotal += CDbl(fgHosp.GetData(iNo, 10))    'Se suma lo de Subtotal
-            dblIva += CDbl(fgHosp.GetData(iNo, 12))         'Se suma el IVA 
-            dblServicio += CDbl(fgHosp.GetData(iNo, 14))    'Se suma el Servicio 
-            dblISH += CDbl(fgHosp.GetData(iNo, 16))         'Se suma el ISH
+            ' Each row's amounts count in the quotation's currency, at the row's rate in column 5.
+            Dim dblTC As Double = If(IsNumeric(fgHosp.GetData(iNo, 5)), CDbl(fgHosp.GetData(iNo, 5)), 1)
+            dblSubtotal += CDbl(fgHosp.GetData(iNo, 10)) * dblTC    'Se suma lo de Subtotal
+            dblIva += CDbl(fgHosp.GetData(iNo, 12)) * dblTC         'Se suma el IVA 
+            dblServicio += CDbl(fgHosp.GetData(iNo, 14)) * dblTC    'Se suma el Servicio 
+            dblISH += CDbl(fgHosp.GetData(iNo, 16)) * dblTC         'Se suma el ISH
             'Se agrega el Management Fee como en el de transportación
             If fgHosp.GetData(iNo, 17) = True Then       'Con F17: Se verifica si se le aplica Management Fee a cada Servicio
                 If IsNumeric(txtPctMFee.Text) Then
-                    dblMgmtFee += (CDbl(fgHosp.GetData(iNo, 10)) * (txtPctMFee.Text / 100)) + (CDbl(fgHosp.GetData(iNo, 10)) * (txtPctMFee.Text / 100) * 0.16)
+                    dblMgmtFee += (CDbl(fgHosp.GetData(iNo, 10)) * dblTC * (txtPctMFee.Text / 100)) + (CDbl(fgHosp.GetData(iNo, 10)) * dblTC * (txtPctMFee.Text / 100) * 0.16)
                 End If
             End If
         Next iNo

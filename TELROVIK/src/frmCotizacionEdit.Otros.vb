@@ -160,17 +160,19 @@ Partial Public Class frmCotizacionEdit
         Dim v_sngProveedor As Double = 0
         ' Row 0 is the header, so summing starts at 1.
         For v_intRows = 1 To fgTA.Rows.Count - 1
-            v_sngRFC = v_sngRFC + CDbl(fgTA.GetData(v_intRows, 10))
-            v_sngIva = v_sngIva + CDbl(fgTA.GetData(v_intRows, 12))
-            v_sngIps = v_sngIps + CDbl(fgTA.GetData(v_intRows, 14))
-            v_sngIsh = v_sngIsh + CDbl(fgTA.GetData(v_intRows, 16))
+            ' Each row's amounts count in the quotation's currency, at the row's rate in column 5.
+            Dim dblTC As Double = If(IsNumeric(fgTA.GetData(v_intRows, 5)), CDbl(fgTA.GetData(v_intRows, 5)), 1)
+            v_sngRFC = v_sngRFC + CDbl(fgTA.GetData(v_intRows, 10)) * dblTC
+            v_sngIva = v_sngIva + CDbl(fgTA.GetData(v_intRows, 12)) * dblTC
+            v_sngIps = v_sngIps + CDbl(fgTA.GetData(v_intRows, 14)) * dblTC
+            v_sngIsh = v_sngIsh + CDbl(fgTA.GetData(v_intRows, 16)) * dblTC
             If fgTA.GetData(v_intRows, 17) = True Then
                 If IsNumeric(txtPctMFee.Text) Then
                     ' Only rows with column 17 checked carry the fee, and none is added while
                     ' txtPctMFee is not numeric. The fee is the percentage of the line subtotal
                     ' plus 0.16 of that amount. For example, a subtotal of 1000 at 10% gives 100 +
                     ' 16 = 116.
-                    v_sngProveedor = v_sngProveedor + (CDbl(fgTA.GetData(v_intRows, 10)) * (CDbl(txtPctMFee.Text) / 100)) + (CDbl(fgTA.GetData(v_intRows, 10)) * (CDbl(txtPctMFee.Text) / 100) * 0.16)
+                    v_sngProveedor = v_sngProveedor + (CDbl(fgTA.GetData(v_intRows, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100)) + (CDbl(fgTA.GetData(v_intRows, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100) * 0.16)
                 End If
             End If
         Next

@@ -331,15 +331,17 @@ Partial Public Class frmCotizacionEdit
         Dim manFee As Double = 0
 
         For i = 1 To fgOtr.Rows.Count - 1
-            subtot = subtot + CDbl(fgOtr.GetData(i, 10))
-            iva = iva + CDbl(fgOtr.GetData(i, 12))
-            serv = serv + CDbl(fgOtr.GetData(i, 14))
-            ish = ish + CDbl(fgOtr.GetData(i, 16))
+            ' Each row's amounts count in the quotation's currency, at the row's rate in column 5.
+            Dim dblTC As Double = If(IsNumeric(fgOtr.GetData(i, 5)), CDbl(fgOtr.GetData(i, 5)), 1)
+            subtot = subtot + CDbl(fgOtr.GetData(i, 10)) * dblTC
+            iva = iva + CDbl(fgOtr.GetData(i, 12)) * dblTC
+            serv = serv + CDbl(fgOtr.GetData(i, 14)) * dblTC
+            ish = ish + CDbl(fgOtr.GetData(i, 16)) * dblTC
             If fgOtr.GetData(i, 17) = True Then
                 If IsNumeric(txtPctMFee.Text) Then
                     ' The fee applies only to rows flagged in column 17 and is based on the
                     ' subtotal alone. Example: subtotal 1000 at 10 gives 100 + 100 * 0.16 = 116.
-                    manFee = manFee + CDbl(fgOtr.GetData(i, 10)) * (CDbl(txtPctMFee.Text) / 100) + (CDbl(fgOtr.GetData(i, 10)) * (CDbl(txtPctMFee.Text) / 100) * 0.16)
+                    manFee = manFee + CDbl(fgOtr.GetData(i, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100) + (CDbl(fgOtr.GetData(i, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100) * 0.16)
                 End If
             End If
         Next i

@@ -28,10 +28,12 @@ Partial Public Class frmCotizacionEdit
         ' Starts at row 1 so the caption row 0 is skipped. With only the caption row, every total
         ' shows zero.
         For intI = 1 To fgAlim.Rows.Count - 1
-            dblSubtotal += CDbl(fgAlim.GetData(intI, 10))
-            dblSubTotalIva += CDbl(fgAlim.GetData(intI, 12))
-            dblSubTotalServicio += CDbl(fgAlim.GetData(intI, 14))
-            dblSubTotalIsh += CDbl(fgAlim.GetData(intI, 16))
+            ' Each row's amounts count in the quotation's currency, at the row's rate in column 5.
+            Dim dblTC As Double = If(IsNumeric(fgAlim.GetData(intI, 5)), CDbl(fgAlim.GetData(intI, 5)), 1)
+            dblSubtotal += CDbl(fgAlim.GetData(intI, 10)) * dblTC
+            dblSubTotalIva += CDbl(fgAlim.GetData(intI, 12)) * dblTC
+            dblSubTotalServicio += CDbl(fgAlim.GetData(intI, 14)) * dblTC
+            dblSubTotalIsh += CDbl(fgAlim.GetData(intI, 16)) * dblTC
 
             ' Only rows with Aplica Fee checked add a management fee, and only while the fee
             ' percentage text parses as a number.
@@ -39,7 +41,7 @@ Partial Public Class frmCotizacionEdit
                 If IsNumeric(txtPctMFee.Text) Then
                     ' The fee is charged on the row subtotal and then marked up by 16 %. With a
                     ' subtotal of 1,000 and a fee of 10, that is 100 + 16 = 116.
-                    dblMgmtFee += CDbl(fgAlim.GetData(intI, 10)) * (CDbl(txtPctMFee.Text) / 100) + CDbl(fgAlim.GetData(intI, 10)) * (CDbl(txtPctMFee.Text) / 100) * 0.16
+                    dblMgmtFee += CDbl(fgAlim.GetData(intI, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100) + CDbl(fgAlim.GetData(intI, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100) * 0.16
                 End If
             End If
         Next

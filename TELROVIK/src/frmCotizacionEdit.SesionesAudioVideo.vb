@@ -252,21 +252,23 @@ Partial Public Class frmCotizacionEdit
         Dim dblServ As Double
         Dim dblSubtotalMoneda As Double
 
-        ' Row 0 is the header. Columns 10 to 16 are summed in provider currency, and column 19
-        ' (converted total) is not part of these totals. Empty cells add 0.
+        ' Row 0 is the header. Columns 10 to 16 are summed at each row's rate, as column 19 converts
+        ' its total. Empty cells add 0.
         For intRenglon = 1 To fgSsn.Rows.Count - 1
-            dblSubtotal = dblSubtotal + CDbl(fgSsn.GetData(intRenglon, 10))
-            dblIva = dblIva + CDbl(fgSsn.GetData(intRenglon, 12))
-            dblServ = dblServ + CDbl(fgSsn.GetData(intRenglon, 14))
-            dblIsh = dblIsh + CDbl(fgSsn.GetData(intRenglon, 16))
+            ' Each row's amounts count in the quotation's currency, at the row's rate in column 5.
+            Dim dblTC As Double = If(IsNumeric(fgSsn.GetData(intRenglon, 5)), CDbl(fgSsn.GetData(intRenglon, 5)), 1)
+            dblSubtotal = dblSubtotal + CDbl(fgSsn.GetData(intRenglon, 10)) * dblTC
+            dblIva = dblIva + CDbl(fgSsn.GetData(intRenglon, 12)) * dblTC
+            dblServ = dblServ + CDbl(fgSsn.GetData(intRenglon, 14)) * dblTC
+            dblIsh = dblIsh + CDbl(fgSsn.GetData(intRenglon, 16)) * dblTC
 
             If fgSsn.GetData(intRenglon, 17) = True Then
                 If IsNumeric(Me.txtPctMFee.Text) Then
                     ' The fee is only for rows with column 17 checked: the row subtotal ×
                     ' txtPctMFee %, plus 16% of that fee. Example: 1000 at 10% gives 100 + 16 =
                     ' 116. A non-numeric percentage adds no fee.
-                    dblSubtotalMoneda = dblSubtotalMoneda + (CDbl(fgSsn.GetData(intRenglon, 10)) * (CDbl(Me.txtPctMFee.Text) / 100)) + _
-                ((CDbl(fgSsn.GetData(intRenglon, 10)) * (CDbl(Me.txtPctMFee.Text) / 100)) * 0.16)
+                    dblSubtotalMoneda = dblSubtotalMoneda + (CDbl(fgSsn.GetData(intRenglon, 10)) * dblTC * (CDbl(Me.txtPctMFee.Text) / 100)) + _
+                ((CDbl(fgSsn.GetData(intRenglon, 10)) * dblTC * (CDbl(Me.txtPctMFee.Text) / 100)) * 0.16)
                 End If
 
 

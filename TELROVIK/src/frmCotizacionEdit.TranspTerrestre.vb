@@ -21,17 +21,19 @@ Partial Public Class frmCotizacionEdit
         Dim dblMgmtFee As Double = 0
 
         For i = 1 To fgAV.Rows.Count - 1
-            dblSubtotal += fgAV.GetData(i, 10)
-            dblIva += fgAV.GetData(i, 12)
-            dblServ += fgAV.GetData(i, 14)
-            dblIsh += fgAV.GetData(i, 16)
+            ' Each row's amounts count in the quotation's currency, at the row's rate in column 5.
+            Dim dblTC As Double = If(IsNumeric(fgAV.GetData(i, 5)), CDbl(fgAV.GetData(i, 5)), 1)
+            dblSubtotal += fgAV.GetData(i, 10) * dblTC
+            dblIva += fgAV.GetData(i, 12) * dblTC
+            dblServ += fgAV.GetData(i, 14) * dblTC
+            dblIsh += fgAV.GetData(i, 16) * dblTC
             ' Only rows with the fee flag (column 17) add a fee. If the fee percent box is not
             ' numeric, no row adds one.
             If fgAV.GetData(i, 17) = True Then
                 If IsNumeric(txtPctMFee.Text) Then
                     ' Fee is subtotal × pct/100, plus 0.16 of that amount. Example: subtotal 1000
                     ' at 10% gives 100 + 16 = 116.
-                    dblMgmtFee += fgAV.GetData(i, 10) * (CDbl(txtPctMFee.Text) / 100) + fgAV.GetData(i, 10) * (CDbl(txtPctMFee.Text) / 100) * 0.16
+                    dblMgmtFee += fgAV.GetData(i, 10) * dblTC * (CDbl(txtPctMFee.Text) / 100) + fgAV.GetData(i, 10) * dblTC * (CDbl(txtPctMFee.Text) / 100) * 0.16
                 End If
             End If
         Next

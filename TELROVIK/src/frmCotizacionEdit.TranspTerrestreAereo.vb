@@ -245,18 +245,18 @@ Partial Public Class frmCotizacionEdit
 
         ' Row 0 is the header, so summing starts at row 1.
         For intCont = 1 To fgTT.Rows.Count - 1
-            ' These sums read columns 10-16, which are in each row's provider currency. The
-            ' converted column 19 is not used.
-            dblSubTotal += CDbl(fgTT.GetData(intCont, 10))
-            dblIva += CDbl(fgTT.GetData(intCont, 12))
-            dblServ += CDbl(fgTT.GetData(intCont, 14))
-            dblISH += CDbl(fgTT.GetData(intCont, 16))
+            ' Each row's amounts count in the quotation's currency, at the row's rate in column 5.
+            Dim dblTC As Double = If(IsNumeric(fgTT.GetData(intCont, 5)), CDbl(fgTT.GetData(intCont, 5)), 1)
+            dblSubTotal += CDbl(fgTT.GetData(intCont, 10)) * dblTC
+            dblIva += CDbl(fgTT.GetData(intCont, 12)) * dblTC
+            dblServ += CDbl(fgTT.GetData(intCont, 14)) * dblTC
+            dblISH += CDbl(fgTT.GetData(intCont, 16)) * dblTC
             If fgTT.GetData(intCont, 17) = True Then
                 If IsNumeric(txtPctMFee.Text) Then
                     ' Fee is the row subtotal times the fee percent, plus 16% of that fee.
                     ' Example: subtotal 10,000 at 5% gives 500 + 80 = 580. Only rows with column
                     ' 17 checked count, and a non-numeric percent adds no fee.
-                    dblFee += (CDbl(fgTT.GetData(intCont, 10)) * (CDbl(txtPctMFee.Text) / 100)) + ((CDbl(fgTT.GetData(intCont, 10)) * (CDbl(txtPctMFee.Text) / 100)) * 0.16)
+                    dblFee += (CDbl(fgTT.GetData(intCont, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100)) + ((CDbl(fgTT.GetData(intCont, 10)) * dblTC * (CDbl(txtPctMFee.Text) / 100)) * 0.16)
                 End If
             End If
         Next

@@ -50,6 +50,17 @@ Public Class EventoCotizacionTests
         Return Ejecuta("SELECT evento_id FROM telrovik_agencia_evento WHERE evento_nombre = @p0", nombre)
     End Function
 
+    ''' <summary>Loads the event id in the form through Consultar and the event listing.</summary>
+    Private Shared Sub Consulta(ByVal f As frmEventoEdit, ByVal id As Double)
+        Usuario(Sub() Pulsa(f, "Consultar"), New Action(Of Form)(Sub(d As Form)
+                                                  Dim l As frmEventoListado = d
+                                                  Espera(l.fgListado)
+                                                  l.fgListado.Select(Fila(l.fgListado, 0, id), 1)
+                                                  DobleClic(l.fgListado)
+                                                  If d.Visible Then d.Close()
+                                              End Sub))
+    End Sub
+
     <Fact>
     Public Sub EventoNuevoSeGuardaConContactosResponsablesYSedes()
         Datos()
@@ -128,13 +139,7 @@ Public Class EventoCotizacionTests
         ' The cancelled event loads again with a venue that lost its end date: the load says so, and
         ' a new capture after it can be saved.
         Ejecuta("UPDATE telrovik_agencia_evento_sede SET evesede_fecha_termina = NULL WHERE evento_id = @p0", id)
-        Usuario(Sub() Pulsa(f, "Consultar"), New Action(Of Form)(Sub(d As Form)
-                                                                      Dim l As frmEventoListado = d
-                                                                      Espera(l.fgListado)
-                                                                      l.fgListado.Select(Fila(l.fgListado, 0, id), 1)
-                                                                      DobleClic(l.fgListado)
-                                                                      If d.Visible Then d.Close()
-                                                                  End Sub))
+        Consulta(f, id)
         Assert.StartsWith("ERROR|", Mensajes.Last())
         Assert.False(f.biGuardar.Visible)
         Pulsa(f, "Nuevo")
@@ -149,13 +154,7 @@ Public Class EventoCotizacionTests
         f.Show()
         Dim id As Double = NuevoEvento(f, "SIMPOSIO 1203")
         Ejecuta("UPDATE telrovik_agencia_evento SET evento_estatus = 2 WHERE evento_id = @p0", id)
-        Usuario(Sub() Pulsa(f, "Consultar"), New Action(Of Form)(Sub(d As Form)
-                                                  Dim l As frmEventoListado = d
-                                                  Espera(l.fgListado)
-                                                  l.fgListado.Select(Fila(l.fgListado, 0, id), 1)
-                                                  DobleClic(l.fgListado)
-                                                  If d.Visible Then d.Close()
-                                              End Sub))
+        Consulta(f, id)
         Pulsa(f, "Eliminar responsable")
         Usuario(Sub() Pulsa(f, "Actualizar responsables"), "Yes")
         Assert.Contains("LISTADO ACTUALIZADO|El listado se actualizó correctamente!", Mensajes)

@@ -19,12 +19,7 @@ Public Class AdministracionTests
 
     ''' <summary>A filter field dropped onto the conditions grid, then its operator (unless Nothing) and value.</summary>
     Private Shared Sub Condicion(ByVal fgCond As C1.Win.C1FlexGrid.C1FlexGrid, ByVal campo As String, ByVal operador As String, ByVal valor As Object)
-        Dim f As Form = fgCond.FindForm()
-        Dim tv As TreeView = f.Controls.Find("tvFiltros", True)(0)
-        tv.SelectedNode = tv.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = campo)
-        ' Mono's drag loop waits for a real mouse button: the drag's start is what MouseMove notes.
-        f.GetType().GetField("strFilDrag", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, tv.SelectedNode.Tag)
-        GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fgCond, New Object() {New DragEventArgs(New DataObject(tv.SelectedNode.Tag), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
+        Suelta(fgCond, campo)
         Dim r As Integer = fgCond.Rows.Count - 1
         If operador IsNot Nothing Then fgCond.SetData(r, 1, operador)
         fgCond.SetData(r, 2, valor)

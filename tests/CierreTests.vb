@@ -258,19 +258,13 @@ Public Class CierreTests
         Dim id As Double = CierreGuardado("CONSOLIDA")
         Dim f As New frmCierreConsolidacion With {.CatId = 25}
         f.Show()
-        Dim nodo As TreeNode = f.tvFiltros.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "DK")
-        f.tvFiltros.SelectedNode = nodo
-        ' Mono's drag loop waits for a real mouse button: the drag's start is what MouseMove notes.
-        GetType(frmCierreConsolidacion).GetField("strFilDrag", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, nodo.Tag)
-        Dim datos As New DataObject(nodo.Tag)
-        GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.fgCond, New Object() {New DragEventArgs(datos, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
+        Suelta(f.fgCond, "DK")
         Assert.Equal(2, f.fgCond.Rows.Count)
         Assert.Equal("[DK]", f.fgCond.GetData(1, 3))
         f.fgCond.Row = 1
         Pulsa(f, "Eliminar condición")
         Assert.Equal(1, f.fgCond.Rows.Count)
-        GetType(frmCierreConsolidacion).GetField("strFilDrag", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, nodo.Tag)
-        GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.fgCond, New Object() {New DragEventArgs(datos, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
+        Suelta(f.fgCond, "DK")
         f.fgCond.SetData(1, 2, "DK" & id)
         Pulsa(f, "Filtrar")
         Assert.Equal(1, f.tvEventos.Nodes.Count)

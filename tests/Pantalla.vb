@@ -113,6 +113,16 @@ Public Module Pantalla
         GetType(TreeView).GetMethod("OnNodeMouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tv, New Object() {New TreeNodeMouseClickEventArgs(nodo, MouseButtons.Left, 2, 0, 0)})
     End Sub
 
+    ''' <summary>Drags the field campo of a form's filter tree (tvFiltros) onto its conditions grid.</summary>
+    Public Sub Suelta(ByVal fgCond As C1.Win.C1FlexGrid.C1FlexGrid, ByVal campo As String)
+        Dim f As Form = fgCond.FindForm()
+        Dim tv As TreeView = f.Controls.Find("tvFiltros", True)(0)
+        tv.SelectedNode = tv.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = campo)
+        ' Mono's drag loop waits for a real mouse button: the drag's start is what MouseMove notes.
+        f.GetType().GetField("strFilDrag", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(f, tv.SelectedNode.Tag)
+        GetType(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fgCond, New Object() {New DragEventArgs(New DataObject(tv.SelectedNode.Tag), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
+    End Sub
+
     ''' <summary>Double-clicks a control, as the mouse does.</summary>
     Public Sub DobleClic(ByVal c As Control)
         GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
